@@ -17,4 +17,12 @@ Public Interface IEntity
     ''' Returns true if the current entity has been modified after initialisation.
     ''' </summary>
     ReadOnly Property IsDirty As Boolean
+
+    ReadOnly Property IsNew As Boolean
+
+    Function GetPrimaryKeyValues() As IReadOnlyDictionary(Of String, Object)
+
+    Function GetAllSqlFieldValues() As IEnumerable(Of PropertyValue)
+
+    Function GetChangedSqlFieldValues() As IEnumerable(Of PropertyValue)
 End Interface

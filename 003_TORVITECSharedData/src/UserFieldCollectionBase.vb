@@ -22,6 +22,14 @@ Public MustInherit Class UserFieldCollectionBase
 
 #End Region
 
+    Protected Sub New(ByVal fields As IDictionary(Of String, IUserField), ByVal definition As IReadOnlyDictionary(Of String, UserFieldDefinitionBase))
+        MyBase.New(fields)
+        _definition = definition
+        For Each field In fields.Values
+            AddHandler field.PropertyChanged, AddressOf UserfieldValueChanged
+        Next
+    End Sub
+
     Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
     Public Event IsDirtyChanged(sender As Object, e As EventArgs) Implements IUserFieldCollection.IsDirtyChanged
 
