@@ -112,7 +112,7 @@ Public MustInherit Class WizardBase
         Get
             ' Without an update module the wizard counts as up to date, and no Updater is built,
             ' so no connection cast happens.
-            If UpdateModule Is Nothing Then Return Updater.UpdateRequiredEnum.UptoDate
+            If UpdateModule Is Nothing Then Return Updater.UpdateRequiredEnum.NoUpdateRequired
             ' The Updater is built once and reused on later reads.
             If _updater Is Nothing Then
                 _updater = GetNewUpdater()

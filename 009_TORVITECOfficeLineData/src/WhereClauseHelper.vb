@@ -90,7 +90,7 @@ Friend Class WhereClauseHelper
             ' Each value must fit the field's type, otherwise CType throws
             ' InvalidCastException.
             Select Case fieldType
-                Case [Shared].Data.UserFieldType.KHKBoolean
+                Case [Shared].Data.UserFieldType.Boolean
                     Dim valueTyped = CType(valueObj, Boolean?)
 
                     If valueTyped IsNot Nothing Then
@@ -104,7 +104,7 @@ Friend Class WhereClauseHelper
                         isContainsNull = True
                     End If
 
-                Case [Shared].Data.UserFieldType.KHKComboBox, [Shared].Data.UserFieldType.KHKComboBoxIndex
+                Case [Shared].Data.UserFieldType.Int16, [Shared].Data.UserFieldType.Int32
                     Dim valueTyped = CType(valueObj, Integer?)
 
                     If valueTyped IsNot Nothing Then
@@ -117,7 +117,7 @@ Friend Class WhereClauseHelper
                         isContainsNull = True
                     End If
 
-                Case [Shared].Data.UserFieldType.KHKDateTime
+                Case [Shared].Data.UserFieldType.Date
 
                     Dim valueTyped = CType(valueObj, Date?)
 
@@ -133,7 +133,7 @@ Friend Class WhereClauseHelper
                     Else
                         isContainsNull = True
                     End If
-                Case [Shared].Data.UserFieldType.KHKMoney
+                Case [Shared].Data.UserFieldType.Money
 
                     Dim valueTyped = CType(valueObj, Decimal?)
 
@@ -148,7 +148,7 @@ Friend Class WhereClauseHelper
                     Else
                         isContainsNull = True
                     End If
-                Case [Shared].Data.UserFieldType.KHKLexTextBox
+                Case [Shared].Data.UserFieldType.Text
 
                     If stringValueList Is Nothing Then
                         stringValueList = New List(Of String)

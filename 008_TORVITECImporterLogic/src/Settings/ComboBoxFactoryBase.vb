@@ -48,15 +48,15 @@ Public MustInherit Class ComboBoxFactoryBase
       Case ComboBoxValueType.Rabattgruppen
         Return ComboBoxValueCollection.GetComboBoxValues(_sageImporter.GruppeService.GetRabattgruppen(), includeEmptyItem)
       Case ComboBoxValueType.Einmaldebitoren
-        ' The filter limits the list to accounts of type Temporaerer_Debitor.
-        Dim filter = New Sys.IKontokorrentService.KontokorrentFilter(False) With {.KtoTyp = Sys.Entities.KtoTyp.Temporaerer_Debitor}
+        ' The filter limits the list to accounts of type Einmalkto.
+        Dim filter = New Sys.IKontokorrentService.KontokorrentFilter(False) With {.KtoTyp = Sys.Entities.KtoTyp.Einmalkto}
         Return ComboBoxValueCollection.GetComboBoxValues(_sageImporter.KontokorrentService.GetDebitorList(filter), includeEmptyItem)
       Case ComboBoxValueType.SammelkontoKred
         Return ComboBoxValueCollection.GetComboBoxValues(_sageImporter.FestkontoService.GetSammelkonten(Rewe.SammelkontoTyp.Kreditor), includeEmptyItem)
       Case ComboBoxValueType.Lieferantengruppen
         Return ComboBoxValueCollection.GetComboBoxValues(_sageImporter.GruppeService.GetLieferanten(), includeEmptyItem)
       Case ComboBoxValueType.Einmalkreditoren
-        Dim filter = New Sys.IKontokorrentService.KontokorrentFilter(False) With {.KtoTyp = Sys.Entities.KtoTyp.Temporaerer_Debitor}
+        Dim filter = New Sys.IKontokorrentService.KontokorrentFilter(False) With {.KtoTyp = Sys.Entities.KtoTyp.Einmalkto}
         Return ComboBoxValueCollection.GetComboBoxValues(_sageImporter.KontokorrentService.GetKreditorList(filter), includeEmptyItem)
       Case ComboBoxValueType.Kostenstellengruppen
         Return ComboBoxValueCollection.GetComboBoxValues(_sageImporter.GruppeService.GetKostenstellen(), includeEmptyItem)

@@ -38,6 +38,8 @@ Namespace Rewe.Entities
         Sammelkostentraeger = 32
         SammelkontoHauptAnbu = 1300
         SammelkontoNebenAnbu = 1301
+        ERLOES = 20
+        VERBINDLICHKEITEN = 21
     End Enum
 
 End Namespace

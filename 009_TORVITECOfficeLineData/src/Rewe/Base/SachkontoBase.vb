@@ -390,7 +390,7 @@ Namespace Rewe.Base
                 AddError(My.Resources.SachkontoBezeichnungRequiredError)
             End If
 
-            If Me.Kontenart = Entities.Kontenarten.Undefiniert Then
+            If Me.Kontenart = Entities.Kontenarten.Undefined Then
                 ' The message is formatted with the enum value itself.
                 AddError(String.Format(My.Resources.SachkontoKontenartUndefinedError, Me.Kontenart))
             End If

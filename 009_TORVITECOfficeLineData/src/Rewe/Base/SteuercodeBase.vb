@@ -273,7 +273,7 @@ Public MustInherit Class SteuercodeBase
    ''' <summary>
    ''' The fields are copied into a new list that the caller receives.
    ''' </summary>
-   Public Function GetAllSqlFieldValues() As IEnumerable(Of PropertyValue) Implements IDataTransDml.GetAllSqlFieldValues
+   Public Function GetAllSqlFieldValues() As IEnumerable(Of PropertyValue) Implements IEntity.GetAllSqlFieldValues
 
       Dim result As New List(Of PropertyValue)
       result.AddRange(MyBase.GetAllSQlFields)
@@ -282,7 +282,7 @@ Public MustInherit Class SteuercodeBase
 
    End Function
 
-   Public Function GetChangedSqlFieldValues() As IEnumerable(Of PropertyValue) Implements IDataTransDml.GetChangedSqlFieldValues
+   Public Function GetChangedSqlFieldValues() As IEnumerable(Of PropertyValue) Implements IEntity.GetChangedSqlFieldValues
 
       Dim result As New List(Of PropertyValue)
       result.AddRange(Me.GetChangedSqlFields)

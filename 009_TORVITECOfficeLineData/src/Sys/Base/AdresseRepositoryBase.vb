@@ -1,6 +1,6 @@
 Imports System.Reflection
 Imports System.Text
-Imports TORVITEC.OfficeLine.Data.Sys.Base.IAdresseService
+Imports AdresseFilter = TORVITEC.OfficeLine.Data.Sys.IAdresseService.AdresseFilter
 Imports TORVITEC.Shared.Data
 Imports TORVITEC.Shared.Data.Extensions.StringExtensions
 
@@ -179,16 +179,16 @@ Namespace Sys.Base
       ' Each block is added only when its list has entries. An empty list means no restriction,
       ' not "match nothing".
       If f.IdList.Count > 0 Then
-        sb.AppendLine(WhereClauseHelper.GetInClause(GetSqlFieldName(NameOf(Adresse.AdresseId)), f.IdList.ToSqlString, f.IsExcludedIdList, True))
+        sb.AppendLine(WhereClauseHelper.GetInClause(GetSqlFieldName(NameOf(AdresseBase.AdresseId)), f.IdList.ToSqlString, f.IsExcludedIdList, True))
       End If
       If f.MatchcodeLikeList.Count > 0 Then
-        sb.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(Adresse.Matchcode)), f.MatchcodeLikeList, f.IsExcludedMatchcodeLikeList, True))
+        sb.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(AdresseBase.Matchcode)), f.MatchcodeLikeList, f.IsExcludedMatchcodeLikeList, True))
       End If
       If f.KtoIdList.Count > 0 Then
         ' The Kto block is written by hand and ends with AND, as every fragment before the Mandant
         ' line must. An address is matched only if a KHKKontokorrent row of the current Mandant
         ' references it.
-        sb.AppendLine($"  {GetSqlFieldName(NameOf(Adresse.AdresseId))} IN (")
+        sb.AppendLine($"  {GetSqlFieldName(NameOf(AdresseBase.AdresseId))} IN (")
         sb.AppendLine("       SELECT Adresse FROM KHKKontokorrent ")
         sb.AppendLine($"       WHERE Mandant = {GetCurrentMandantID} AND ")
         sb.AppendLine($"          Kto IN ({f.KtoIdList.ToSqlString}) ")
@@ -197,17 +197,17 @@ Namespace Sys.Base
       If f.NameLikeList.Count > 0 Then
         ' ISNULL keeps a missing Name2 from turning the whole concatenation NULL. For example,
         ' Name1 'Abc' with Name2 NULL becomes 'Abc ' and can still match 'Abc%'.
-        Dim fieldname = $"ISNULL({GetSqlFieldName(NameOf(Adresse.Namen.Name1))}, '') + ' ' + ISNULL({GetSqlFieldName(NameOf(Adresse.Namen.Name2))}, '')"
+        Dim fieldname = $"ISNULL({GetSqlFieldName(NameOf(AdresseBase.Name1))}, '') + ' ' + ISNULL({GetSqlFieldName(NameOf(AdresseBase.Name2))}, '')"
         sb.AppendLine(WhereClauseHelper.GetLikeClause(fieldname, f.NameLikeList, f.IsExcludedNameLikeList, True))
       End If
       If f.LieferStrasseLikeList.Count > 0 Then
-        sb.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(Adresse.IAdressenLieferadresse.LieferStrasse)), f.LieferStrasseLikeList, f.IsExcludedLieferStrasseLikeList, True))
+        sb.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(AdresseBase.LieferStrasse)), f.LieferStrasseLikeList, f.IsExcludedLieferStrasseLikeList, True))
       End If
       If f.LieferPlzLikeList.Count > 0 Then
-        sb.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(Adresse.IAdressenLieferadresse.LieferPLZ)), f.LieferPlzLikeList, f.IsExcludedLieferPlzLikeList, True))
+        sb.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(AdresseBase.LieferPLZ)), f.LieferPlzLikeList, f.IsExcludedLieferPlzLikeList, True))
       End If
       If f.LieferOrtLikeList.Count > 0 Then
-        sb.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(Adresse.IAdressenLieferadresse.LieferOrt)), f.LieferOrtLikeList, f.IsExcludedLieferOrtLikeList, True))
+        sb.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(AdresseBase.LieferOrt)), f.LieferOrtLikeList, f.IsExcludedLieferOrtLikeList, True))
       End If
       If f.IsAktiv.HasValue Then
         ' NameOf(f.IsAktiv) gives 'IsAktiv', which GetSqlFieldName maps to the column Aktiv, so
@@ -246,36 +246,36 @@ Namespace Sys.Base
     ''' </summary>
     ''' <returns>Ein Dictionary mit einer Sql-PropertyName und der max-length</returns>
     Protected Overridable Function GetKHKAdressenMaxLength() As IReadOnlyDictionary(Of String, Integer)
-      ' NameOf yields only the last identifier, so Adresse.Namen.Name1 gives 'Name1' and nested
+      ' NameOf yields only the last identifier, so AdresseBase.Name1 gives 'Name1' and all
       ' properties share one flat key space. A duplicate key makes the initializer throw
       ' ArgumentException while the repository is being constructed.
       Dim d = New Dictionary(Of String, Integer) From {
-        {NameOf(Adresse.Matchcode), 50},
-        {NameOf(Adresse.Anrede), 50},
-        {NameOf(Adresse.Namen.Name1), 50},
-        {NameOf(Adresse.Namen.Name2), 50},
-        {NameOf(Adresse.IAdressenLieferadresse.LieferZusatz), 64},
-        {NameOf(Adresse.IAdressenLieferadresse.LieferStrasse), 64},
-        {NameOf(Adresse.IAdressenLieferadresse.LieferLand), 3},
-        {NameOf(Adresse.IAdressenLieferadresse.LieferPLZ), 24},
-        {NameOf(Adresse.IAdressenLieferadresse.LieferOrt), 40},
-        {NameOf(Adresse.IAdressenPostadresse.PostZusatz), 64},
-        {NameOf(Adresse.IAdressenPostadresse.PostStrasse), 64},
-        {NameOf(Adresse.IAdressenPostadresse.PostLand), 3},
-        {NameOf(Adresse.IAdressenPostadresse.PostPLZ), 24},
-        {NameOf(Adresse.IAdressenPostadresse.PostOrt), 40},
-        {NameOf(Adresse.Ansprache), 50},
-        {NameOf(Adresse.Telefon), 32},
-        {NameOf(Adresse.Telefax), 32},
-        {NameOf(Adresse.Mobilfunk), 32},
-        {NameOf(Adresse.EMail), 255},
-        {NameOf(Adresse.Homepage), 130},
-        {NameOf(Adresse.Sprache), 3},
-        {NameOf(Adresse.GruppeId), 10},
-        {NameOf(Adresse.Auswertungskennzeichen), 10},
-        {NameOf(Adresse.Referenz), 20},
-        {NameOf(Adresse.Abladestelle), 5},
-        {NameOf(Adresse.Werkschluessel), 3}
+        {NameOf(AdresseBase.Matchcode), 50},
+        {NameOf(AdresseBase.Anrede), 50},
+        {NameOf(AdresseBase.Name1), 50},
+        {NameOf(AdresseBase.Name2), 50},
+        {NameOf(AdresseBase.LieferZusatz), 64},
+        {NameOf(AdresseBase.LieferStrasse), 64},
+        {NameOf(AdresseBase.LieferLand), 3},
+        {NameOf(AdresseBase.LieferPLZ), 24},
+        {NameOf(AdresseBase.LieferOrt), 40},
+        {NameOf(AdresseBase.PostZusatz), 64},
+        {NameOf(AdresseBase.PostStrasse), 64},
+        {NameOf(AdresseBase.PostLand), 3},
+        {NameOf(AdresseBase.PostPLZ), 24},
+        {NameOf(AdresseBase.PostOrt), 40},
+        {NameOf(AdresseBase.Ansprache), 50},
+        {NameOf(AdresseBase.Telefon), 32},
+        {NameOf(AdresseBase.Telefax), 32},
+        {NameOf(AdresseBase.Mobilfunk), 32},
+        {NameOf(AdresseBase.EMail), 255},
+        {NameOf(AdresseBase.Homepage), 130},
+        {NameOf(AdresseBase.Sprache), 3},
+        {NameOf(AdresseBase.GruppeId), 10},
+        {NameOf(AdresseBase.Auswertungskennzeichen), 10},
+        {NameOf(AdresseBase.Referenz), 20},
+        {NameOf(AdresseBase.Abladestelle), 5},
+        {NameOf(AdresseBase.Werkschluessel), 3}
       }
       Return d
     End Function
@@ -288,11 +288,11 @@ Namespace Sys.Base
       ' Only names that differ are listed. Any other property name is used unchanged as the column
       ' name: GruppeId becomes Gruppe, but Matchcode stays Matchcode.
       Dim d = New Dictionary(Of String, String) From {
-        {NameOf(Adresse.AdresseId), PRIMARYKEY_ID},
-        {NameOf(Adresse.MandantId), PRIMARYKEY_MANDANT},
-        {NameOf(Adresse.GruppeId), "Gruppe"},
-        {NameOf(Adresse.IsA1Besteuerung), "A1Besteuerung"},
-        {NameOf(Adresse.IsAktiv), "Aktiv"}
+        {NameOf(AdresseBase.AdresseId), PRIMARYKEY_ID},
+        {NameOf(AdresseBase.MandantId), PRIMARYKEY_MANDANT},
+        {NameOf(AdresseBase.GruppeId), "Gruppe"},
+        {NameOf(AdresseBase.IsA1Besteuerung), "A1Besteuerung"},
+        {NameOf(AdresseBase.IsAktiv), "Aktiv"}
       }
       Return d
     End Function

@@ -155,22 +155,22 @@ Namespace Sys.Base
             Return New Dictionary(Of String, Integer) From {
                 {NameOf(BankverbindungSharedBase.Matchcode), 60},
                 {NameOf(BankverbindungSharedBase.Bemerkung), 50},
-                {NameOf(BankverbindungSharedBase.Konto), 35},
-                {NameOf(BankverbindungSharedBase.BLZ), 8},
+                {NameOf(BankverbindungInlandBase.Konto), 35},
+                {NameOf(BankverbindungInlandBase.BLZ), 8},
                 {NameOf(BankverbindungSharedBase.IBAN), 34},
-                {NameOf(BankverbindungSharedBase.Institut), 40},
-                {NameOf(BankverbindungSharedBase.Lastschriftkennzeichen), 2},
+                {NameOf(BankverbindungInlandBase.Institut), 40},
+                {NameOf(BankverbindungInlandBase.Lastschriftkennzeichen), 2},
                 {NameOf(BankverbindungSharedBase.BicSwift), 11},
-                {NameOf(BankverbindungSharedBase.Strasse), 40},
-                {NameOf(BankverbindungSharedBase.Ort), 40},
-                {NameOf(BankverbindungSharedBase.Laenderschluessel), 3},
+                {NameOf(BankverbindungAuslandBase.Strasse), 40},
+                {NameOf(BankverbindungAuslandBase.Ort), 40},
+                {NameOf(BankverbindungAuslandBase.Laenderschluessel), 3},
                 {NameOf(BankverbindungSharedBase.KontoinhaberName), 27},
                 {NameOf(BankverbindungSharedBase.MatchcodeIBAN), 60},
                 {NameOf(BankverbindungSharedBase.KontoinhaberStrasse), 64},
                 {NameOf(BankverbindungSharedBase.KontoinhaberPLZ), 24},
                 {NameOf(BankverbindungSharedBase.KontoinhaberOrt), 40},
                 {NameOf(BankverbindungSharedBase.KontoinhaberLand), 3},
-                {NameOf(BankverbindungSharedBase.Empfaenger), 70}
+                {NameOf(BankverbindungAuslandBase.Empfaenger), 70}
             }
         End Function
 
@@ -189,25 +189,25 @@ Namespace Sys.Base
                 {NameOf(BankverbindungSharedBase.Matchcode), "Matchcode"},
                 {NameOf(BankverbindungSharedBase.MatchcodeIBAN), "MatchcodeIBAN"},
                 {NameOf(BankverbindungSharedBase.Bemerkung), "Bemerkung"},
-                {NameOf(BankverbindungSharedBase.Konto), "Konto"},
-                {NameOf(BankverbindungSharedBase.BLZ), "BLZ"},
+                {NameOf(BankverbindungInlandBase.Konto), "Konto"},
+                {NameOf(BankverbindungInlandBase.BLZ), "BLZ"},
                 {NameOf(BankverbindungSharedBase.IBAN), "IBAN"},
-                {NameOf(BankverbindungSharedBase.Institut), "Institut"},
-                {NameOf(BankverbindungSharedBase.Lastschriftkennzeichen), "Lastschriftkennzeichen"},
+                {NameOf(BankverbindungInlandBase.Institut), "Institut"},
+                {NameOf(BankverbindungInlandBase.Lastschriftkennzeichen), "Lastschriftkennzeichen"},
                 {NameOf(BankverbindungSharedBase.BicSwift), "Swift"},
-                {NameOf(BankverbindungSharedBase.Strasse), "Strasse"},
-                {NameOf(BankverbindungSharedBase.Ort), "Ort"},
-                {NameOf(BankverbindungSharedBase.Laenderschluessel), "Laenderschluessel"},
+                {NameOf(BankverbindungAuslandBase.Strasse), "Strasse"},
+                {NameOf(BankverbindungAuslandBase.Ort), "Ort"},
+                {NameOf(BankverbindungAuslandBase.Laenderschluessel), "Laenderschluessel"},
                 {NameOf(BankverbindungSharedBase.IsZahlungStandard), "ZahlungStandard"},
                 {NameOf(BankverbindungSharedBase.IsLastschriftStandard), "LastschriftStandard"},
-                {NameOf(BankverbindungSharedBase.Entgeltregelung), "Entgeltregelung"},
-                {NameOf(BankverbindungSharedBase.Transaktionsart), "Transaktionsart"},
+                {NameOf(BankverbindungAuslandBase.Entgeltregelung), "Entgeltregelung"},
+                {NameOf(BankverbindungAuslandBase.Transaktionsart), "Transaktionsart"},
                 {NameOf(BankverbindungSharedBase.KontoinhaberName), "Kontoinhaber"},
                 {NameOf(BankverbindungSharedBase.KontoinhaberStrasse), "KontoinhaberStrasse"},
                 {NameOf(BankverbindungSharedBase.KontoinhaberPLZ), "KontoinhaberPLZ"},
                 {NameOf(BankverbindungSharedBase.KontoinhaberOrt), "KontoinhaberOrt"},
                 {NameOf(BankverbindungSharedBase.KontoinhaberLand), "KontoinhaberLand"},
-                {NameOf(BankverbindungSharedBase.Empfaenger), "NameOptional"}
+                {NameOf(BankverbindungAuslandBase.Empfaenger), "NameOptional"}
             }
         End Function
 

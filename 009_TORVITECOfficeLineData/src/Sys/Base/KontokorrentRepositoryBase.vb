@@ -145,17 +145,17 @@ Namespace Sys.Base
             If kontoArt IsNot Nothing Then
                 ' Uses the same 'D'/'K' mapping as GetSqlValue. Changing one without the other
                 ' breaks filtering on KtoArt.
-                whereClause.AppendLine($"   {GetSqlFieldName(NameOf(IKontokorrentSharedAttributes.KtoArt))} = '{If(kontoArt.Value = KtoArt.Kunde, "D", "K")}' AND ")
+                whereClause.AppendLine($"   {GetSqlFieldName(NameOf(IKontokorrentShared.KtoArt))} = '{If(kontoArt.Value = KtoArt.Kunde, "D", "K")}' AND ")
             End If
 
             If f.KtoIdLikeList.Count > 0 Then
-                whereClause.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(IKontokorrentSharedAttributes.KtoId)), f.KtoIdLikeList, f.IsExcludedKtoIdLikeList, True))
+                whereClause.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(IKontokorrentShared.KtoId)), f.KtoIdLikeList, f.IsExcludedKtoIdLikeList, True))
             End If
             If f.MatchcodeLikeList.Count > 0 Then
-                whereClause.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(IKontokorrentSharedAttributes.Matchcode)), f.MatchcodeLikeList, f.IsExcludedMatchcodeLikeList, True))
+                whereClause.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(IKontokorrentShared.Matchcode)), f.MatchcodeLikeList, f.IsExcludedMatchcodeLikeList, True))
             End If
             If f.AdresseIdList.Count > 0 Then
-                whereClause.AppendLine(WhereClauseHelper.GetInClause(GetSqlFieldName(NameOf(IKontokorrentSharedAttributes.AdresseId)), f.AdresseIdList.ToSqlString(), f.IsExcludedAdresseIdList, True))
+                whereClause.AppendLine(WhereClauseHelper.GetInClause(GetSqlFieldName(NameOf(IKontokorrentShared.AdresseId)), f.AdresseIdList.ToSqlString(), f.IsExcludedAdresseIdList, True))
             End If
 
 
@@ -164,7 +164,7 @@ Namespace Sys.Base
             ' fragment gets AND only when a later list is non-empty, so the last one present never
             ' carries AND.
             If f.NameLikeList.Count > 0 OrElse f.LieferStrasseLikeList.Count > 0 OrElse f.LieferOrtLikeList.Count > 0 OrElse f.LieferPlzLikeList.Count > 0 Then
-                whereClause.AppendLine($"  {GetSqlFieldName(NameOf(IKontokorrentSharedAttributes.AdresseId))} IN (")
+                whereClause.AppendLine($"  {GetSqlFieldName(NameOf(IKontokorrentShared.AdresseId))} IN (")
                 whereClause.AppendLine($"       SELECT {"Adresse"} FROM {"KHKAdressen"} ")
                 whereClause.AppendLine($"       WHERE {PRIMARYKEY_MANDANT} = {GetCurrentMandantID()} AND ")
                 whereClause.AppendLine("          ( ")
@@ -173,19 +173,19 @@ Namespace Sys.Base
                     ' The name matches against Name1 + ' ' + Name2, with NULL read as empty. For
                     ' example, Name1 "Meyer" and Name2 NULL are compared as "Meyer ", so patterns
                     ' need a trailing wildcard to match it.
-                    Dim LikeClause As String = WhereClauseHelper.GetLikeClause($"ISNULL({AdresseRepositoryBase.GetSqlFieldName(NameOf(IAdresseSharedAttributes.Name1))}, '') + ' ' + ISNULL({AdresseRepositoryBase.GetSqlFieldName(NameOf(IAdresseSharedAttributes.Name2))}, '')", f.NameLikeList, f.IsExcludedNameLikeList, False)
+                    Dim LikeClause As String = WhereClauseHelper.GetLikeClause($"ISNULL({AdresseRepositoryBase.GetSqlFieldName(NameOf(IAdresse.Name1))}, '') + ' ' + ISNULL({AdresseRepositoryBase.GetSqlFieldName(NameOf(IAdresse.Name2))}, '')", f.NameLikeList, f.IsExcludedNameLikeList, False)
                     whereClause.AppendLine($"              ({LikeClause}) " + If(f.LieferStrasseLikeList.Count > 0 OrElse f.LieferOrtLikeList.Count > 0 OrElse f.LieferPlzLikeList.Count > 0, "AND", String.Empty))
                 End If
                 If f.LieferStrasseLikeList.Count > 0 Then
-                    Dim LikeClause As String = WhereClauseHelper.GetLikeClause(AdresseRepositoryBase.GetSqlFieldName(NameOf(IAdresseSharedAttributes.LieferStrasse)), f.LieferStrasseLikeList, f.IsExcludedLieferStrasseLikeList, False)
+                    Dim LikeClause As String = WhereClauseHelper.GetLikeClause(AdresseRepositoryBase.GetSqlFieldName(NameOf(IAdresse.LieferStrasse)), f.LieferStrasseLikeList, f.IsExcludedLieferStrasseLikeList, False)
                     whereClause.AppendLine($"              ({LikeClause})" + If(f.LieferOrtLikeList.Count > 0 OrElse f.LieferPlzLikeList.Count > 0, "AND", String.Empty))
                 End If
                 If f.LieferOrtLikeList.Count > 0 Then
-                    Dim LikeClause As String = WhereClauseHelper.GetLikeClause(AdresseRepositoryBase.GetSqlFieldName(NameOf(IAdresseSharedAttributes.LieferOrt)), f.LieferOrtLikeList, f.IsExcludedLieferOrtLikeList, False)
+                    Dim LikeClause As String = WhereClauseHelper.GetLikeClause(AdresseRepositoryBase.GetSqlFieldName(NameOf(IAdresse.LieferOrt)), f.LieferOrtLikeList, f.IsExcludedLieferOrtLikeList, False)
                     whereClause.AppendLine($"              ({LikeClause})" + If(f.LieferPlzLikeList.Count > 0, "AND", String.Empty))
                 End If
                 If f.LieferPlzLikeList.Count > 0 Then
-                    Dim LikeClause As String = WhereClauseHelper.GetLikeClause(AdresseRepositoryBase.GetSqlFieldName(NameOf(IAdresseSharedAttributes.LieferPLZ)), f.LieferPlzLikeList, f.IsExcludedLieferPlzLikeList, False)
+                    Dim LikeClause As String = WhereClauseHelper.GetLikeClause(AdresseRepositoryBase.GetSqlFieldName(NameOf(IAdresse.LieferPLZ)), f.LieferPlzLikeList, f.IsExcludedLieferPlzLikeList, False)
                     whereClause.AppendLine($"              ({LikeClause})")
                 End If
 
@@ -195,13 +195,13 @@ Namespace Sys.Base
 
 
             If f.ZahlungskondIdLikeList.Count > 0 Then
-                whereClause.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(IZahlungskonditionSharedAttributes.ZahlungskondId)), f.ZahlungskondIdLikeList, f.IsExcludedZahlungskondIdLikeList, True))
+                whereClause.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(IZahlungskondition.ZahlungskondId)), f.ZahlungskondIdLikeList, f.IsExcludedZahlungskondIdLikeList, True))
             End If
             If f.KtoTyp.HasValue Then
-                whereClause.AppendLine($"   {GetSqlFieldName(NameOf(IKontokorrentSharedAttributes.KtoTyp))} = {CShort(f.KtoTyp.Value)} AND ")
+                whereClause.AppendLine($"   {GetSqlFieldName(NameOf(IKontokorrentShared.KtoTyp))} = {CShort(f.KtoTyp.Value)} AND ")
             End If
             If f.LetzterUmsatzAb.HasValue Then
-                whereClause.AppendLine($"   {GetSqlFieldName(NameOf(IKontokorrentSharedAttributes.LetzterUmsatz))} >= {f.LetzterUmsatzAb.Value.ToSqlString()} AND ")
+                whereClause.AppendLine($"   {GetSqlFieldName(NameOf(IKontokorrentShared.LetzterUmsatz))} >= {f.LetzterUmsatzAb.Value.ToSqlString()} AND ")
             End If
             If f.IsAktiv.HasValue Then
                 whereClause.AppendLine(WhereClauseHelper.GetKHKBooleanClause(GetSqlFieldName(NameOf(KontokorrentSharedBase.IsAktiv)), f.IsAktiv.Value))
@@ -230,31 +230,31 @@ Namespace Sys.Base
         ''' </summary>
         Protected Overridable Function GetKHKKontokorrentMaxLength() As IReadOnlyDictionary(Of String, Integer)
             Return New Dictionary(Of String, Integer) From {
-                {NameOf(IKontokorrentSharedAttributes.KtoId), 20},
-                {NameOf(IKontokorrentSharedAttributes.Matchcode), 50},
-                {NameOf(IKontokorrentSharedAttributes.Wkz), 3},
-                {NameOf(IKontokorrentSharedAttributes.EULand), 2},
-                {NameOf(IKontokorrentSharedAttributes.EUUStID), 15},
-                {NameOf(IKontokorrentSharedAttributes.GruppeId), 10},
-                {NameOf(IKontokorrentSharedAttributes.VertreterId), 10},
-                {NameOf(IKontokorrentSharedAttributes.Zahlungsmoral), 10},
-                {NameOf(IKontokorrentSharedAttributes.Liefermoral), 10},
-                {NameOf(IKontokorrentSharedAttributes.Kostenstelle), 20},
-                {NameOf(IKontokorrentSharedAttributes.Kostentraeger), 20},
-                {NameOf(IKontokorrentSharedAttributes.Tour), 10},
-                {NameOf(IKontokorrentSharedAttributes.Rechnungsempfaenger), 20},
-                {NameOf(IKontokorrentSharedAttributes.Rechnungsersteller), 20},
-                {NameOf(IKontokorrentSharedAttributes.Rechnungskreis), 10},
-                {NameOf(IKontokorrentSharedAttributes.Formularvariante), 10},
-                {NameOf(IKontokorrentSharedAttributes.Auswertungskennzeichen), 10},
-                {NameOf(IKontokorrentSharedAttributes.Referenznummer), 80},
-                {NameOf(IKontokorrentSharedAttributes.Versandart), 10},
-                {NameOf(IKontokorrentSharedAttributes.Lieferbedingung), 10},
-                {NameOf(IKontokorrentSharedAttributes.RabattgruppeId), 10},
-                {NameOf(IKontokorrentSharedAttributes.ABCKlasse), 1},
-                {NameOf(IKontokorrentSharedAttributes.Steuernummer), 20},
-                {NameOf(IKontokorrentSharedAttributes.ZahlungskondId), 10},
-                {NameOf(IKontokorrentSharedAttributes.InkassoartId), 10}
+                {NameOf(IKontokorrentShared.KtoId), 20},
+                {NameOf(IKontokorrentShared.Matchcode), 50},
+                {NameOf(IKontokorrentShared.Wkz), 3},
+                {NameOf(IKontokorrentShared.EULand), 2},
+                {NameOf(IKontokorrentShared.EUUStID), 15},
+                {NameOf(IKontokorrentShared.GruppeId), 10},
+                {NameOf(IKontokorrentDebitor.VertreterId), 10},
+                {NameOf(IKontokorrentDebitor.Zahlungsmoral), 10},
+                {NameOf(IKontokorrentKreditor.Liefermoral), 10},
+                {NameOf(IKontokorrentShared.Kostenstelle), 20},
+                {NameOf(IKontokorrentShared.Kostentraeger), 20},
+                {NameOf(IKontokorrentDebitor.Tour), 10},
+                {NameOf(IKontokorrentDebitor.Rechnungsempfaenger), 20},
+                {NameOf(IKontokorrentKreditor.Rechnungsersteller), 20},
+                {NameOf(IKontokorrentDebitor.Rechnungskreis), 10},
+                {NameOf(IKontokorrentShared.Formularvariante), 10},
+                {NameOf(IKontokorrentShared.Auswertungskennzeichen), 10},
+                {NameOf(IKontokorrentShared.Referenznummer), 80},
+                {NameOf(IKontokorrentShared.Versandart), 10},
+                {NameOf(IKontokorrentShared.Lieferbedingung), 10},
+                {NameOf(IKontokorrentDebitor.RabattgruppeId), 10},
+                {NameOf(IKontokorrentShared.ABCKlasse), 1},
+                {NameOf(IKontokorrentShared.Steuernummer), 20},
+                {NameOf(IZkd.ZahlungskondId), 10},
+                {NameOf(IZkd.InkassoartId), 10}
                 }
         End Function
 
@@ -264,29 +264,29 @@ Namespace Sys.Base
         ''' </summary>
         Protected Overridable Function GetKHKKontokorrentFieldNames() As IReadOnlyDictionary(Of String, String)
             Return New Dictionary(Of String, String) From {
-                {NameOf(IKontokorrentSharedAttributes.KtoId), PRIMARYKEY_ID},
-                {NameOf(IKontokorrentSharedAttributes.MandantId), PRIMARYKEY_MANDANT},
-                {NameOf(IKontokorrentSharedAttributes.AdresseId), "Adresse"},
-                {NameOf(IKontokorrentSharedAttributes.Sammelkonto), "Sammelkto"},
-                {NameOf(IKontokorrentSharedAttributes.BebuchbarBis), "Bebuchbarkeit"},
-                {NameOf(IKontokorrentSharedAttributes.Besteuerungsart), "Besteuerung"},
-                {NameOf(IKontokorrentSharedAttributes.IsEUDreiecksgeschaeft), "EUDreiecksgeschaeft"},
-                {NameOf(IKontokorrentSharedAttributes.GruppeId), "Gruppe"},
-                {NameOf(IKontokorrentSharedAttributes.VertreterId), "Vertreter"},
-                {NameOf(IKontokorrentSharedAttributes.Liefermoral), "Liefermoral"},
-                {NameOf(IKontokorrentSharedAttributes.Rechnungsersteller), "Rechnungsempfaenger"},
-                {NameOf(IKontokorrentSharedAttributes.Wareneingangscode), "Erloescode"},
-                {NameOf(IKontokorrentSharedAttributes.IsLiefersperre), "IstGesperrt"},
-                {NameOf(IKontokorrentSharedAttributes.PreislisteId), "Preisliste"},
-                {NameOf(IKontokorrentSharedAttributes.RabattlisteId), "Rabattliste"},
-                {NameOf(IKontokorrentSharedAttributes.IsProvisionsfaehig), "Provisionsfaehig"},
-                {NameOf(IKontokorrentSharedAttributes.Versandart), "Versand"},
-                {NameOf(IKontokorrentSharedAttributes.RabattgruppeId), "Rabattgruppe"},
-                {NameOf(IKontokorrentSharedAttributes.IsTeillieferungErlaubt), "Teillieferungen"},
-                {NameOf(IKontokorrentSharedAttributes.Steuernummer), "KundenSteuerNr"},
-                {NameOf(IKontokorrentSharedAttributes.IsAktiv), "Aktiv"},
-                {NameOf(IKontokorrentSharedAttributes.ZahlungskondId), "Zahlungskond"},
-                {NameOf(IKontokorrentSharedAttributes.InkassoartId), "Inkassoart"}
+                {NameOf(IKontokorrentShared.KtoId), PRIMARYKEY_ID},
+                {NameOf(IKontokorrentShared.MandantId), PRIMARYKEY_MANDANT},
+                {NameOf(IKontokorrentShared.AdresseId), "Adresse"},
+                {NameOf(IKontokorrentShared.Sammelkonto), "Sammelkto"},
+                {NameOf(IKontokorrentShared.BebuchbarBis), "Bebuchbarkeit"},
+                {NameOf(IKontokorrentShared.Besteuerungsart), "Besteuerung"},
+                {NameOf(IKontokorrentShared.IsEUDreiecksgeschaeft), "EUDreiecksgeschaeft"},
+                {NameOf(IKontokorrentShared.GruppeId), "Gruppe"},
+                {NameOf(IKontokorrentDebitor.VertreterId), "Vertreter"},
+                {NameOf(IKontokorrentKreditor.Liefermoral), "Liefermoral"},
+                {NameOf(IKontokorrentKreditor.Rechnungsersteller), "Rechnungsempfaenger"},
+                {NameOf(IKontokorrentKreditor.Wareneingangscode), "Erloescode"},
+                {NameOf(IKontokorrentDebitor.IsLiefersperre), "IstGesperrt"},
+                {NameOf(IKontokorrentDebitor.PreislisteId), "Preisliste"},
+                {NameOf(IKontokorrentDebitor.RabattlisteId), "Rabattliste"},
+                {NameOf(IKontokorrentDebitor.IsProvisionsfaehig), "Provisionsfaehig"},
+                {NameOf(IKontokorrentShared.Versandart), "Versand"},
+                {NameOf(IKontokorrentDebitor.RabattgruppeId), "Rabattgruppe"},
+                {NameOf(IKontokorrentDebitor.IsTeillieferungErlaubt), "Teillieferungen"},
+                {NameOf(IKontokorrentShared.Steuernummer), "KundenSteuerNr"},
+                {NameOf(IKontokorrentShared.IsAktiv), "Aktiv"},
+                {NameOf(IZkd.ZahlungskondId), "Zahlungskond"},
+                {NameOf(IZkd.InkassoartId), "Inkassoart"}
             }
         End Function
 

@@ -326,7 +326,7 @@ Namespace Sys.Base
         ''' <summary>
         ''' Key names match the ID and Mandant columns of the version table.
         ''' </summary>
-        Public Function GetPrimaryKeyValues() As IReadOnlyDictionary(Of String, Object) Implements IMultiKeyItem.GetPrimaryKeyValues
+        Public Function GetPrimaryKeyValues() As IReadOnlyDictionary(Of String, Object) Implements IEntity.GetPrimaryKeyValues
             Dim result As New Dictionary(Of String, Object) From {
                 {SepaMandatVersionRepositoryBase.PRIMARYKEY_ID, Id},
                 {SepaMandatVersionRepositoryBase.PRIMARYKEY_MANDANT, MandantId}
@@ -352,14 +352,14 @@ Namespace Sys.Base
         ''' <summary>
         ''' Copied into a new list so callers get their own collection.
         ''' </summary>
-        Public Function GetAllSqlFieldValues() As IEnumerable(Of PropertyValue) Implements ISqlEntity.GetAllSqlFieldValues
+        Public Function GetAllSqlFieldValues() As IEnumerable(Of PropertyValue) Implements IEntity.GetAllSqlFieldValues
             Dim res As New List(Of PropertyValue)
             res.AddRange(MyBase.GetAllSQlFields())
 
             Return res
         End Function
 
-        Public Function GetChangedSqlFieldValues() As IEnumerable(Of PropertyValue) Implements ISqlEntity.GetChangedSqlFieldValues
+        Public Function GetChangedSqlFieldValues() As IEnumerable(Of PropertyValue) Implements IEntity.GetChangedSqlFieldValues
             Dim res As New List(Of PropertyValue)
             res.AddRange(GetChangedSqlFields())
 

@@ -44,6 +44,7 @@ Namespace Sys.Entities
     Public Enum BankverbindungTransaktionsart As Short
         Auslandszahlungsverkehr = 0
         EUStandardUeberweisung = 1
+        Inkassoauftrag = 2
     End Enum
 
     ''' <summary>
@@ -63,7 +64,7 @@ Namespace Sys.Entities
         Undefined = 0
         Sprachen = 2
         Anreden = 4
-        Laender = 6
+        Laenderkennzeichen = 6
         Adressen = 10
         Kunden = 11
         Lieferanten = 12

@@ -720,11 +720,11 @@ Namespace Telrirel.Base
             For Each field In data
                 Select Case field.PropertyName
                     Case NameOf(result.TextPlain)
-                        result.TextPlain = ConversionHelper.ToString(field.PropertyValue)
+                        result.TextPlain = ConversionHelper.ToString(field.Value)
                     Case NameOf(result.TextHtml)
-                        result.TextHtml = ConversionHelper.ToString(field.PropertyValue)
+                        result.TextHtml = ConversionHelper.ToString(field.Value)
                     Case NameOf(result.TextRtf)
-                        result.TextRtf = ConversionHelper.ToString(field.PropertyValue)
+                        result.TextRtf = ConversionHelper.ToString(field.Value)
                 End Select
             Next
 
@@ -986,7 +986,7 @@ Namespace Telrirel.Base
 
                     newProp.PropertyName = field.PropertyName
                     newProp.PropertyType = field.PropertyType
-                    newProp.PropertyValue = field.PropertyValue
+                    newProp.Value = field.Value
                     newProp.SqlValue = field.SqlValue
 
                     data.Add(newProp)
@@ -1024,8 +1024,8 @@ Namespace Telrirel.Base
                     ' Every text form is a string, so the type is fixed instead of read from the
                     ' property.
                     newProp.PropertyType = GetType(String)
-                    newProp.PropertyValue = prop.GetValue(Me)
-                    newProp.SqlValue = newProp.PropertyValue
+                    newProp.Value = prop.GetValue(Me)
+                    newProp.SqlValue = newProp.Value
 
                     data.Add(newProp)
 

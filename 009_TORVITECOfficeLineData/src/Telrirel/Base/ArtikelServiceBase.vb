@@ -24,7 +24,7 @@ Namespace Telrirel.Base
 
 #Region "implementation of interface IArtikelService"
 
-        Public Function GetMask() As [Shared].Data.IMask Implements Telrirel.IArtikelService.GetMask
+        Public Function GetMask() As IMask Implements Telrirel.IArtikelService.GetMask
             Return Repository.GetMask
         End Function
 

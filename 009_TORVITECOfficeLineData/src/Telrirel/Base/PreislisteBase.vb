@@ -335,7 +335,7 @@ Namespace Telrirel.Base
         ''' Fixed fields come before user fields. The SELECT built in the repository uses this order
         ''' too.
         ''' </summary>
-        Public Overridable Function GetAllSqlFieldValues() As IEnumerable(Of PropertyValue) Implements ISqlObjectBase.GetAllSqlFieldValues
+        Public Overridable Function GetAllSqlFieldValues() As IEnumerable(Of PropertyValue) Implements IEntity.GetAllSqlFieldValues
             Dim allFields As New List(Of PropertyValue)
             allFields.AddRange(GetAllSQlFields)
             allFields.AddRange(UserFields.GetAllFields)
@@ -346,7 +346,7 @@ Namespace Telrirel.Base
         ''' Keys are column names, not property names, because they come from the repository
         ''' constants.
         ''' </summary>
-        Public Function GetPrimaryKeyValues() As IReadOnlyDictionary(Of String, Object) Implements ISqlObjectBase.GetPrimaryKeyValues
+        Public Function GetPrimaryKeyValues() As IReadOnlyDictionary(Of String, Object) Implements IEntity.GetPrimaryKeyValues
 
             Return New Dictionary(Of String, Object) From {
                 {PreislisteRepositoryBase.PRIMARYKEY_ID, Id},

@@ -298,7 +298,7 @@ Public MustInherit Class VertreterBase
     ''' <summary>
     ''' Keys are the SQL column names Vertreternummer and Mandant, not property names.
     ''' </summary>
-    Public Function GetPrimaryKeyValues() As IReadOnlyDictionary(Of String, Object) Implements ISqlEntity.GetPrimaryKeyValues
+    Public Function GetPrimaryKeyValues() As IReadOnlyDictionary(Of String, Object) Implements IEntity.GetPrimaryKeyValues
         Return New Dictionary(Of String, Object) From {
                 {VertreterRepositoryBase.PRIMARYKEY_ID, VertreternummerId},
                 {VertreterRepositoryBase.PRIMARYKEY_MANDANT, MandantId}

@@ -1,0 +1,1 @@
+IF OBJECT_ID('System') IS NOT NULL DROP TABLE [System]

@@ -1,0 +1,132 @@
+Imports TORVITEC.Core.Data.MsSql
+Imports TORVITEC.Core.Updater
+Imports TORVITEC.Core.Updater.Interfaces
+Imports TORVITEC.Core.Updater.Shared
+Imports TORVITEC.Stubs.SqlServer
+
+''' <summary>
+''' Der Datenbank-Update (Updater, BaseEmbeddedDBUpdate/Script) auf einer temporären Datenbank des
+''' SQL-Server-Stand-ins. Die Testmodule lesen die Skripte aus tests/UpdaterScripts.
+''' </summary>
+Public Class UpdaterTests
+    Implements IDisposable
+
+    Private ReadOnly _file As String = IO.Path.GetTempFileName()
+    Private ReadOnly _dbConnection As New SqlServerConnection("Data Source=" & _file)
+    Private ReadOnly _connection As MsSqlConnection
+
+    Public Sub New()
+        _dbConnection.Open()
+        _connection = New MsSqlConnection(_dbConnection)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _dbConnection.Dispose()
+        IO.File.Delete(_file)
+    End Sub
+
+    <Fact>
+    Public Sub UpdateDB_fuehrt_ausstehende_Skripte_aus_und_vermerkt_sie()
+        Dim updater As New Updater(_connection, New GutModul(New List(Of Short) From {1, 2}))
+        Dim completed As New List(Of String)
+        AddHandler updater.ProgressCompleted, Sub(s, e) completed.Add($"{e.CurrentScriptNumber}/{e.MaxScriptNumber} {e.CurrentScriptStep}/{e.MaxScriptSteps}")
+
+        Assert.Equal(Updater.UpdateRequiredEnum.DatabaseUpdateRequired, updater.IsUpdateRequired)
+        updater.UpdateDB()
+
+        ' Gut_001 endet mit GO und hat daher zwei Schritte.
+        Assert.Equal({"1/3 2/2", "2/3 1/1", "3/3 1/1"}, completed)
+        Assert.Equal({"Gut_001_Tabelle.sql 1000002 0", "Gut_002_Mandant.sql 1000001 1", "Gut_002_Mandant.sql 1000001 2"},
+                     Rows("SELECT Script, ScriptVersion, Mandant FROM TORVITECScriptVersion WHERE Modul = 'Gut' ORDER BY Mandant").Select(Function(r) r.Substring(r.IndexOf("Gut_"))))
+        Assert.Equal({"1 Mandant 1", "2 Mandant 2"}, Rows("SELECT Mandant, Name FROM UpdaterTest ORDER BY Mandant"))
+        Assert.Equal(Updater.UpdateRequiredEnum.NoUpdateRequired, updater.IsUpdateRequired)
+    End Sub
+
+    <Fact>
+    Public Sub UpdateDB_setzt_bei_einem_fehlerhaften_Skript_alles_zurueck()
+        Dim updater As New Updater(_connection, New List(Of IUpdate) From {New GutModul(New List(Of Short) From {1}), New FehlerModul()})
+        Assert.Equal(Updater.UpdateRequiredEnum.DatabaseUpdateRequired, updater.IsUpdateRequired)
+
+        Assert.Throws(Of Exception)(Sub() updater.UpdateDB())
+
+        Assert.Empty(Rows("SELECT Script FROM TORVITECScriptVersion"))
+        Assert.Empty(Rows("SELECT name FROM sqlite_master WHERE name IN ('UpdaterTest', 'UpdaterFehler')"))
+        Assert.Equal(Updater.UpdateRequiredEnum.DatabaseUpdateRequired, New Updater(_connection, New GutModul(New List(Of Short) From {1})).IsUpdateRequired)
+    End Sub
+
+    <Fact>
+    Public Sub Neuere_Datenbankversion_verlangt_ein_Programmupdate()
+        Dim modul As New GutModul(New List(Of Short) From {1})
+        Call New Updater(_connection, modul).UpdateDB()
+        _connection.ExecuteNonQuery("UPDATE TORVITECScriptVersion SET ScriptVersion = ScriptVersion + 1 WHERE Mandant = 1", Nothing)
+
+        Assert.Equal(Updater.UpdateRequiredEnum.ApplicationUpdateRequired, New Updater(_connection, modul).IsUpdateRequired)
+    End Sub
+
+    <Fact>
+    Public Sub ScriptNamesUpdateRequired_nennt_Mandantenkopien_mit_Mandant()
+        Dim modul As New GutModul(New List(Of Short) From {1, 2})
+        Dim names As String() = modul.UpdateScripts.Select(Function(s) s.ScriptName).Distinct().ToArray()
+
+        Assert.Equal({names(0), names(1) & " (Mandant: 1)", names(1) & " (Mandant: 2)"}, New Updater(_connection, modul).ScriptNamesUpdateRequired)
+    End Sub
+
+    Private Function Rows(sql As String) As IEnumerable(Of String)
+        Return _connection.GetDataTable(sql, Nothing).Rows.Cast(Of DataRow)().Select(Function(r) String.Join(" ", r.ItemArray)).ToList()
+    End Function
+
+    ''' <summary>Ein Testmodul mit den eingebetteten Skripten, deren Name mit ModulName &amp; "_" beginnt.</summary>
+    Private MustInherit Class TestModul
+        Inherits BaseEmbeddedDBUpdate
+
+        Protected Sub New(mandantIds As List(Of Short))
+            MyBase.New(GetType(TestModul).Assembly, mandantIds)
+        End Sub
+
+        Protected Overrides Function CreateNewEmbeddedUpdateScript(scriptName As String, ByRef assembly As Reflection.Assembly, mandant As Short) As BaseEmbeddedDBUpdateScript
+            Return New TestSkript(scriptName, assembly, mandant)
+        End Function
+
+        Protected Overrides Function GetEmbeddededRessources(ByRef assembly As Reflection.Assembly) As String()
+            Dim prefix As String = "." & ModulName & "_"
+            Return MyBase.GetEmbeddededRessources(assembly).Where(Function(name) name.Contains(prefix)).ToArray()
+        End Function
+    End Class
+
+    Private Class GutModul
+        Inherits TestModul
+
+        Public Sub New(mandantIds As List(Of Short))
+            MyBase.New(mandantIds)
+        End Sub
+
+        Public Overrides ReadOnly Property ModulName As String
+            Get
+                Return "Gut"
+            End Get
+        End Property
+    End Class
+
+    Private Class FehlerModul
+        Inherits TestModul
+
+        Public Sub New()
+            MyBase.New(Nothing)
+        End Sub
+
+        Public Overrides ReadOnly Property ModulName As String
+            Get
+                Return "Fehler"
+            End Get
+        End Property
+    End Class
+
+    Private Class TestSkript
+        Inherits BaseEmbeddedDBUpdateScript
+
+        Public Sub New(scriptName As String, ByRef assembly As Reflection.Assembly, mandant As Short)
+            MyBase.New(scriptName, assembly, mandant)
+        End Sub
+    End Class
+
+End Class
