@@ -57,6 +57,21 @@ Namespace DevExpress.Utils
         Inherits EventArgs
     End Class
 
+    ''' <summary>Reads a named field of a list row, as lookups and grids show it.</summary>
+    Friend Module RowFields
+        Friend Function GetFieldValue(row As Object, fieldName As String) As Object
+            If row Is Nothing OrElse String.IsNullOrEmpty(fieldName) Then Return row
+            Dim field As PropertyDescriptor = TypeDescriptor.GetProperties(row).Find(fieldName, True)
+            If field IsNot Nothing Then Return field.GetValue(row)
+            ' A class may implement an interface property under another name.
+            For Each contract As Type In row.GetType().GetInterfaces()
+                Dim member As Reflection.PropertyInfo = contract.GetProperty(fieldName)
+                If member IsNot Nothing Then Return member.GetValue(row, Nothing)
+            Next
+            Return Nothing
+        End Function
+    End Module
+
     ''' <summary>A list that tells its owner when items are added or removed.</summary>
     Public Class ItemCollection(Of T)
         Inherits ObjectModel.Collection(Of T)

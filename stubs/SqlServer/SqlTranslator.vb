@@ -39,7 +39,7 @@ Friend Module SqlTranslator
     ''' The triggers follow right after their CREATE TABLE statement.
     ''' </summary>
     Private Function AddRowversion(sql As String) As String
-        Return Regex.Replace(sql, "(?i)\bCREATE\s+TABLE\s+(?:IF\s+NOT\s+EXISTS\s+)?\[?(\w+)\]?[^;]*",
+        Return Regex.Replace(sql, "(?i)(?<=(?:^|;)\s*)CREATE\s+TABLE\s+(?:IF\s+NOT\s+EXISTS\s+)?\[?(\w+)\]?[^;]*",
             Function(statement)
                 Dim t As String = statement.Groups(1).Value
                 Dim triggers As New Text.StringBuilder()

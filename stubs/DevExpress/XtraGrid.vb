@@ -1,0 +1,569 @@
+' Stands in for the DevExpress WinForms controls (DevExpress.XtraGrid): a grid control whose main
+' view shows its columns in a DataGridView, with a footer line of column summaries.
+
+Namespace DevExpress.XtraGrid
+
+    ''' <summary>Hosts the main view's table and footer; DataSource is what the table is bound to.</summary>
+    Public Class GridControl
+        Inherits Control
+        Implements ISupportInitialize
+
+        Friend ReadOnly Table As New DataGridView()
+        Friend ReadOnly Footer As New Panel() With {.Dock = DockStyle.Bottom, .Visible = False}
+        Private _dataSource As Object
+        Private _mainView As BaseView
+
+        Public Sub New()
+            Table.Dock = DockStyle.Fill
+            Controls.Add(Table)
+            Controls.Add(Footer)
+        End Sub
+
+        Friend Property Initializing As Boolean
+
+        Public Property DataSource As Object
+            Get
+                Return _dataSource
+            End Get
+            Set(value As Object)
+                _dataSource = value
+                _mainView?.Rebuild()
+            End Set
+        End Property
+
+        Public Property MainView As BaseView
+            Get
+                Return _mainView
+            End Get
+            Set(value As BaseView)
+                _mainView = value
+                If value IsNot Nothing AndAlso value.GridControl IsNot Me Then value.GridControl = Me
+            End Set
+        End Property
+
+        Public ReadOnly Property RepositoryItems As New ItemCollection(Of RepositoryItem)()
+        Public ReadOnly Property ViewCollection As New ItemCollection(Of BaseView)()
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+            Initializing = True
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+            Initializing = False
+            _mainView?.Rebuild()
+        End Sub
+    End Class
+
+    ''' <summary>A footer summary of a column: shown as String.Format(DisplayFormat, value).</summary>
+    Public MustInherit Class GridSummaryItem
+        Private ReadOnly _fieldName As String
+
+        Friend Column As Columns.GridColumn
+        Friend ReadOnly SummaryType As SummaryItemType
+        Friend ReadOnly DisplayFormat As String
+        Friend SummaryValue As Object
+
+        Protected Sub New(summaryType As SummaryItemType, fieldName As String, displayFormat As String, tag As Object)
+            Me.SummaryType = summaryType
+            _fieldName = fieldName
+            Me.DisplayFormat = displayFormat
+            Me.Tag = tag
+        End Sub
+
+        ''' <summary>The field given, else the column's.</summary>
+        Public ReadOnly Property FieldName As String
+            Get
+                If String.IsNullOrEmpty(_fieldName) AndAlso Column IsNot Nothing Then Return Column.FieldName
+                Return _fieldName
+            End Get
+        End Property
+
+        Public ReadOnly Property Tag As Object
+
+        Friend ReadOnly Property DisplayText As String
+            Get
+                If String.IsNullOrEmpty(DisplayFormat) Then Return Convert.ToString(SummaryValue)
+                Return String.Format(DisplayFormat, SummaryValue)
+            End Get
+        End Property
+    End Class
+
+    Public Class GridColumnSummaryItem
+        Inherits GridSummaryItem
+
+        Public Sub New(summaryType As SummaryItemType)
+            MyBase.New(summaryType, String.Empty, String.Empty, Nothing)
+        End Sub
+
+        Public Sub New(summaryType As SummaryItemType, fieldName As String, displayFormat As String)
+            MyBase.New(summaryType, fieldName, displayFormat, Nothing)
+        End Sub
+
+        Public Sub New(summaryType As SummaryItemType, fieldName As String, displayFormat As String, tag As Object)
+            MyBase.New(summaryType, fieldName, displayFormat, tag)
+        End Sub
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraGrid.Columns
+
+    Public Class OptionsColumn
+        Public Property AllowEdit As Boolean = True
+        Public Property [ReadOnly] As Boolean
+        Public Property FixedWidth As Boolean
+    End Class
+
+    ''' <summary>
+    ''' A column of a grid view, shown when Visible, in VisibleIndex order, headed by Caption (else
+    ''' FieldName). Widths share the table's width unless FixedWidth.
+    ''' </summary>
+    Public Class GridColumn
+        Private _caption As String = String.Empty
+        Private _visible As Boolean
+        Private _columnEdit As RepositoryItem
+
+        Friend View As Views.Grid.GridView
+
+        Public Sub New()
+            AddHandler Summary.Changed, Sub()
+                                            For Each item As GridSummaryItem In Summary
+                                                item.Column = Me
+                                            Next
+                                        End Sub
+        End Sub
+
+        Public Property Name As String
+        Public Property FieldName As String = String.Empty
+        Public Property VisibleIndex As Integer = -1
+        Public Property Width As Integer = 75
+        Public ReadOnly Property OptionsColumn As New OptionsColumn()
+        Public ReadOnly Property AppearanceCell As New AppearanceObject()
+        Public ReadOnly Property DisplayFormat As New FormatInfo()
+        Public ReadOnly Property Summary As New ItemCollection(Of GridSummaryItem)()
+
+        Public Property Caption As String
+            Get
+                Return _caption
+            End Get
+            Set(value As String)
+                _caption = value
+                View?.Rebuild()
+            End Set
+        End Property
+
+        Public Property Visible As Boolean
+            Get
+                Return _visible
+            End Get
+            Set(value As Boolean)
+                _visible = value
+                View?.Rebuild()
+            End Set
+        End Property
+
+        ''' <summary>A lookup here makes the column a drop-down of the lookup's rows.</summary>
+        Public Property ColumnEdit As RepositoryItem
+            Get
+                Return _columnEdit
+            End Get
+            Set(value As RepositoryItem)
+                _columnEdit = value
+                Dim lookup As RepositoryItemLookUpEdit = TryCast(value, RepositoryItemLookUpEdit)
+                If lookup IsNot Nothing Then AddHandler lookup.ListChanged, Sub() View?.Rebuild()
+                View?.Rebuild()
+            End Set
+        End Property
+
+        Friend ReadOnly Property Editable As Boolean
+            Get
+                Return OptionsColumn.AllowEdit AndAlso Not OptionsColumn.ReadOnly
+            End Get
+        End Property
+
+        ''' <summary>The table column for this column; a lookup's values take the bound field's type.</summary>
+        Friend Function CreateTableColumn(boundField As PropertyDescriptor) As DataGridViewColumn
+            Dim column As DataGridViewColumn
+            Dim lookup As RepositoryItemLookUpEdit = TryCast(_columnEdit, RepositoryItemLookUpEdit)
+            If lookup Is Nothing Then
+                column = New DataGridViewTextBoxColumn()
+            Else
+                Dim valueType As Type = If(boundField Is Nothing, GetType(Object), boundField.PropertyType)
+                column = New DataGridViewComboBoxColumn() With {
+                    .DataSource = lookup.GetRows().Select(Function(row) New LookupEntry(lookup.GetText(row), ConvertValue(lookup.GetValue(row), valueType))).ToList(),
+                    .DisplayMember = "Text", .ValueMember = "Value"}
+            End If
+            column.DataPropertyName = FieldName
+            column.HeaderText = If(String.IsNullOrEmpty(_caption), FieldName, _caption)
+            column.ReadOnly = Not Editable
+            column.DefaultCellStyle.Format = DisplayFormat.FormatString
+            If AppearanceCell.TextOptions.HAlignment = HorzAlignment.Far Then column.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
+            If OptionsColumn.FixedWidth Then
+                column.AutoSizeMode = DataGridViewAutoSizeColumnMode.None
+                column.Width = Width
+            Else
+                column.FillWeight = Width
+            End If
+            column.Tag = Me
+            Return column
+        End Function
+
+        Private Shared Function ConvertValue(value As Object, valueType As Type) As Object
+            If value Is Nothing OrElse valueType Is GetType(Object) OrElse valueType.IsInstanceOfType(value) Then Return value
+            If TypeOf value Is [Enum] Then value = Convert.ChangeType(value, [Enum].GetUnderlyingType(value.GetType()))
+            Try
+                Return Convert.ChangeType(value, If(Nullable.GetUnderlyingType(valueType), valueType), Globalization.CultureInfo.InvariantCulture)
+            Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is FormatException OrElse TypeOf ex Is OverflowException
+                Return value
+            End Try
+        End Function
+    End Class
+
+    ''' <summary>A row of a lookup column's drop-down.</summary>
+    Friend NotInheritable Class LookupEntry
+        Public Sub New(text As String, value As Object)
+            Me.Text = text
+            Me.Value = value
+        End Sub
+
+        Public ReadOnly Property Text As String
+        Public ReadOnly Property Value As Object
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraGrid.Views.Base
+
+    ''' <summary>A view of a grid control; the grid control shows its MainView.</summary>
+    Public MustInherit Class BaseView
+        Inherits Component
+        Implements ISupportInitialize
+
+        Private _gridControl As GridControl
+
+        Protected Initializing As Boolean
+
+        Public Property Name As String
+
+        Public Property GridControl As GridControl
+            Get
+                Return _gridControl
+            End Get
+            Set(value As GridControl)
+                _gridControl = value
+                If value IsNot Nothing AndAlso value.MainView IsNot Me Then value.MainView = Me
+                Rebuild()
+            End Set
+        End Property
+
+        ''' <summary>Shows the view anew in its grid control, unless either is being initialized.</summary>
+        Friend MustOverride Sub Rebuild()
+
+        Public Sub BeginInit() Implements ISupportInitialize.BeginInit
+            Initializing = True
+        End Sub
+
+        Public Sub EndInit() Implements ISupportInitialize.EndInit
+            Initializing = False
+            Rebuild()
+        End Sub
+    End Class
+
+    Public Class ValidateRowEventArgs
+        Inherits EventArgs
+
+        Public Property Valid As Boolean = True
+        Public Property ErrorText As String
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraGrid.Views.Grid
+
+    Public Enum NewItemRowPosition
+        None
+        Bottom
+    End Enum
+
+    Public Class GridOptionsSelection
+        Public Property MultiSelect As Boolean
+        Public Property EnableAppearanceFocusedCell As Boolean = True
+    End Class
+
+    Public Class GridOptionsView
+        Public Property NewItemRowPosition As NewItemRowPosition
+        Public Property ShowGroupPanel As Boolean = True
+        Public Property ShowFooter As Boolean
+        Public Property ShowColumnHeaders As Boolean = True
+        Public Property ShowGroupExpandCollapseButtons As Boolean = True
+        Public Property ShowIndicator As Boolean = True
+    End Class
+
+    ''' <summary>Where a right-click hit: the data row's handle.</summary>
+    Public Class GridHitInfo
+        Friend Sub New(rowHandle As Integer)
+            Me.RowHandle = rowHandle
+        End Sub
+
+        Public ReadOnly Property InRow As Boolean = True
+        Public ReadOnly Property RowHandle As Integer
+    End Class
+
+    Public Class GridViewMenu
+        Public ReadOnly Property Items As New DXMenuItemCollection()
+    End Class
+
+    ''' <summary>Raised on a right-click on a data row, which is made the focused row first; the
+    ''' items added to Menu.Items are shown as a context menu.</summary>
+    Public Class PopupMenuShowingEventArgs
+        Inherits EventArgs
+
+        Friend Sub New(rowHandle As Integer)
+            HitInfo = New GridHitInfo(rowHandle)
+        End Sub
+
+        Public ReadOnly Property HitInfo As GridHitInfo
+        Public ReadOnly Property Menu As New GridViewMenu()
+    End Class
+
+    ''' <summary>A click (Clicks 1) or double-click (Clicks 2) on a data row.</summary>
+    Public Class RowClickEventArgs
+        Inherits MouseEventArgs
+
+        Friend Sub New(e As MouseEventArgs, clicks As Integer, rowHandle As Integer)
+            MyBase.New(e.Button, clicks, e.X, e.Y, e.Delta)
+            Me.RowHandle = rowHandle
+        End Sub
+
+        Public ReadOnly Property RowHandle As Integer
+    End Class
+
+    ''' <summary>
+    ''' A table view: rows of the grid control's DataSource, a row handle being the table's row index.
+    ''' Editable columns are edited in place; NewItemRowPosition.Bottom adds the new-row line. The
+    ''' footer shows each column's summaries: Count, Sum, or Custom through CustomSummaryCalculate.
+    ''' </summary>
+    Public Class GridView
+        Inherits BaseView
+
+        Private Const FooterLineHeight As Integer = 18
+
+        Private WithEvents _table As DataGridView
+        Private WithEvents _footer As Panel
+        Private ReadOnly _menu As New ContextMenuStrip()
+        Private _rowModified As Boolean
+        Private _summariesValid As Boolean
+
+        Public Event ValidatingEditor(sender As Object, e As BaseContainerValidateEditorEventArgs)
+        Public Event ValidateRow(sender As Object, e As ValidateRowEventArgs)
+        Public Event KeyDown As KeyEventHandler
+        Public Event CustomSummaryCalculate(sender As Object, e As CustomSummaryEventArgs)
+        Public Event PopupMenuShowing(sender As Object, e As PopupMenuShowingEventArgs)
+        Public Event RowClick(sender As Object, e As RowClickEventArgs)
+
+        Public Sub New()
+            AddHandler Columns.Changed, Sub()
+                                            For Each column As GridColumn In Columns
+                                                column.View = Me
+                                            Next
+                                            Rebuild()
+                                        End Sub
+        End Sub
+
+        Public ReadOnly Property Columns As New ItemCollection(Of GridColumn)()
+        Public ReadOnly Property OptionsSelection As New GridOptionsSelection()
+        Public ReadOnly Property OptionsView As New GridOptionsView()
+
+        Public ReadOnly Property FocusedColumn As GridColumn
+            Get
+                If _table?.CurrentCell Is Nothing Then Return Nothing
+                Return DirectCast(_table.Columns(_table.CurrentCell.ColumnIndex).Tag, GridColumn)
+            End Get
+        End Property
+
+        Public Function GetRow(rowHandle As Integer) As Object
+            If _table Is Nothing OrElse rowHandle < 0 OrElse rowHandle >= _table.Rows.Count Then Return Nothing
+            Return _table.Rows(rowHandle).DataBoundItem
+        End Function
+
+        Public Function GetFocusedRow() As Object
+            If _table?.CurrentCell Is Nothing Then Return Nothing
+            Return GetRow(_table.CurrentCell.RowIndex)
+        End Function
+
+        Public Function GetSelectedRows() As Integer()
+            If _table Is Nothing Then Return New Integer() {}
+            Return _table.SelectedCells.Cast(Of DataGridViewCell)().Select(Function(cell) cell.RowIndex).
+                Concat(_table.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(row) row.Index)).
+                Distinct().Where(Function(index) Not _table.Rows(index).IsNewRow).OrderBy(Function(index) index).ToArray()
+        End Function
+
+        ''' <summary>The row's index in the grid control's DataSource list, -1 for none.</summary>
+        Public Function GetDataSourceRowIndex(rowHandle As Integer) As Integer
+            Dim row As Object = GetRow(rowHandle)
+            Dim list As IList = TryCast(ListBindingHelper.GetList(GridControl.DataSource), IList)
+            If row Is Nothing OrElse list Is Nothing Then Return -1
+            Return list.IndexOf(row)
+        End Function
+
+        Friend Overrides Sub Rebuild()
+            If GridControl IsNot Nothing AndAlso _table IsNot GridControl.Table Then
+                _table = GridControl.Table
+                _footer = GridControl.Footer
+            End If
+            If _table Is Nothing OrElse Initializing OrElse GridControl.Initializing Then Return
+
+            Dim shown As List(Of GridColumn) = Columns.Where(Function(column) column.Visible).OrderBy(Function(column) column.VisibleIndex).ToList()
+            Dim fields As PropertyDescriptorCollection = ListBindingHelper.GetListItemProperties(GridControl.DataSource)
+            _table.DataSource = Nothing
+            _table.Columns.Clear()
+            _table.AutoGenerateColumns = False
+            _table.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
+            _table.MultiSelect = OptionsSelection.MultiSelect
+            _table.SelectionMode = If(shown.Any(Function(column) column.Editable), DataGridViewSelectionMode.RowHeaderSelect, DataGridViewSelectionMode.FullRowSelect)
+            _table.AllowUserToAddRows = OptionsView.NewItemRowPosition = NewItemRowPosition.Bottom
+            _table.AllowUserToDeleteRows = False
+            _table.ColumnHeadersVisible = OptionsView.ShowColumnHeaders
+            _table.RowHeadersVisible = OptionsView.ShowIndicator
+            For Each column As GridColumn In shown
+                _table.Columns.Add(column.CreateTableColumn(fields?.Find(column.FieldName, True)))
+            Next
+            _footer.Visible = OptionsView.ShowFooter
+            _footer.Height = Columns.Select(Function(column) column.Summary.Count).DefaultIfEmpty(0).Max() * FooterLineHeight + 4
+            _table.DataSource = GridControl.DataSource
+            InvalidateSummaries()
+        End Sub
+
+#Region "Editing"
+        Private Sub _table_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles _table.CellValidating
+            If Not _table.IsCurrentCellInEditMode Then Return
+            Dim value As Object = e.FormattedValue
+            Dim lookup As DataGridViewComboBoxColumn = TryCast(_table.Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
+            If lookup IsNot Nothing Then
+                value = DirectCast(lookup.DataSource, List(Of LookupEntry)).Where(Function(entry) entry.Text = CStr(e.FormattedValue)).Select(Function(entry) entry.Value).FirstOrDefault()
+            End If
+            Dim args As New BaseContainerValidateEditorEventArgs(value)
+            RaiseEvent ValidatingEditor(Me, args)
+            _table.Rows(e.RowIndex).ErrorText = If(args.Valid, String.Empty, args.ErrorText)
+            e.Cancel = Not args.Valid
+        End Sub
+
+        Private Sub _table_RowValidating(sender As Object, e As DataGridViewCellCancelEventArgs) Handles _table.RowValidating
+            Dim row As DataGridViewRow = _table.Rows(e.RowIndex)
+            If Not _rowModified OrElse row.IsNewRow OrElse row.DataBoundItem Is Nothing Then Return
+            Dim args As New ValidateRowEventArgs()
+            RaiseEvent ValidateRow(Me, args)
+            row.ErrorText = If(args.Valid, String.Empty, args.ErrorText)
+            e.Cancel = Not args.Valid
+        End Sub
+
+        Private Sub _table_RowValidated(sender As Object, e As DataGridViewCellEventArgs) Handles _table.RowValidated
+            _rowModified = False
+        End Sub
+
+        Private Sub _table_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles _table.CellValueChanged
+            If e.RowIndex >= 0 Then _rowModified = True
+            InvalidateSummaries()
+        End Sub
+
+        Private Sub _table_UserAddedRow(sender As Object, e As DataGridViewRowEventArgs) Handles _table.UserAddedRow
+            _rowModified = True
+        End Sub
+
+        ''' <summary>A value outside a lookup's rows shows as empty instead of failing.</summary>
+        Private Sub _table_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles _table.DataError
+            e.ThrowException = False
+        End Sub
+
+        Private Sub _table_KeyDown(sender As Object, e As KeyEventArgs) Handles _table.KeyDown
+            RaiseEvent KeyDown(Me, e)
+        End Sub
+#End Region
+
+#Region "Mouse"
+        Private Sub _table_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _table.CellMouseDown
+            If e.Button <> MouseButtons.Right OrElse e.RowIndex < 0 OrElse _table.Rows(e.RowIndex).IsNewRow OrElse _table.Columns.Count = 0 Then Return
+            _table.CurrentCell = _table.Rows(e.RowIndex).Cells(Math.Max(e.ColumnIndex, 0))
+            Dim args As New PopupMenuShowingEventArgs(e.RowIndex)
+            RaiseEvent PopupMenuShowing(Me, args)
+            _menu.Items.Clear()
+            For Each item As DXMenuItem In args.Menu.Items
+                Dim clicked As DXMenuItem = item
+                _menu.Items.Add(item.Caption, Nothing, Sub() clicked.ClickHandler?.Invoke(clicked, EventArgs.Empty))
+            Next
+            If _menu.Items.Count > 0 Then _menu.Show(Cursor.Position)
+        End Sub
+
+        Private Sub _table_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _table.CellMouseClick
+            If e.RowIndex >= 0 AndAlso Not _table.Rows(e.RowIndex).IsNewRow Then RaiseEvent RowClick(Me, New RowClickEventArgs(e, 1, e.RowIndex))
+        End Sub
+
+        Private Sub _table_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _table.CellMouseDoubleClick
+            If e.RowIndex >= 0 AndAlso Not _table.Rows(e.RowIndex).IsNewRow Then RaiseEvent RowClick(Me, New RowClickEventArgs(e, 2, e.RowIndex))
+        End Sub
+#End Region
+
+#Region "Footer"
+        Private Sub InvalidateSummaries() Handles _table.DataBindingComplete, _table.RowsAdded, _table.RowsRemoved
+            _summariesValid = False
+            _footer?.Invalidate()
+        End Sub
+
+        Private Sub _table_Scrolled() Handles _table.Scroll, _table.ColumnWidthChanged
+            _footer.Invalidate()
+        End Sub
+
+        ''' <summary>Counts the rows, sums the field, or asks CustomSummaryCalculate per row.</summary>
+        Private Sub CalculateSummaries()
+            _summariesValid = True
+            Dim list As IEnumerable = TryCast(ListBindingHelper.GetList(GridControl.DataSource), IEnumerable)
+            Dim rows As List(Of Object) = If(list Is Nothing, New List(Of Object), list.Cast(Of Object)().ToList())
+            For Each item As GridSummaryItem In Columns.SelectMany(Function(column) column.Summary)
+                Select Case item.SummaryType
+                    Case SummaryItemType.Count
+                        item.SummaryValue = rows.Count
+                    Case SummaryItemType.Sum
+                        item.SummaryValue = rows.Sum(Function(row) ToSummand(GetFieldValue(row, item.FieldName)))
+                    Case Else
+                        Dim e As New CustomSummaryEventArgs() With {.IsTotalSummary = True, .Item = item, .SummaryProcess = CustomSummaryProcess.Start}
+                        RaiseEvent CustomSummaryCalculate(Me, e)
+                        e.SummaryProcess = CustomSummaryProcess.Calculate
+                        For Each row As Object In rows
+                            e.FieldValue = GetFieldValue(row, item.FieldName)
+                            RaiseEvent CustomSummaryCalculate(Me, e)
+                        Next
+                        e.FieldValue = Nothing
+                        e.SummaryProcess = CustomSummaryProcess.Finalize
+                        RaiseEvent CustomSummaryCalculate(Me, e)
+                        item.SummaryValue = e.TotalValue
+                End Select
+            Next
+        End Sub
+
+        Private Shared Function ToSummand(value As Object) As Decimal
+            Return If(value Is Nothing OrElse TypeOf value Is DBNull, 0D, Convert.ToDecimal(value))
+        End Function
+
+        Private Sub _footer_Paint(sender As Object, e As PaintEventArgs) Handles _footer.Paint
+            If Not _summariesValid Then CalculateSummaries()
+            For Each tableColumn As DataGridViewColumn In _table.Columns
+                Dim bounds As Rectangle = _table.GetColumnDisplayRectangle(tableColumn.Index, False)
+                If bounds.Width = 0 Then Continue For
+                Dim flags As TextFormatFlags = TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or
+                    If(tableColumn.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight, TextFormatFlags.Right, TextFormatFlags.Left)
+                Dim top As Integer = 2
+                For Each item As GridSummaryItem In DirectCast(tableColumn.Tag, GridColumn).Summary
+                    TextRenderer.DrawText(e.Graphics, item.DisplayText, _table.Font, New Rectangle(bounds.X + 2, top, bounds.Width - 4, FooterLineHeight), _table.ForeColor, flags)
+                    top += FooterLineHeight
+                Next
+            Next
+        End Sub
+#End Region
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing Then _menu.Dispose()
+            MyBase.Dispose(disposing)
+        End Sub
+    End Class
+
+End Namespace

@@ -1,0 +1,34 @@
+Imports TORVITEC.Importer.Logic
+
+Public Class ImporterTests
+    Implements IDisposable
+
+    Private ReadOnly _company As New TestCompany
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _company.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub ListsComeFromTheCompanyDatabase()
+        Dim values = _company.Importer.GetComboBoxValues(ComboBoxValueType.Adressgruppen, False)
+
+        Assert.Equal({"ALLG", "PRIV"}, values.Select(Function(v) CStr(v.Value)))
+    End Sub
+
+    <Fact>
+    Public Sub GetPeriodeForDateGivesThePeriodOfTheDate()
+        Assert.Equal(2026003, _company.Importer.GetPeriodeForDate(#2026-03-31 18:00#))
+        Assert.Equal(0, _company.Importer.GetPeriodeForDate(#2027-01-01#))
+    End Sub
+
+    <Fact>
+    Public Sub UserPreferencesComeBackFromANewImporter()
+        Dim benutzer = "Test" & Guid.NewGuid.ToString("N")
+        _company.NewImporter(benutzer).UserPreferences.SetUserPreferences("ClassicLine", IWizard.DataType.StammdatenRewe, "FilePath", "/daten/import")
+
+        Assert.Equal("/daten/import", _company.NewImporter(benutzer).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.StammdatenRewe, "FilePath", ""))
+        Assert.Equal("-", _company.NewImporter(benutzer).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.Buchungsdaten, "FilePath", "-"))
+    End Sub
+
+End Class

@@ -1,0 +1,26 @@
+Imports TORVITEC.Importer.Logic
+Imports TORVITEC.Stubs.SqlServer
+
+''' <summary>
+''' A fresh company database of the SQL Server stand-in in a temporary file, and the importer on it
+''' as the host builds it.
+''' </summary>
+Public Class TestCompany
+    Implements IDisposable
+
+    Private ReadOnly _file As String = IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())
+    Public ReadOnly Connection As SqlServerConnection = CompanyDatabase.Open(_file)
+    Public ReadOnly Importer As SageImporter = NewImporter("Test")
+
+    Public Function NewImporter(benutzer As String) As SageImporter
+        Return New SageImporter(Connection, Connection, 1, 2026, #2026-03-15#, benutzer,
+                                New MandantProperties("D", "D", {"D", "A", "F"}, "EUR", "0000-TEST", "9.0"), DevExpressVersion.DX_17_2_6)
+    End Function
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Importer.Dispose()
+        Connection.Dispose()
+        IO.File.Delete(_file)
+    End Sub
+
+End Class
