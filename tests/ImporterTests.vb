@@ -1,5 +1,3 @@
-Imports TORVITEC.Importer.Logic
-
 Public Class ImporterTests
     Implements IDisposable
 

@@ -1,5 +1,3 @@
-Imports TORVITEC.Importer.Logic.Settings
-
 Public Class MappingValueCollectionTests
 
     Private Shared Function NewMapping(external As String, target As String) As MappingValue

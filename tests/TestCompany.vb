@@ -1,6 +1,3 @@
-Imports TORVITEC.Importer.Logic
-Imports TORVITEC.Stubs.SqlServer
-
 ''' <summary>
 ''' A fresh company database of the SQL Server stand-in in a temporary file, and the importer on it
 ''' as the host builds it.

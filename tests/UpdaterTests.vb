@@ -1,9 +1,3 @@
-Imports TORVITEC.Core.Data.MsSql
-Imports TORVITEC.Core.Updater
-Imports TORVITEC.Core.Updater.Interfaces
-Imports TORVITEC.Core.Updater.Shared
-Imports TORVITEC.Stubs.SqlServer
-
 ''' <summary>
 ''' Der Datenbank-Update (Updater, BaseEmbeddedDBUpdate/Script) auf einer temporären Datenbank des
 ''' SQL-Server-Stand-ins. Die Testmodule lesen die Skripte aus tests/UpdaterScripts.

@@ -1,5 +1,3 @@
-Imports System.Collections.ObjectModel
-
 ''' <summary>
 ''' Collection of entities that is dirty when an item was added, replaced or removed, or an item is dirty.
 ''' </summary>

@@ -1,6 +1,3 @@
-Imports System.ComponentModel
-Imports System.Reflection
-
 ''' <summary>
 ''' Base of an entity: keeps the original value of every property changed through SetValue, so that
 ''' IsDirty, HasChanged and the changed SQL fields follow from it.

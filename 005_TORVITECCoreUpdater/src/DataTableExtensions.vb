@@ -1,5 +1,3 @@
-Imports System.Runtime.CompilerServices
-
 Public Module DataTableExtensions
 
     ''' <summary>

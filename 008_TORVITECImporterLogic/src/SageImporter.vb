@@ -1,10 +1,3 @@
-Imports TORVITEC.Core.Data.Interfaces
-Imports TORVITEC.Core.Data.MsSql
-Imports TORVITEC.OfficeLine.Data.Rewe
-Imports TORVITEC.OfficeLine.Data.Sys
-Imports TORVITEC.OfficeLine.Data.Telrirel
-Imports TORVITEC.Shared.Data
-
 ''' <summary>
 ''' The base module: connects the plug-in to its host. Built from what the host hands it (the open
 ''' company connection and the company's facts), it hands out the services of the company database.
@@ -13,23 +6,23 @@ Public Class SageImporter
     Inherits Settings.ComboBoxFactoryBase
     Implements ISageImporter
 
-    Private ReadOnly _connection As MsSqlConnection
+    Private ReadOnly _connection As Core.Data.MsSql.MsSqlConnection
     Private ReadOnly _helper As RepositoryHelper
     Private ReadOnly _sageMandant As Object
 
-    Private _gruppeService As IGruppeService
-    Private _adresseService As IAdresseService
-    Private _bankverbindungService As IBankverbindungService
-    Private _kontokorrentService As IKontokorrentService
-    Private _kstKtrService As IKstKtrService
-    Private _buchungenService As IBuchungService
-    Private _festkontoService As IFestkontoService
-    Private _steuercodeService As ISteuercodeService
-    Private _vertreterService As IVertreterService
-    Private _preislisteService As IPreislisteService
-    Private _zahlungskonditionService As IZahlungskonditionService
-    Private _sachkontoService As ISachkontoService
-    Private _mahnwesenService As IMahnwesenService
+    Private _gruppeService As Sys.IGruppeService
+    Private _adresseService As Sys.IAdresseService
+    Private _bankverbindungService As Sys.IBankverbindungService
+    Private _kontokorrentService As Sys.IKontokorrentService
+    Private _kstKtrService As Rewe.IKstKtrService
+    Private _buchungenService As Rewe.IBuchungService
+    Private _festkontoService As Rewe.IFestkontoService
+    Private _steuercodeService As Rewe.ISteuercodeService
+    Private _vertreterService As Telrirel.IVertreterService
+    Private _preislisteService As Telrirel.IPreislisteService
+    Private _zahlungskonditionService As Sys.IZahlungskonditionService
+    Private _sachkontoService As Rewe.ISachkontoService
+    Private _mahnwesenService As Rewe.IMahnwesenService
 
     ''' <param name="sageMandant">The host's company object, whose assembly tells the ERP's version.</param>
     Public Sub New(ByVal sageMandant As Object, ByVal connection As IDbConnection, ByVal mandantID As Short, ByVal geschaeftsjahr As Short, ByVal belegDatum As Date,
@@ -37,7 +30,7 @@ Public Class SageImporter
         MyBase.New(Nothing)
         _sageImporter = Me
         _sageMandant = sageMandant
-        _connection = New MsSqlConnection(connection)
+        _connection = New Core.Data.MsSql.MsSqlConnection(connection)
         _helper = New RepositoryHelper(_connection, mandantID)
         Me.MandantID = mandantID
         Me.Geschaeftsjahr = geschaeftsjahr
@@ -55,85 +48,85 @@ Public Class SageImporter
     Public ReadOnly Property MandantProperties As IMandantProperties Implements ISageImporter.MandantProperties
     Public ReadOnly Property UserPreferences As IUserPreferences Implements ISageImporter.UserPreferences
 
-    Public ReadOnly Property DBConnection As IAdoConnection Implements ISageImporter.DBConnection
+    Public ReadOnly Property DBConnection As Core.Data.Interfaces.IAdoConnection Implements ISageImporter.DBConnection
         Get
             Return _connection
         End Get
     End Property
 
-    Public ReadOnly Property AdresseService As IAdresseService Implements ISageImporter.AdresseService
+    Public ReadOnly Property AdresseService As Sys.IAdresseService Implements ISageImporter.AdresseService
         Get
             Return _adresseService
         End Get
     End Property
 
-    Public ReadOnly Property BankverbindungService As IBankverbindungService Implements ISageImporter.BankverbindungService
+    Public ReadOnly Property BankverbindungService As Sys.IBankverbindungService Implements ISageImporter.BankverbindungService
         Get
             Return _bankverbindungService
         End Get
     End Property
 
-    Public ReadOnly Property GruppeService As IGruppeService Implements ISageImporter.GruppeService
+    Public ReadOnly Property GruppeService As Sys.IGruppeService Implements ISageImporter.GruppeService
         Get
             Return _gruppeService
         End Get
     End Property
 
-    Public ReadOnly Property KontokorrentService As IKontokorrentService Implements ISageImporter.KontokorrentService
+    Public ReadOnly Property KontokorrentService As Sys.IKontokorrentService Implements ISageImporter.KontokorrentService
         Get
             Return _kontokorrentService
         End Get
     End Property
 
-    Public ReadOnly Property KstKtrService As IKstKtrService Implements ISageImporter.KstKtrService
+    Public ReadOnly Property KstKtrService As Rewe.IKstKtrService Implements ISageImporter.KstKtrService
         Get
             Return _kstKtrService
         End Get
     End Property
 
-    Public ReadOnly Property BuchungenService As IBuchungService Implements ISageImporter.BuchungenService
+    Public ReadOnly Property BuchungenService As Rewe.IBuchungService Implements ISageImporter.BuchungenService
         Get
             Return _buchungenService
         End Get
     End Property
 
-    Public ReadOnly Property FestkontoService As IFestkontoService Implements ISageImporter.FestkontoService
+    Public ReadOnly Property FestkontoService As Rewe.IFestkontoService Implements ISageImporter.FestkontoService
         Get
             Return _festkontoService
         End Get
     End Property
 
-    Public ReadOnly Property SteuercodeService As ISteuercodeService Implements ISageImporter.SteuercodeService
+    Public ReadOnly Property SteuercodeService As Rewe.ISteuercodeService Implements ISageImporter.SteuercodeService
         Get
             Return _steuercodeService
         End Get
     End Property
 
-    Public ReadOnly Property VertreterService As IVertreterService Implements ISageImporter.VertreterService
+    Public ReadOnly Property VertreterService As Telrirel.IVertreterService Implements ISageImporter.VertreterService
         Get
             Return _vertreterService
         End Get
     End Property
 
-    Public ReadOnly Property PreislisteService As IPreislisteService Implements ISageImporter.PreislisteService
+    Public ReadOnly Property PreislisteService As Telrirel.IPreislisteService Implements ISageImporter.PreislisteService
         Get
             Return _preislisteService
         End Get
     End Property
 
-    Public ReadOnly Property ZahlungskonditionService As IZahlungskonditionService Implements ISageImporter.ZahlungskonditionService
+    Public ReadOnly Property ZahlungskonditionService As Sys.IZahlungskonditionService Implements ISageImporter.ZahlungskonditionService
         Get
             Return _zahlungskonditionService
         End Get
     End Property
 
-    Public ReadOnly Property SachkontoService As ISachkontoService Implements ISageImporter.SachkontoService
+    Public ReadOnly Property SachkontoService As Rewe.ISachkontoService Implements ISageImporter.SachkontoService
         Get
             Return _sachkontoService
         End Get
     End Property
 
-    Public ReadOnly Property MahnwesenService As IMahnwesenService Implements ISageImporter.MahnwesenService
+    Public ReadOnly Property MahnwesenService As Rewe.IMahnwesenService Implements ISageImporter.MahnwesenService
         Get
             Return _mahnwesenService
         End Get
@@ -157,7 +150,7 @@ Public Class SageImporter
     ''' Creates the services anew, e.g. after a database update changed the tables they read.
     ''' </summary>
     Public Sub ReloadFactories() Implements ISageImporter.ReloadFactories
-        _gruppeService = New GruppeService(_helper)
+        _gruppeService = New Sys.GruppeService(_helper)
     End Sub
 
     Public Sub BeginnMainDeviceTransaction() Implements ISageImporter.BeginnMainDeviceTransaction
@@ -175,11 +168,11 @@ Public Class SageImporter
     ''' <summary>
     ''' Hands each collection to the Save of the service of its entities.
     ''' </summary>
-    Public Sub SaveSageEntities(ParamArray entity() As IEnumerable(Of IEntity)) Implements ISageImporter.SaveSageEntities
+    Public Sub SaveSageEntities(ParamArray entity() As IEnumerable(Of [Shared].Data.IEntity)) Implements ISageImporter.SaveSageEntities
         For Each list In entity
-            Select Case True
-                Case list.All(Function(e) TypeOf e Is Entities.IGruppe) : _gruppeService.Save(list.Cast(Of Entities.IGruppe))
-            End Select
+            If list.All(Function(e) TypeOf e Is Sys.Entities.IGruppe) Then
+                _gruppeService.Save(list.Cast(Of Sys.Entities.IGruppe))
+            End If
         Next
     End Sub
 

@@ -1,8 +1,3 @@
-Imports System.Data.SqlClient
-Imports System.Reflection
-Imports TORVITEC.Core.Data.MsSql
-Imports TORVITEC.Shared.Data
-
 ''' <summary>
 ''' What the repositories of the company database share: their SQL runs on the importer's connection,
 ''' values go in as parameters (@p0, @p1, ...), entities are filled from the rows they read, and
@@ -10,15 +5,15 @@ Imports TORVITEC.Shared.Data
 ''' </summary>
 Public Class RepositoryHelper
 
-    Public Sub New(ByVal connection As MsSqlConnection, ByVal mandantId As Short)
+    Public Sub New(ByVal connection As Core.Data.MsSql.MsSqlConnection, ByVal mandantId As Short)
         Me.Connection = connection
         Me.MandantId = mandantId
     End Sub
 
-    Public ReadOnly Property Connection As MsSqlConnection
+    Public ReadOnly Property Connection As Core.Data.MsSql.MsSqlConnection
     Public ReadOnly Property MandantId As Short
 
-    Private Function GetParameters(ByVal values As IEnumerable(Of Object)) As List(Of SqlParameter)
+    Private Function GetParameters(ByVal values As IEnumerable(Of Object)) As List(Of SqlClient.SqlParameter)
         Return values.Select(Function(v, i) Connection.CreateDataParameter("@p" & i, v)).ToList
     End Function
 
@@ -46,7 +41,7 @@ Public Class RepositoryHelper
     ''' <summary>
     ''' Sets each property of the entity with a setter whose column the row holds, except those named.
     ''' </summary>
-    Public Shared Sub Fill(ByVal entity As Object, ByVal row As DataRow, ByVal fields As IEnumerable(Of PropertyValue), ParamArray except() As String)
+    Public Shared Sub Fill(ByVal entity As Object, ByVal row As DataRow, ByVal fields As IEnumerable(Of [Shared].Data.PropertyValue), ParamArray except() As String)
         For Each field In fields
             If except.Contains(field.PropertyName) OrElse Not row.Table.Columns.Contains(field.SqlFieldName) Then Continue For
             Dim prop = entity.GetType.GetProperty(field.PropertyName)
@@ -71,7 +66,7 @@ Public Class RepositoryHelper
                                                End Function))
     End Function
 
-    Public Function Insert(ByVal table As String, ByVal fields As IEnumerable(Of PropertyValue)) As Integer
+    Public Function Insert(ByVal table As String, ByVal fields As IEnumerable(Of [Shared].Data.PropertyValue)) As Integer
         Dim values = fields.Select(Function(f) f.SqlValue).ToArray
         Dim names = String.Join(", ", fields.Select(Function(f) f.SqlFieldName))
         Dim parameters = String.Join(", ", values.Select(Function(v, i) "@p" & i))
@@ -82,7 +77,7 @@ Public Class RepositoryHelper
     ''' Writes the fields into the row of the key whose Timestamp is still the given one; False when
     ''' no such row exists (deleted or changed by someone else).
     ''' </summary>
-    Public Function Update(ByVal table As String, ByVal fields As IEnumerable(Of PropertyValue), ByVal key As IReadOnlyDictionary(Of String, Object), ByVal timestamp As Long) As Boolean
+    Public Function Update(ByVal table As String, ByVal fields As IEnumerable(Of [Shared].Data.PropertyValue), ByVal key As IReadOnlyDictionary(Of String, Object), ByVal timestamp As Long) As Boolean
         Dim values As New List(Of Object)
         Dim assignments = String.Join(", ", fields.Select(Function(f)
                                                               values.Add(f.SqlValue)

@@ -1,15 +1,12 @@
-Imports TORVITEC.OfficeLine.Data.Sys.Base
-Imports TORVITEC.OfficeLine.Data.Sys.Entities
-
 Namespace Sys
 
 ''' <summary>
 ''' One row of KHKGruppen.
 ''' </summary>
 Public Class Gruppe
-   Inherits GruppeBase
+   Inherits Base.GruppeBase
 
-   Friend Sub New(ByVal typ As GruppenTyp, ByVal gruppe As String, ByVal gruppeInt As Integer, ByVal mandantID As Short, ByVal timestamp As Long)
+   Friend Sub New(ByVal typ As Entities.GruppenTyp, ByVal gruppe As String, ByVal gruppeInt As Integer, ByVal mandantID As Short, ByVal timestamp As Long)
       MyBase.New(typ, gruppe, gruppeInt, mandantID, timestamp)
    End Sub
 End Class
@@ -18,7 +15,7 @@ End Class
 ''' Reads and writes KHKGruppen on the importer's connection.
 ''' </summary>
 Public Class GruppeRepository
-   Inherits GruppeRepositoryBase
+   Inherits Base.GruppeRepositoryBase
 
    Private ReadOnly _helper As RepositoryHelper
 
@@ -26,29 +23,29 @@ Public Class GruppeRepository
       _helper = helper
    End Sub
 
-   Protected Friend Overrides Function GetCurrentTimestamp(ByVal gruppe As GruppeBase) As Long
+   Protected Friend Overrides Function GetCurrentTimestamp(ByVal gruppe As Base.GruppeBase) As Long
       Return _helper.GetTimestamp(TABLENAME, gruppe.GetPrimaryKeyValues)
    End Function
 
-   Protected Overrides Function GetDummyGruppe() As GruppeBase
-      Return New Gruppe(GruppenTyp.Adressen, String.Empty, 0, GetCurrentMandantID, 0)
+   Protected Overrides Function GetDummyGruppe() As Base.GruppeBase
+      Return New Gruppe(Entities.GruppenTyp.Adressen, String.Empty, 0, GetCurrentMandantID, 0)
    End Function
 
    Protected Friend Overrides Function GetCurrentMandantID() As Short
       Return _helper.MandantId
    End Function
 
-   Protected Overrides Function GetGruppeList(ByVal selectQry As String) As IEnumerable(Of GruppeBase)
-      Dim retVal As New List(Of GruppeBase)
+   Protected Overrides Function GetGruppeList(ByVal selectQry As String) As IEnumerable(Of Base.GruppeBase)
+      Dim retVal As New List(Of Base.GruppeBase)
       For Each row As DataRow In _helper.GetDataTable(selectQry).Rows
-         Dim item As New Gruppe(CType(row(PRIMARYKEY_TYP), GruppenTyp), CStr(row(PRIMARYKEY_GRUPPE)), CInt(row(PRIMARYKEY_GRUPPEINT)), CShort(row(PRIMARYKEY_MANDANT)), CLng(row(TIMESTAMP)))
+         Dim item As New Gruppe(CType(row(PRIMARYKEY_TYP), Entities.GruppenTyp), CStr(row(PRIMARYKEY_GRUPPE)), CInt(row(PRIMARYKEY_GRUPPEINT)), CShort(row(PRIMARYKEY_MANDANT)), CLng(row(TIMESTAMP)))
          RepositoryHelper.Fill(item, row, item.GetAllSqlFieldValues)
          retVal.Add(item)
       Next
       Return retVal
    End Function
 
-   Protected Friend Overrides Function Save(ByVal gruppe As GruppeBase) As Boolean
+   Protected Friend Overrides Function Save(ByVal gruppe As Base.GruppeBase) As Boolean
       If gruppe.IsNew Then
          _helper.Insert(TABLENAME, gruppe.GetAllSqlFieldValues)
       ElseIf Not _helper.Update(TABLENAME, gruppe.GetChangedSqlFieldValues, gruppe.GetPrimaryKeyValues, gruppe.Timestamp) Then
@@ -57,17 +54,17 @@ Public Class GruppeRepository
       Return True
    End Function
 
-   Protected Friend Overrides Function IsDeleteAllowed(ByVal gruppe As GruppeBase, ByRef outMsg As String) As Boolean
+   Protected Friend Overrides Function IsDeleteAllowed(ByVal gruppe As Base.GruppeBase, ByRef outMsg As String) As Boolean
       Return True
    End Function
 
-   Protected Friend Overrides Function Delete(ByVal gruppe As GruppeBase) As Boolean
+   Protected Friend Overrides Function Delete(ByVal gruppe As Base.GruppeBase) As Boolean
       Return _helper.Delete(TABLENAME, gruppe.GetPrimaryKeyValues)
    End Function
 End Class
 
 Public Class GruppeService
-   Inherits GruppeServiceBase
+   Inherits Base.GruppeServiceBase
 
    Private ReadOnly _repository As GruppeRepository
 
@@ -75,7 +72,7 @@ Public Class GruppeService
       _repository = New GruppeRepository(helper)
    End Sub
 
-   Protected Overrides ReadOnly Property Repository As GruppeRepositoryBase
+   Protected Overrides ReadOnly Property Repository As Base.GruppeRepositoryBase
       Get
          Return _repository
       End Get
@@ -84,7 +81,7 @@ Public Class GruppeService
    ''' <summary>
    ''' A new group of the type gets the next free GruppeInt of that type.
    ''' </summary>
-   Protected Overrides Function GetNewDerivedEntity(ByVal typ As GruppenTyp) As GruppeBase
+   Protected Overrides Function GetNewDerivedEntity(ByVal typ As Entities.GruppenTyp) As Base.GruppeBase
       Return New Gruppe(typ, String.Empty, 0, _repository.GetCurrentMandantID, 0)
    End Function
 End Class

@@ -1,6 +1,3 @@
-Imports System.Data.SqlClient
-Imports TORVITEC.Core.Data.Interfaces
-
 Namespace MsSql
 ''' <summary>
 ''' Führt SQL auf der geöffneten Verbindung aus, die der Ersteller übergibt (die Mandantendatenbank
