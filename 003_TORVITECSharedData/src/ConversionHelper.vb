@@ -1,5 +1,5 @@
 ''' <summary>
-''' Conversions of database and user input values; DBNull and Nothing give Nothing or the type's default.
+''' Conversions of database and user input values; DBNull and Nothing give Nothing, the type's default or (ToString) an empty string.
 ''' </summary>
 Public Class ConversionHelper
 
@@ -49,7 +49,7 @@ Public Class ConversionHelper
     End Function
 
     Public Shared Shadows Function ToString(ByVal value As Object) As String
-        If value Is Nothing OrElse TypeOf value Is DBNull Then Return Nothing
+        If value Is Nothing OrElse TypeOf value Is DBNull Then Return String.Empty
         Return value.ToString()
     End Function
 

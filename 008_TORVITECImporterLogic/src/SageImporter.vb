@@ -151,6 +151,17 @@ Public Class SageImporter
     ''' </summary>
     Public Sub ReloadFactories() Implements ISageImporter.ReloadFactories
         _gruppeService = New Sys.GruppeService(_helper)
+        _zahlungskonditionService = New Sys.ZahlungskonditionService(_helper)
+        _steuercodeService = New Rewe.SteuercodeService(_helper)
+        _festkontoService = New Rewe.FestkontoService(_helper)
+        _mahnwesenService = New Rewe.MahnwesenService(_helper)
+        _vertreterService = New Telrirel.VertreterService(_helper)
+        _preislisteService = New Telrirel.PreislisteService(_helper)
+        _adresseService = New Sys.AdresseService(_helper)
+        _kontokorrentService = New Sys.KontokorrentService(_helper)
+        _kstKtrService = New Rewe.KstKtrService(_helper)
+        _sachkontoService = New Rewe.SachkontoService(_helper)
+        _buchungenService = New Rewe.BuchungService(_helper)
     End Sub
 
     Public Sub BeginnMainDeviceTransaction() Implements ISageImporter.BeginnMainDeviceTransaction
@@ -172,6 +183,16 @@ Public Class SageImporter
         For Each list In entity
             If list.All(Function(e) TypeOf e Is Sys.Entities.IGruppe) Then
                 _gruppeService.Save(list.Cast(Of Sys.Entities.IGruppe))
+            ElseIf list.All(Function(e) TypeOf e Is Telrirel.Entities.IVertreter) Then
+                _vertreterService.Save(list.Cast(Of Telrirel.Entities.IVertreter))
+            ElseIf list.All(Function(e) TypeOf e Is Sys.Entities.IAdresse) Then
+                _adresseService.Save(list.Cast(Of Sys.Entities.IAdresse))
+            ElseIf list.All(Function(e) TypeOf e Is Sys.Entities.IKontokorrentShared) Then
+                _kontokorrentService.Save(list.Cast(Of Sys.Entities.IKontokorrentShared))
+            ElseIf list.All(Function(e) TypeOf e Is Rewe.Entities.IKstKtr) Then
+                _kstKtrService.Save(list.Cast(Of Rewe.Entities.IKstKtr))
+            ElseIf list.All(Function(e) TypeOf e Is Rewe.Entities.ISachkonto) Then
+                _sachkontoService.Save(list.Cast(Of Rewe.Entities.ISachkonto))
             End If
         Next
     End Sub

@@ -102,4 +102,121 @@ Public Class RepositoryHelper
         Return CLng(If(GetValue($"SELECT CONVERT(bigint, Timestamp) FROM {table} WHERE {GetWhere(key, values)}", values.ToArray), 0L))
     End Function
 
+    ''' <summary>
+    ''' The entities the query reads, each made from its row and then filled from it (except the properties named).
+    ''' </summary>
+    Public Function GetEntities(Of T As [Shared].Data.IEntity)(ByVal sql As String, ByVal create As Func(Of DataRow, T), ParamArray except() As String) As List(Of T)
+        Dim retVal As New List(Of T)
+        For Each row As DataRow In GetDataTable(sql).Rows
+            Dim entity = create(row)
+            Fill(entity, row, entity.GetAllSqlFieldValues, except)
+            retVal.Add(entity)
+        Next
+        Return retVal
+    End Function
+
+    ''' <summary>
+    ''' Inserts a new entity or writes the changed fields of a loaded one; when its Timestamp is no longer
+    ''' the row's, throws the exception the repository gives for that.
+    ''' </summary>
+    Public Function Save(ByVal table As String, ByVal entity As [Shared].Data.EntityBase, ByVal getTimestampException As Func(Of Exception)) As Boolean
+        Dim item As [Shared].Data.IEntity = entity
+        If item.IsNew Then
+            Insert(table, item.GetAllSqlFieldValues)
+        ElseIf Not Update(table, item.GetChangedSqlFieldValues, item.GetPrimaryKeyValues, entity.Timestamp) Then
+            Throw getTimestampException()
+        End If
+        Return True
+    End Function
+
+    Private ReadOnly _reservedNumbers As New Dictionary(Of String, HashSet(Of String))
+
+    ''' <summary>
+    ''' The next number of the mask from the initial above the given numbers and those reserved under the
+    ''' key, reserved there until released (so two new entities never get the same); Nothing when there is none.
+    ''' </summary>
+    Public Function ReserveNextNumber(ByVal key As String, ByVal mask As Mask, ByVal initial As String, ByVal numbers As IEnumerable(Of String)) As String
+        If Not _reservedNumbers.ContainsKey(key) Then _reservedNumbers(key) = New HashSet(Of String)
+        Dim number = mask.GetNextNumber(initial, numbers.Concat(_reservedNumbers(key)))
+        If number IsNot Nothing Then _reservedNumbers(key).Add(number)
+        Return number
+    End Function
+
+    Public Sub ReleaseNumber(ByVal key As String, ByVal number As String)
+        If _reservedNumbers.ContainsKey(key) Then _reservedNumbers(key).Remove(number)
+    End Sub
+
+End Class
+
+''' <summary>
+''' The user fields of a company table: extra columns of the table, described in KHKUserfelder and
+''' read once per repository.
+''' </summary>
+Public Class UserFieldTable
+
+    Private ReadOnly _helper As RepositoryHelper
+    Private ReadOnly _table As String
+    Private _definition As Dictionary(Of String, [Shared].Data.UserFieldDefinitionBase)
+
+    Public Sub New(ByVal helper As RepositoryHelper, ByVal table As String)
+        _helper = helper
+        _table = table
+    End Sub
+
+    Private ReadOnly Property Definition As Dictionary(Of String, [Shared].Data.UserFieldDefinitionBase)
+        Get
+            If _definition Is Nothing Then
+                _definition = _helper.GetDataTable("SELECT Feldname, Typ, Vorgabe, IstNullable, Groesse, Beschreibung, Auswahlliste FROM KHKUserfelder WHERE Tabelle = @p0", _table).
+                    Rows.Cast(Of DataRow).ToDictionary(Function(r) CStr(r("Feldname")), Function(r) CType(New UserFieldDefinition(r), [Shared].Data.UserFieldDefinitionBase))
+            End If
+            Return _definition
+        End Get
+    End Property
+
+    Public Function GetDefinition() As IReadOnlyDictionary(Of String, [Shared].Data.IUserFieldDefinition)
+        Return Definition.ToDictionary(Function(d) d.Key, Function(d) CType(d.Value, [Shared].Data.IUserFieldDefinition))
+    End Function
+
+    ''' <summary>
+    ''' A user field for each definition, holding its default value.
+    ''' </summary>
+    Public Function GetNewCollection() As [Shared].Data.UserFieldCollectionBase
+        Return New UserFieldCollection(Definition)
+    End Function
+
+    ''' <summary>
+    ''' Sets each user field from its column of the row.
+    ''' </summary>
+    Public Shared Sub Fill(ByVal userFields As [Shared].Data.UserFieldCollectionBase, ByVal row As DataRow)
+        For Each field In userFields.Values
+            field.Value = If(row.IsNull(field.Name), Nothing, row(field.Name))
+        Next
+    End Sub
+
+    Private Class UserFieldDefinition
+        Inherits [Shared].Data.UserFieldDefinitionBase
+
+        Public Sub New(ByVal row As DataRow)
+            MyBase.New(CStr(row("Feldname")), CType(CShort(row("Typ")), [Shared].Data.UserFieldType), If(row.IsNull("Vorgabe"), Nothing, row("Vorgabe")), row("Beschreibung").ToString,
+                       False, CLng(row("IstNullable")) <> 0, CInt(row("Groesse")),
+                       row("Auswahlliste").ToString.Split({";"c}, StringSplitOptions.RemoveEmptyEntries).Select(Function(v) New [Shared].Data.UserfieldDropDownValue(CType(CShort(row("Typ")), [Shared].Data.UserFieldType), v, v)), False)
+        End Sub
+    End Class
+
+    Private Class UserField
+        Inherits [Shared].Data.UserFieldBase
+
+        Public Sub New(ByVal definition As [Shared].Data.UserFieldDefinitionBase)
+            MyBase.New(definition.Name, definition.Typ, definition.DefaultValue, definition.IsNullable, definition.Size)
+        End Sub
+    End Class
+
+    Private Class UserFieldCollection
+        Inherits [Shared].Data.UserFieldCollectionBase
+
+        Public Sub New(ByVal definition As Dictionary(Of String, [Shared].Data.UserFieldDefinitionBase))
+            MyBase.New(definition.Values.ToDictionary(Function(d) d.Name, Function(d) CType(New UserField(d), [Shared].Data.IUserField)), definition)
+        End Sub
+    End Class
+
 End Class
