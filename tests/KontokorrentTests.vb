@@ -42,11 +42,12 @@ Public Class KontokorrentTests
     End Sub
 
     <Fact>
-    Public Sub AnAccountInUseIsNotDeleted()
+    Public Sub ABookedAccountInUseIsNotDeleted()
         Dim konten = _company.Importer.KontokorrentService
 
         Dim ex = Assert.Throws(Of Exception)(Sub() konten.Delete(konten.GetKreditor("K100001")))
 
+        Assert.Contains("bebucht", ex.Message)
         Assert.Contains("Einkaufsbelegen", ex.Message)
         Assert.Contains("Hauptlieferant", ex.Message)
         Assert.Contains("Disposition", ex.Message)

@@ -1,12 +1,27 @@
 ' Stands in for the DevExpress WinForms controls (DevExpress.XtraEditors editors): text, button,
 ' lookup, date, check and picture editors on the System.Windows.Forms controls of the same kind.
 ' Each editor holds EditValue and raises EditValueChanged (an EventHandler, so that bindings with
-' DataSourceUpdateMode.OnPropertyChanged hear it); Validating and Validated are the controls' own.
+' DataSourceUpdateMode.OnPropertyChanged hear it); Validating and Validated are the controls' own
+' (TextEdit raises the handlers added to it before those of bindings).
 
 Namespace DevExpress.XtraEditors
 
-    Friend Module EditorToolTips
+    Friend Module EditorHelpers
         Friend ReadOnly Tips As New Global.System.Windows.Forms.ToolTip()
+
+        ''' <summary>
+        ''' After an editor's bindings with DataSourceUpdateMode.OnPropertyChanged wrote its value, the
+        ''' other bindings to the same source are read again, as the source's change notification
+        ''' makes them on .NET but not on Mono (e.g. a ticked box makes another editor ReadOnly).
+        ''' </summary>
+        Friend Sub ReadOtherBindings(editor As Control)
+            For Each written As Binding In editor.DataBindings
+                If written.DataSourceUpdateMode <> DataSourceUpdateMode.OnPropertyChanged OrElse written.BindingManagerBase Is Nothing Then Continue For
+                For Each other As Binding In written.BindingManagerBase.Bindings
+                    If other.Control IsNot editor Then other.ReadValue()
+                Next
+            Next
+        End Sub
     End Module
 
     Public Class TextEdit
@@ -15,10 +30,28 @@ Namespace DevExpress.XtraEditors
         Private _editValue As Object
         Private _oldEditValue As Object
         Private _toolTip As String
-        Private _errors As ErrorProvider
+        Private _errorText As String = String.Empty
+        Private _errorIcon As PictureBox
         Private _settingText As Boolean
+        Private _validating As CancelEventHandler
 
         Public Event EditValueChanged As EventHandler
+
+        ''' <summary>
+        ''' Raised before the control's own Validating, which bindings listen to. A refusal (Cancel)
+        ''' made here stays, although Mono's bindings reset Cancel when they take the value.
+        ''' </summary>
+        Public Shadows Custom Event Validating As CancelEventHandler
+            AddHandler(value As CancelEventHandler)
+                _validating = DirectCast([Delegate].Combine(_validating, value), CancelEventHandler)
+            End AddHandler
+            RemoveHandler(value As CancelEventHandler)
+                _validating = DirectCast([Delegate].Remove(_validating, value), CancelEventHandler)
+            End RemoveHandler
+            RaiseEvent(sender As Object, e As CancelEventArgs)
+                _validating?.Invoke(sender, e)
+            End RaiseEvent
+        End Event
 
         Public Sub New()
             Me.New(New RepositoryItemTextEdit())
@@ -53,17 +86,19 @@ Namespace DevExpress.XtraEditors
             End Get
         End Property
 
-        ''' <summary>Shown as an error icon inside the editor's right end; empty hides it.</summary>
+        ''' <summary>Shown as an error icon, with this text as its tooltip, inside the editor's right end.</summary>
         Public Property ErrorText As String
             Get
-                Return If(_errors Is Nothing, String.Empty, _errors.GetError(Me))
+                Return _errorText
             End Get
             Set(value As String)
-                If _errors Is Nothing Then
-                    _errors = New ErrorProvider() With {.BlinkStyle = ErrorBlinkStyle.NeverBlink}
-                    _errors.SetIconPadding(Me, -20)
+                _errorText = If(value, String.Empty)
+                If _errorIcon Is Nothing Then
+                    _errorIcon = New PictureBox() With {.Dock = DockStyle.Right, .Width = 18, .SizeMode = PictureBoxSizeMode.Zoom, .Image = SystemIcons.Error.ToBitmap()}
+                    Controls.Add(_errorIcon)
                 End If
-                _errors.SetError(Me, value)
+                _errorIcon.Visible = _errorText.Length > 0
+                Tips.SetToolTip(_errorIcon, _errorText)
             End Set
         End Property
 
@@ -93,14 +128,16 @@ Namespace DevExpress.XtraEditors
             RaiseEvent EditValueChanged(Me, EventArgs.Empty)
         End Sub
 
+        Protected Overrides Sub OnValidating(e As CancelEventArgs)
+            RaiseEvent Validating(Me, e)
+            Dim refused As Boolean = e.Cancel
+            MyBase.OnValidating(e)
+            e.Cancel = e.Cancel OrElse refused
+        End Sub
+
         Protected Overrides Sub OnValidated(e As EventArgs)
             _oldEditValue = _editValue
             MyBase.OnValidated(e)
-        End Sub
-
-        Protected Overrides Sub Dispose(disposing As Boolean)
-            If disposing Then _errors?.Dispose()
-            MyBase.Dispose(disposing)
         End Sub
     End Class
 
@@ -125,8 +162,10 @@ Namespace DevExpress.XtraEditors
             For Each old As Button In Controls.OfType(Of Button)().ToList()
                 old.Dispose()
             Next
-            For Each unused As EditorButton In Properties.Buttons
-                Dim button As New Button() With {.Text = "...", .Dock = DockStyle.Right, .Width = 22, .TabStop = False, .Cursor = Cursors.Default}
+            For count As Integer = 1 To Properties.Buttons.Count
+                Dim button As New Button() With {.Dock = DockStyle.Right, .Width = 22, .TabStop = False, .Cursor = Cursors.Default, .BackColor = SystemColors.Control, .FlatStyle = FlatStyle.Flat}
+                ' Drawn here: a button as low as a text line has no room for its own text margins.
+                AddHandler button.Paint, Sub(s, e2) TextRenderer.DrawText(e2.Graphics, "...", button.Font, button.ClientRectangle, button.ForeColor, TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
                 AddHandler button.Click, Sub() RaiseEvent ButtonClick(Me, New ButtonPressedEventArgs())
                 Controls.Add(button)
             Next
@@ -163,7 +202,9 @@ Namespace DevExpress.XtraEditors
                 Dim changed As Boolean = Not RepositoryItemLookUpEdit.SameValue(_editValue, value)
                 _editValue = value
                 SelectRow()
-                If changed Then RaiseEvent EditValueChanged(Me, EventArgs.Empty)
+                If Not changed Then Return
+                RaiseEvent EditValueChanged(Me, EventArgs.Empty)
+                ReadOtherBindings(Me)
             End Set
         End Property
 
@@ -270,6 +311,7 @@ Namespace DevExpress.XtraEditors
         Protected Overrides Sub OnCheckedChanged(e As EventArgs)
             MyBase.OnCheckedChanged(e)
             RaiseEvent EditValueChanged(Me, EventArgs.Empty)
+            ReadOtherBindings(Me)
         End Sub
     End Class
 

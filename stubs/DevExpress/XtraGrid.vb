@@ -8,7 +8,7 @@ Namespace DevExpress.XtraGrid
         Inherits Control
         Implements ISupportInitialize
 
-        Friend ReadOnly Table As New DataGridView()
+        Friend ReadOnly Table As New GridTable()
         Friend ReadOnly Footer As New Panel() With {.Dock = DockStyle.Bottom, .Visible = False}
         Private _dataSource As Object
         Private _mainView As BaseView
@@ -52,6 +52,47 @@ Namespace DevExpress.XtraGrid
             Initializing = False
             _mainView?.Rebuild()
         End Sub
+    End Class
+
+    ''' <summary>
+    ''' A table that asks before the user moves the current cell to another row (mouse or keys),
+    ''' so a view can keep an invalid row; the table itself has no such event on Mono.
+    ''' </summary>
+    Friend Class GridTable
+        Inherits DataGridView
+
+        Private _byKey As Boolean
+
+        Friend Event RowLeaving As CancelEventHandler
+
+        Protected Overrides Function ProcessDataGridViewKey(e As KeyEventArgs) As Boolean
+            Dim byKey As Boolean = _byKey
+            _byKey = True
+            Try
+                Return MyBase.ProcessDataGridViewKey(e)
+            Finally
+                _byKey = byKey
+            End Try
+        End Function
+
+        Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
+            Dim byKey As Boolean = _byKey
+            _byKey = True
+            Try
+                Return MyBase.ProcessDialogKey(keyData)
+            Finally
+                _byKey = byKey
+            End Try
+        End Function
+
+        Protected Overrides Function SetCurrentCellAddressCore(columnIndex As Integer, rowIndex As Integer, setAnchorCellAddress As Boolean, validateCurrentCell As Boolean, throughMouseClick As Boolean) As Boolean
+            If (_byKey OrElse throughMouseClick) AndAlso CurrentCellAddress.Y >= 0 AndAlso rowIndex <> CurrentCellAddress.Y Then
+                Dim e As New CancelEventArgs()
+                RaiseEvent RowLeaving(Me, e)
+                If e.Cancel Then Return False
+            End If
+            Return MyBase.SetCurrentCellAddressCore(columnIndex, rowIndex, setAnchorCellAddress, validateCurrentCell, throughMouseClick)
+        End Function
     End Class
 
     ''' <summary>A footer summary of a column: shown as String.Format(DisplayFormat, value).</summary>
@@ -162,17 +203,22 @@ Namespace DevExpress.XtraGrid.Columns
             End Set
         End Property
 
-        ''' <summary>A lookup here makes the column a drop-down of the lookup's rows.</summary>
+        ''' <summary>A lookup here shows the lookup's text for the value, and a drop-down to edit it.</summary>
         Public Property ColumnEdit As RepositoryItem
             Get
                 Return _columnEdit
             End Get
             Set(value As RepositoryItem)
                 _columnEdit = value
-                Dim lookup As RepositoryItemLookUpEdit = TryCast(value, RepositoryItemLookUpEdit)
-                If lookup IsNot Nothing Then AddHandler lookup.ListChanged, Sub() View?.Rebuild()
+                If Lookup IsNot Nothing Then AddHandler Lookup.ListChanged, Sub() View?.Rebuild()
                 View?.Rebuild()
             End Set
+        End Property
+
+        Friend ReadOnly Property Lookup As RepositoryItemLookUpEdit
+            Get
+                Return TryCast(_columnEdit, RepositoryItemLookUpEdit)
+            End Get
         End Property
 
         Friend ReadOnly Property Editable As Boolean
@@ -181,21 +227,12 @@ Namespace DevExpress.XtraGrid.Columns
             End Get
         End Property
 
-        ''' <summary>The table column for this column; a lookup's values take the bound field's type.</summary>
-        Friend Function CreateTableColumn(boundField As PropertyDescriptor) As DataGridViewColumn
-            Dim column As DataGridViewColumn
-            Dim lookup As RepositoryItemLookUpEdit = TryCast(_columnEdit, RepositoryItemLookUpEdit)
-            If lookup Is Nothing Then
-                column = New DataGridViewTextBoxColumn()
-            Else
-                Dim valueType As Type = If(boundField Is Nothing, GetType(Object), boundField.PropertyType)
-                column = New DataGridViewComboBoxColumn() With {
-                    .DataSource = lookup.GetRows().Select(Function(row) New LookupEntry(lookup.GetText(row), ConvertValue(lookup.GetValue(row), valueType))).ToList(),
-                    .DisplayMember = "Text", .ValueMember = "Value"}
-            End If
-            column.DataPropertyName = FieldName
-            column.HeaderText = If(String.IsNullOrEmpty(_caption), FieldName, _caption)
-            column.ReadOnly = Not Editable
+        Friend Function CreateTableColumn() As DataGridViewColumn
+            Dim column As New DataGridViewTextBoxColumn() With {
+                .DataPropertyName = FieldName,
+                .HeaderText = If(String.IsNullOrEmpty(_caption), FieldName, _caption),
+                .ReadOnly = Not Editable OrElse Lookup IsNot Nothing,
+                .Tag = Me}
             column.DefaultCellStyle.Format = DisplayFormat.FormatString
             If AppearanceCell.TextOptions.HAlignment = HorzAlignment.Far Then column.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight
             If OptionsColumn.FixedWidth Then
@@ -204,30 +241,8 @@ Namespace DevExpress.XtraGrid.Columns
             Else
                 column.FillWeight = Width
             End If
-            column.Tag = Me
             Return column
         End Function
-
-        Private Shared Function ConvertValue(value As Object, valueType As Type) As Object
-            If value Is Nothing OrElse valueType Is GetType(Object) OrElse valueType.IsInstanceOfType(value) Then Return value
-            If TypeOf value Is [Enum] Then value = Convert.ChangeType(value, [Enum].GetUnderlyingType(value.GetType()))
-            Try
-                Return Convert.ChangeType(value, If(Nullable.GetUnderlyingType(valueType), valueType), Globalization.CultureInfo.InvariantCulture)
-            Catch ex As Exception When TypeOf ex Is InvalidCastException OrElse TypeOf ex Is FormatException OrElse TypeOf ex Is OverflowException
-                Return value
-            End Try
-        End Function
-    End Class
-
-    ''' <summary>A row of a lookup column's drop-down.</summary>
-    Friend NotInheritable Class LookupEntry
-        Public Sub New(text As String, value As Object)
-            Me.Text = text
-            Me.Value = value
-        End Sub
-
-        Public ReadOnly Property Text As String
-        Public ReadOnly Property Value As Object
     End Class
 
 End Namespace
@@ -348,10 +363,14 @@ Namespace DevExpress.XtraGrid.Views.Grid
 
         Private Const FooterLineHeight As Integer = 18
 
-        Private WithEvents _table As DataGridView
+        Private WithEvents _table As GridTable
+        Private WithEvents _lookupEditor As LookUpEdit
+        Private _lookupCell As DataGridViewCell
         Private WithEvents _footer As Panel
         Private ReadOnly _menu As New ContextMenuStrip()
         Private _rowModified As Boolean
+        Private _newItem As Object
+        Private _currentRow As Integer = -1
         Private _summariesValid As Boolean
 
         Public Event ValidatingEditor(sender As Object, e As BaseContainerValidateEditorEventArgs)
@@ -395,7 +414,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If _table Is Nothing Then Return New Integer() {}
             Return _table.SelectedCells.Cast(Of DataGridViewCell)().Select(Function(cell) cell.RowIndex).
                 Concat(_table.SelectedRows.Cast(Of DataGridViewRow)().Select(Function(row) row.Index)).
-                Distinct().Where(Function(index) Not _table.Rows(index).IsNewRow).OrderBy(Function(index) index).ToArray()
+                Distinct().OrderBy(Function(index) index).ToArray()
         End Function
 
         ''' <summary>The row's index in the grid control's DataSource list, -1 for none.</summary>
@@ -414,19 +433,18 @@ Namespace DevExpress.XtraGrid.Views.Grid
             If _table Is Nothing OrElse Initializing OrElse GridControl.Initializing Then Return
 
             Dim shown As List(Of GridColumn) = Columns.Where(Function(column) column.Visible).OrderBy(Function(column) column.VisibleIndex).ToList()
-            Dim fields As PropertyDescriptorCollection = ListBindingHelper.GetListItemProperties(GridControl.DataSource)
             _table.DataSource = Nothing
             _table.Columns.Clear()
             _table.AutoGenerateColumns = False
             _table.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill
             _table.MultiSelect = OptionsSelection.MultiSelect
             _table.SelectionMode = If(shown.Any(Function(column) column.Editable), DataGridViewSelectionMode.RowHeaderSelect, DataGridViewSelectionMode.FullRowSelect)
-            _table.AllowUserToAddRows = OptionsView.NewItemRowPosition = NewItemRowPosition.Bottom
+            _table.AllowUserToAddRows = False
             _table.AllowUserToDeleteRows = False
             _table.ColumnHeadersVisible = OptionsView.ShowColumnHeaders
             _table.RowHeadersVisible = OptionsView.ShowIndicator
             For Each column As GridColumn In shown
-                _table.Columns.Add(column.CreateTableColumn(fields?.Find(column.FieldName, True)))
+                _table.Columns.Add(column.CreateTableColumn())
             Next
             _footer.Visible = OptionsView.ShowFooter
             _footer.Height = Columns.Select(Function(column) column.Summary.Count).DefaultIfEmpty(0).Max() * FooterLineHeight + 4
@@ -435,54 +453,180 @@ Namespace DevExpress.XtraGrid.Views.Grid
         End Sub
 
 #Region "Editing"
+        ' Text cells are edited in the table; ValidatingEditor may refuse the value. A modified row
+        ' is checked by ValidateRow before the user leaves it, and kept while it is not valid.
         Private Sub _table_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles _table.CellValidating
-            If Not _table.IsCurrentCellInEditMode Then Return
-            Dim value As Object = e.FormattedValue
-            Dim lookup As DataGridViewComboBoxColumn = TryCast(_table.Columns(e.ColumnIndex), DataGridViewComboBoxColumn)
-            If lookup IsNot Nothing Then
-                value = DirectCast(lookup.DataSource, List(Of LookupEntry)).Where(Function(entry) entry.Text = CStr(e.FormattedValue)).Select(Function(entry) entry.Value).FirstOrDefault()
-            End If
+            If Not _table.IsCurrentCellInEditMode OrElse Convert.ToString(e.FormattedValue) = Convert.ToString(_table.CurrentCell.FormattedValue) Then Return
+            e.Cancel = Not EditorValid(e.RowIndex, e.FormattedValue)
+            If Not e.Cancel Then RowModified()
+        End Sub
+
+        Private Function EditorValid(rowIndex As Integer, value As Object) As Boolean
             Dim args As New BaseContainerValidateEditorEventArgs(value)
             RaiseEvent ValidatingEditor(Me, args)
-            _table.Rows(e.RowIndex).ErrorText = If(args.Valid, String.Empty, args.ErrorText)
-            e.Cancel = Not args.Valid
+            _table.Rows(rowIndex).ErrorText = If(args.Valid, String.Empty, args.ErrorText)
+            Return args.Valid
+        End Function
+
+        Private Sub _table_RowLeaving(sender As Object, e As CancelEventArgs) Handles _table.RowLeaving, _table.Validating
+            e.Cancel = Not RowValid()
         End Sub
 
-        Private Sub _table_RowValidating(sender As Object, e As DataGridViewCellCancelEventArgs) Handles _table.RowValidating
-            Dim row As DataGridViewRow = _table.Rows(e.RowIndex)
-            If Not _rowModified OrElse row.IsNewRow OrElse row.DataBoundItem Is Nothing Then Return
+        Private Function RowValid() As Boolean
+            If _table.IsCurrentCellInEditMode AndAlso Not _table.EndEdit() Then Return False
+            If Not _rowModified OrElse _table.CurrentRow Is Nothing Then Return True
             Dim args As New ValidateRowEventArgs()
             RaiseEvent ValidateRow(Me, args)
-            row.ErrorText = If(args.Valid, String.Empty, args.ErrorText)
-            e.Cancel = Not args.Valid
+            _table.CurrentRow.ErrorText = If(args.Valid, String.Empty, args.ErrorText)
+            If args.Valid Then _rowModified = False
+            Return args.Valid
+        End Function
+
+        ''' <summary>The current row was edited; an added row is kept from now on.</summary>
+        Private Sub RowModified()
+            _rowModified = True
+            _newItem = Nothing
         End Sub
 
-        Private Sub _table_RowValidated(sender As Object, e As DataGridViewCellEventArgs) Handles _table.RowValidated
+        Private Sub _table_CurrentCellChanged(sender As Object, e As EventArgs) Handles _table.CurrentCellChanged
+            Dim row As Integer = If(_table.CurrentCell Is Nothing, -1, _table.CurrentCell.RowIndex)
+            If row = _currentRow Then Return
+            _currentRow = row
+            ' A row added through the add-row line and left untouched is taken out again.
+            Dim item As Object = _newItem
+            _newItem = Nothing
+            If item IsNot Nothing Then _table.BeginInvoke(New Action(Sub() DirectCast(ListBindingHelper.GetList(GridControl.DataSource), IList).Remove(item)))
             _rowModified = False
         End Sub
 
-        Private Sub _table_CellValueChanged(sender As Object, e As DataGridViewCellEventArgs) Handles _table.CellValueChanged
-            If e.RowIndex >= 0 Then _rowModified = True
-            InvalidateSummaries()
-        End Sub
-
-        Private Sub _table_UserAddedRow(sender As Object, e As DataGridViewRowEventArgs) Handles _table.UserAddedRow
-            _rowModified = True
-        End Sub
-
-        ''' <summary>A value outside a lookup's rows shows as empty instead of failing.</summary>
+        ''' <summary>A value the table cannot format shows as empty instead of failing.</summary>
         Private Sub _table_DataError(sender As Object, e As DataGridViewDataErrorEventArgs) Handles _table.DataError
             e.ThrowException = False
         End Sub
 
         Private Sub _table_KeyDown(sender As Object, e As KeyEventArgs) Handles _table.KeyDown
+            If e.KeyCode = Keys.Down AndAlso HasAddRowLine AndAlso _table.CurrentCell IsNot Nothing AndAlso _table.CurrentCell.RowIndex = _table.Rows.Count - 1 Then
+                e.Handled = True
+                AddRow()
+                Return
+            End If
+            If e.KeyCode = Keys.F4 AndAlso _table.CurrentCell IsNot Nothing Then
+                e.Handled = True
+                ShowLookup(_table.CurrentCell)
+                Return
+            End If
             RaiseEvent KeyDown(Me, e)
+        End Sub
+#End Region
+
+#Region "Lookup cells"
+        ' A lookup column shows the text of the lookup row whose value the cell holds; clicking the
+        ' cell (or F4) opens a lookup editor over it, and choosing a row stores that row's value.
+        Private Sub _table_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles _table.CellFormatting
+            Dim lookup As RepositoryItemLookUpEdit = DirectCast(_table.Columns(e.ColumnIndex).Tag, GridColumn).Lookup
+            If lookup Is Nothing Then Return
+            Dim value As Object = e.Value
+            Dim row As Object = lookup.GetRows().FirstOrDefault(Function(item) RepositoryItemLookUpEdit.SameValue(lookup.GetValue(item), value))
+            e.Value = If(row IsNot Nothing, lookup.GetText(row), If(value Is Nothing OrElse TypeOf value Is DBNull, lookup.NullText, value.ToString()))
+            e.FormattingApplied = True
+        End Sub
+
+        Private Sub _table_CellClick(sender As Object, e As DataGridViewCellEventArgs) Handles _table.CellClick
+            If e.RowIndex >= 0 AndAlso e.ColumnIndex >= 0 Then ShowLookup(_table.Rows(e.RowIndex).Cells(e.ColumnIndex))
+        End Sub
+
+        Private Sub ShowLookup(cell As DataGridViewCell)
+            Dim column As GridColumn = DirectCast(_table.Columns(cell.ColumnIndex).Tag, GridColumn)
+            If column.Lookup Is Nothing OrElse Not column.Editable OrElse cell.OwningRow.DataBoundItem Is Nothing Then Return
+            If _lookupEditor Is Nothing Then
+                _lookupEditor = New LookUpEdit() With {.Visible = False}
+                _table.Controls.Add(_lookupEditor)
+            End If
+            _lookupCell = Nothing
+            _lookupEditor.Properties.NullText = column.Lookup.NullText
+            _lookupEditor.Properties.DisplayMember = column.Lookup.DisplayMember
+            _lookupEditor.Properties.ValueMember = column.Lookup.ValueMember
+            _lookupEditor.Properties.DataSource = column.Lookup.DataSource
+            _lookupEditor.EditValue = cell.Value
+            _lookupEditor.Bounds = _table.GetCellDisplayRectangle(cell.ColumnIndex, cell.RowIndex, False)
+            _lookupEditor.Visible = True
+            _lookupEditor.Focus()
+            _lookupCell = cell
+            _lookupEditor.DroppedDown = True
+        End Sub
+
+        Private Sub _lookupEditor_EditValueChanged(sender As Object, e As EventArgs) Handles _lookupEditor.EditValueChanged
+            If _lookupCell Is Nothing OrElse Not EditorValid(_lookupCell.RowIndex, _lookupEditor.EditValue) Then Return
+            Dim item As Object = _lookupCell.OwningRow.DataBoundItem
+            Dim field As PropertyDescriptor = TypeDescriptor.GetProperties(item).Find(_table.Columns(_lookupCell.ColumnIndex).DataPropertyName, True)
+            field.SetValue(item, ConvertValue(_lookupEditor.EditValue, field.PropertyType))
+            RowModified()
+            _table.InvalidateRow(_lookupCell.RowIndex)
+            InvalidateSummaries()
+        End Sub
+
+        Private Sub HideLookup() Handles _lookupEditor.Leave, _table.Scroll
+            If _lookupEditor Is Nothing Then Return
+            _lookupCell = Nothing
+            _lookupEditor.Visible = False
+        End Sub
+
+        ''' <summary>A lookup value in the bound field's type, e.g. Short 3 into a String field as "3".</summary>
+        Private Shared Function ConvertValue(value As Object, valueType As Type) As Object
+            If value Is Nothing OrElse valueType.IsInstanceOfType(value) Then Return value
+            If TypeOf value Is [Enum] Then value = Convert.ChangeType(value, [Enum].GetUnderlyingType(value.GetType()))
+            Return Convert.ChangeType(value, If(Nullable.GetUnderlyingType(valueType), valueType), Globalization.CultureInfo.InvariantCulture)
+        End Function
+#End Region
+
+#Region "Add-row line"
+        ' With NewItemRowPosition.Bottom an empty line marked "*" follows the rows. Clicking it, or
+        ' pressing Down on the last row, adds an item to the bound list (the list's AddingNew supplies
+        ' it) and starts editing it. (The table's own new row is not used: Mono's fails when bound.)
+        Private ReadOnly Property HasAddRowLine As Boolean
+            Get
+                Return OptionsView.NewItemRowPosition = NewItemRowPosition.Bottom AndAlso TypeOf ListBindingHelper.GetList(GridControl.DataSource) Is IBindingList
+            End Get
+        End Property
+
+        Private Function AddRowLineBounds() As Rectangle
+            Dim top As Integer = If(_table.ColumnHeadersVisible, _table.ColumnHeadersHeight, 0) + 1
+            If _table.Rows.Count > 0 Then
+                Dim last As Rectangle = _table.GetRowDisplayRectangle(_table.Rows.Count - 1, False)
+                If last.Height = 0 Then Return Rectangle.Empty
+                top = last.Bottom
+            End If
+            Return New Rectangle(0, top, _table.ClientSize.Width, _table.RowTemplate.Height)
+        End Function
+
+        Private Sub _table_Paint(sender As Object, e As PaintEventArgs) Handles _table.Paint
+            If Not HasAddRowLine Then Return
+            Dim line As Rectangle = AddRowLineBounds()
+            If line.IsEmpty Then Return
+            e.Graphics.DrawLine(SystemPens.ControlDark, line.Left, line.Bottom - 1, line.Right, line.Bottom - 1)
+            TextRenderer.DrawText(e.Graphics, "*", _table.Font, New Rectangle(line.X, line.Y, If(_table.RowHeadersVisible, _table.RowHeadersWidth, 16), line.Height), _table.ForeColor,
+                                  TextFormatFlags.HorizontalCenter Or TextFormatFlags.VerticalCenter)
+        End Sub
+
+        Private Sub _table_MouseDown(sender As Object, e As MouseEventArgs) Handles _table.MouseDown
+            If e.Button = MouseButtons.Left AndAlso HasAddRowLine AndAlso AddRowLineBounds().Contains(e.Location) Then AddRow()
+        End Sub
+
+        Private Sub AddRow()
+            If Not RowValid() OrElse _table.Columns.Count = 0 Then Return
+            Dim item As Object = DirectCast(ListBindingHelper.GetList(GridControl.DataSource), IBindingList).AddNew()
+            Dim last As Integer = _table.Rows.Count - 1
+            If last < 0 OrElse _table.Rows(last).DataBoundItem IsNot item Then Return
+            _table.CurrentCell = _table.Rows(last).Cells(0)
+            _newItem = item
+            _rowModified = False
+            _table.BeginEdit(True)
         End Sub
 #End Region
 
 #Region "Mouse"
         Private Sub _table_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _table.CellMouseDown
-            If e.Button <> MouseButtons.Right OrElse e.RowIndex < 0 OrElse _table.Rows(e.RowIndex).IsNewRow OrElse _table.Columns.Count = 0 Then Return
+            If e.Button <> MouseButtons.Right OrElse e.RowIndex < 0 OrElse _table.Columns.Count = 0 OrElse Not RowValid() Then Return
             _table.CurrentCell = _table.Rows(e.RowIndex).Cells(Math.Max(e.ColumnIndex, 0))
             Dim args As New PopupMenuShowingEventArgs(e.RowIndex)
             RaiseEvent PopupMenuShowing(Me, args)
@@ -495,16 +639,16 @@ Namespace DevExpress.XtraGrid.Views.Grid
         End Sub
 
         Private Sub _table_CellMouseClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _table.CellMouseClick
-            If e.RowIndex >= 0 AndAlso Not _table.Rows(e.RowIndex).IsNewRow Then RaiseEvent RowClick(Me, New RowClickEventArgs(e, 1, e.RowIndex))
+            If e.RowIndex >= 0 Then RaiseEvent RowClick(Me, New RowClickEventArgs(e, 1, e.RowIndex))
         End Sub
 
         Private Sub _table_CellMouseDoubleClick(sender As Object, e As DataGridViewCellMouseEventArgs) Handles _table.CellMouseDoubleClick
-            If e.RowIndex >= 0 AndAlso Not _table.Rows(e.RowIndex).IsNewRow Then RaiseEvent RowClick(Me, New RowClickEventArgs(e, 2, e.RowIndex))
+            If e.RowIndex >= 0 Then RaiseEvent RowClick(Me, New RowClickEventArgs(e, 2, e.RowIndex))
         End Sub
 #End Region
 
 #Region "Footer"
-        Private Sub InvalidateSummaries() Handles _table.DataBindingComplete, _table.RowsAdded, _table.RowsRemoved
+        Private Sub InvalidateSummaries() Handles _table.DataBindingComplete, _table.RowsAdded, _table.RowsRemoved, _table.CellValueChanged
             _summariesValid = False
             _footer?.Invalidate()
         End Sub
