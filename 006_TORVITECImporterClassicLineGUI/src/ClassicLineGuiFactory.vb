@@ -10,7 +10,7 @@ Public Class ClassicLineGuiFactory : Implements IClassicLineGuiFactory
 
     Public ReadOnly Property DevExpressVersion As DevExpressVersion Implements IGuiFactory.DevExpressVersion
         Get
-            Return DevExpressVersion.Version17_2
+            Return DevExpressVersion.DX_17_2_6
         End Get
     End Property
 

@@ -138,17 +138,17 @@ Partial Class SettingsControl
     Private Sub InitControlsAdressen()
         cboAdrMatchcode.InitControl(
             _settingsService.GetComboBoxValues(ExtendedComboBoxType.Adressen_Matchcode, False))
-        cboAdrLand.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Land, False))
-        cboAdrSprache.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Sprache, False))
-        cboAdrGruppe.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.AdressGruppe, True))
+        cboAdrLand.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Laender, False))
+        cboAdrSprache.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Sprachen, False))
+        cboAdrGruppe.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Adressgruppen, True))
 
         ' Mapping grids receive the live collections of _settings together with the service and
         ' the value type they map, so rows edited in a grid are part of what IsDirty and Save see.
-        mgAdrLaender.InitControl(_settings.AdresseSettings.Laender, _settingsService, ComboBoxValueType.Land)
-        mgAdrSprachen.InitControl(_settings.AdresseSettings.Sprachen, _settingsService, ComboBoxValueType.Sprache)
-        mgAdrGruppen.InitControl(_settings.AdresseSettings.Gruppen, _settingsService, ComboBoxValueType.AdressGruppe)
-        mgAdrFormularvarianten.InitControl(_settings.AdresseSettings.Formularvarianten, _settingsService, ComboBoxValueType.Formularvariante)
-        mgAdrZKD.InitControl(_settings.AdresseSettings.Zahlungskonditionen, _settingsService, ComboBoxValueType.ZKD)
+        mgAdrLaender.InitControl(_settings.AdresseSettings.Laender, _settingsService, ComboBoxValueType.Laender)
+        mgAdrSprachen.InitControl(_settings.AdresseSettings.Sprachen, _settingsService, ComboBoxValueType.Sprachen)
+        mgAdrGruppen.InitControl(_settings.AdresseSettings.Gruppen, _settingsService, ComboBoxValueType.Adressgruppen)
+        mgAdrFormularvarianten.InitControl(_settings.AdresseSettings.Formularvarianten, _settingsService, ComboBoxValueType.Formularvarianten)
+        mgAdrZKD.InitControl(_settings.AdresseSettings.Zahlungskonditionen, _settingsService, ComboBoxValueType.Zahlungskonditionen)
     End Sub
 
     Private Sub InitControlsDebitoren()
@@ -157,29 +157,29 @@ Partial Class SettingsControl
         cboDebSepaMandat.InitControl(
             _settingsService.GetComboBoxValues(ExtendedComboBoxType.Debitoren_SepaMandat, False))
         cboDebSammelkonto.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.DebitorSammelkonto, False))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.SammelkontoDeb, False))
         cboDebGruppe.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.DebitorGruppe, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Kundengruppen, True))
         cboDebZKD.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.ZKD, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Zahlungskonditionen, True))
         cboDebFormularvariante.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.Formularvariante, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Formularvarianten, True))
 
         cboDebVertreter.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.DebitorVertreter, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Vertreter, True))
         cboDebTour.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.DebitorTour, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Touren, True))
         cboDebPreisliste.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.DebitorPreisliste, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Preislisten, True))
         cboDebRabattgruppe.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.DebitorRabattgruppe, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Rabattgruppen, True))
 
-        mgDebSammelkonten.InitControl(_settings.DebitorSettings.Sammelkonten, _settingsService, ComboBoxValueType.DebitorSammelkonto)
-        mgDebGruppen.InitControl(_settings.DebitorSettings.Gruppen, _settingsService, ComboBoxValueType.DebitorGruppe)
-        mgDebVertreter.InitControl(_settings.DebitorSettings.Vertreter, _settingsService, ComboBoxValueType.DebitorVertreter)
-        mgDebTouren.InitControl(_settings.DebitorSettings.Touren, _settingsService, ComboBoxValueType.DebitorTour)
-        mgDebPreislisten.InitControl(_settings.DebitorSettings.Preislisten, _settingsService, ComboBoxValueType.DebitorPreisliste)
-        mgDebRabattgruppen.InitControl(_settings.DebitorSettings.Rabattgruppen, _settingsService, ComboBoxValueType.DebitorRabattgruppe)
+        mgDebSammelkonten.InitControl(_settings.DebitorSettings.Sammelkonten, _settingsService, ComboBoxValueType.SammelkontoDeb)
+        mgDebGruppen.InitControl(_settings.DebitorSettings.Gruppen, _settingsService, ComboBoxValueType.Kundengruppen)
+        mgDebVertreter.InitControl(_settings.DebitorSettings.Vertreter, _settingsService, ComboBoxValueType.Vertreter)
+        mgDebTouren.InitControl(_settings.DebitorSettings.Touren, _settingsService, ComboBoxValueType.Touren)
+        mgDebPreislisten.InitControl(_settings.DebitorSettings.Preislisten, _settingsService, ComboBoxValueType.Preislisten)
+        mgDebRabattgruppen.InitControl(_settings.DebitorSettings.Rabattgruppen, _settingsService, ComboBoxValueType.Rabattgruppen)
 
     End Sub
 
@@ -187,32 +187,32 @@ Partial Class SettingsControl
         cboKredMatchcode.InitControl(
             _settingsService.GetComboBoxValues(ExtendedComboBoxType.Kreditoren_Matchcode, False))
         cboKredSammelkonto.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.KreditorSammelkonto, False))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.SammelkontoKred, False))
         cboKredGruppe.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.KreditorGruppe, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Lieferantengruppen, True))
         cboKredZKD.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.ZKD, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Zahlungskonditionen, True))
         cboKredFormularvariante.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.Formularvariante, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Formularvarianten, True))
 
-        mgKredSammelkonten.InitControl(_settings.KreditorSettings.Sammelkonten, _settingsService, ComboBoxValueType.KreditorSammelkonto)
-        mgKredGruppen.InitControl(_settings.KreditorSettings.Gruppen, _settingsService, ComboBoxValueType.KreditorGruppe)
+        mgKredSammelkonten.InitControl(_settings.KreditorSettings.Sammelkonten, _settingsService, ComboBoxValueType.SammelkontoKred)
+        mgKredGruppen.InitControl(_settings.KreditorSettings.Gruppen, _settingsService, ComboBoxValueType.Lieferantengruppen)
     End Sub
 
     Private Sub InitControlsKst()
         cboKstDefaultGruppe.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.KstGruppen, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Kostenstellengruppen, True))
     End Sub
 
     Private Sub InitControlsKtr()
         cboKtrDefaultGruppe.InitControl(
-            _settingsService.GetComboBoxValues(ComboBoxValueType.KtrGruppen, True))
+            _settingsService.GetComboBoxValues(ComboBoxValueType.Kostentraegergruppen, True))
     End Sub
 
     Private Sub InitControlsBuchung()
-        mgBuchungSC.InitControl(_settings.BuchungSettings.Steuercodes, _settingsService, ComboBoxValueType.Steuercode)
-        mgBuchungEinmalDeb.InitControl(_settings.BuchungSettings.Einmaldebitoren, _settingsService, ComboBoxValueType.Einmaldebitor)
-        mgBuchungEinmalKred.InitControl(_settings.BuchungSettings.Einmalkreditoren, _settingsService, ComboBoxValueType.Einmalkreditor)
+        mgBuchungSC.InitControl(_settings.BuchungSettings.Steuercodes, _settingsService, ComboBoxValueType.Steuercodes)
+        mgBuchungEinmalDeb.InitControl(_settings.BuchungSettings.Einmaldebitoren, _settingsService, ComboBoxValueType.Einmaldebitoren)
+        mgBuchungEinmalKred.InitControl(_settings.BuchungSettings.Einmalkreditoren, _settingsService, ComboBoxValueType.Einmalkreditoren)
         mgBuchungMahnstufen.InitControl(_settings.BuchungSettings.Mahnstufen, _settingsService, ComboBoxValueType.Mahnstufen)
 
         cboBuchungVerwendungszweck.InitControl(

@@ -28,7 +28,7 @@ Public Class FormController
 #Region "DevExpress Version"
     Public ReadOnly Property DevExpressVersion As DevExpressVersion Implements IFormController.DevExpressVersion
         Get
-            Return Logic.DevExpressVersion.Version_172
+            Return Logic.DevExpressVersion.DX_17_2_6
         End Get
     End Property
 #End Region
@@ -48,15 +48,15 @@ Public Class FormController
     End Sub
 
     Public Sub OpenStammdatenimportRewe() Implements IFormController.OpenStammdatenimportRewe
-        OpenWizardForm(IWizard.DataType.Stammdaten_Rewe)
+        OpenWizardForm(IWizard.DataType.StammdatenRewe)
     End Sub
 
     Public Sub OpenStammdatenimportWawi() Implements IFormController.OpenStammdatenimportWawi
-        OpenWizardForm(IWizard.DataType.Stammdaten_Wawi)
+        OpenWizardForm(IWizard.DataType.StammdatenWawi)
     End Sub
 
     Public Sub OpenBuchungsimport() Implements IFormController.OpenBuchungsimport
-        OpenWizardForm(IWizard.DataType.Buchungen)
+        OpenWizardForm(IWizard.DataType.Buchungsdaten)
     End Sub
 #End Region
 #Region "Internal Functions"
@@ -70,11 +70,11 @@ Public Class FormController
             Else
                 Dim wizard As TORVITEC.Importer.GUI.Controls.Wizard
                 Select Case type
-                    Case IWizard.DataType.Stammdaten_Rewe
+                    Case IWizard.DataType.StammdatenRewe
                         wizard = TORVITEC.Importer.GUI.Controls.Wizard.GetWizardForStammdatenRewe()
-                    Case IWizard.DataType.Stammdaten_Wawi
+                    Case IWizard.DataType.StammdatenWawi
                         wizard = TORVITEC.Importer.GUI.Controls.Wizard.GetWizardForStammdatenWawi()
-                    Case IWizard.DataType.Buchungen
+                    Case IWizard.DataType.Buchungsdaten
                         wizard = New TORVITEC.Importer.GUI.Controls.WizardBuchungsimport()
                     Case Else
                         ' This is caught below and shown as a message box, so callers never see

@@ -162,6 +162,7 @@ Public Class SageImporter
         _kstKtrService = New Rewe.KstKtrService(_helper)
         _sachkontoService = New Rewe.SachkontoService(_helper)
         _buchungenService = New Rewe.BuchungService(_helper)
+        _bankverbindungService = New Sys.BankverbindungService(_helper)
     End Sub
 
     Public Sub BeginnMainDeviceTransaction() Implements ISageImporter.BeginnMainDeviceTransaction
@@ -189,6 +190,8 @@ Public Class SageImporter
                 _adresseService.Save(list.Cast(Of Sys.Entities.IAdresse))
             ElseIf list.All(Function(e) TypeOf e Is Sys.Entities.IKontokorrentShared) Then
                 _kontokorrentService.Save(list.Cast(Of Sys.Entities.IKontokorrentShared))
+            ElseIf list.All(Function(e) TypeOf e Is Sys.Entities.IBankverbindungShared) Then
+                _bankverbindungService.Save(list.Cast(Of Sys.Entities.IBankverbindungShared))
             ElseIf list.All(Function(e) TypeOf e Is Rewe.Entities.IKstKtr) Then
                 _kstKtrService.Save(list.Cast(Of Rewe.Entities.IKstKtr))
             ElseIf list.All(Function(e) TypeOf e Is Rewe.Entities.ISachkonto) Then

@@ -50,18 +50,22 @@ Public Class Mask
     ''' <summary>
     ''' The next number after the highest of the given numbers that starts with the initial (without
     ''' its '*'; an empty initial is the preset for new entities): the initial, then the places left
-    ''' counted up from 1. Nothing when the places are used up.
+    ''' counted up from 1. An initial as long as a whole number is that number. Nothing when the places
+    ''' are used up.
     ''' </summary>
     Public Function GetNextNumber(ByVal initial As String, ByVal numbers As IEnumerable(Of String)) As String
         Dim prefix = If(initial, String.Empty).TrimEnd("*"c).ToUpper
         If prefix.Length = 0 Then prefix = PresetNewEntity
         Dim places = Lenght - prefix.Length
-        If places <= 0 Then Return Nothing
+        If places < 0 Then Return Nothing
 
-        Dim highest = numbers.Where(Function(n) n IsNot Nothing AndAlso n.Length = Lenght AndAlso n.ToUpper.StartsWith(prefix)).
-                              Select(Function(n) n.Substring(prefix.Length)).Where(Function(n) n.All(AddressOf Char.IsDigit)).
-                              Select(Function(n) Long.Parse(n)).DefaultIfEmpty(0).Max
-        Dim nextNumber = prefix & (highest + 1).ToString.PadLeft(places, "0"c)
+        Dim nextNumber = prefix
+        If places > 0 Then
+            Dim highest = numbers.Where(Function(n) n IsNot Nothing AndAlso n.Length = Lenght AndAlso n.ToUpper.StartsWith(prefix)).
+                                  Select(Function(n) n.Substring(prefix.Length)).Where(Function(n) n.All(AddressOf Char.IsDigit)).
+                                  Select(Function(n) Long.Parse(n)).DefaultIfEmpty(0).Max
+            nextNumber = prefix & (highest + 1).ToString.PadLeft(places, "0"c)
+        End If
         Dim isValid As Boolean
         Format(nextNumber, False, isValid)
         Return If(isValid, nextNumber, Nothing)

@@ -146,6 +146,19 @@ Public Class RepositoryHelper
         If _reservedNumbers.ContainsKey(key) Then _reservedNumbers(key).Remove(number)
     End Sub
 
+    Private ReadOnly _lastIds As New Dictionary(Of String, Integer)
+
+    ''' <summary>
+    ''' The next ID of the company in the table (column ID), above those handed out before, so new
+    ''' entities that are not saved yet never get the same.
+    ''' </summary>
+    Public Function ReserveNextId(ByVal table As String) As Integer
+        Dim last = CInt(If(GetValue($"SELECT MAX(ID) FROM {table} WHERE Mandant = @p0", MandantId), 0))
+        If _lastIds.ContainsKey(table) Then last = Math.Max(last, _lastIds(table))
+        _lastIds(table) = last + 1
+        Return last + 1
+    End Function
+
 End Class
 
 ''' <summary>

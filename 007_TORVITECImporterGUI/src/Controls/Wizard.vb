@@ -24,7 +24,7 @@ Public Class Wizard
     ''' Erzeugt ein UserControl für den Import und setzt alle nötigen Konfigurationen.
     ''' </summary>
     Public Shared Function GetWizardForStammdatenRewe() As Wizard
-        Dim view As Wizard = New Wizard() With {._type = IWizard.DataType.Stammdaten_REWE}
+        Dim view As Wizard = New Wizard() With {._type = IWizard.DataType.StammdatenRewe}
         Return view
     End Function
 
@@ -32,7 +32,7 @@ Public Class Wizard
     ''' Erzeugt ein UserControl für den Import und setzt alle nötigen Konfigurationen.
     ''' </summary>
     Public Shared Function GetWizardForStammdatenWawi() As Wizard
-        Dim view As Wizard = New Wizard() With {._type = IWizard.DataType.Stammdaten_WAWI}
+        Dim view As Wizard = New Wizard() With {._type = IWizard.DataType.StammdatenWawi}
         Return view
     End Function
 
@@ -77,10 +77,10 @@ Public Class Wizard
         Dim availableWizards As New List(Of IWizard)
         For Each wizard As IWizard In formats
             wizard.Init(_sageImporter, _type)
-            ' Formats whose licence result is Invalid are dropped entirely; they neither request a
+            ' Formats whose licence result is IsNotLicensed are dropped entirely; they neither request a
             ' database update nor appear in the format list.
-            If wizard.LicenseInfo.License <> LicenseResult.Invalid Then
-                If wizard.IsUpdateRequired = Updater.UpdateRequiredEnum.Yes Then
+            If wizard.LicenseInfo.License <> LicenseResult.IsNotLicensed Then
+                If wizard.IsUpdateRequired = Core.Updater.Updater.UpdateRequiredEnum.DatabaseUpdateRequired Then
                     ' Several formats can share one update module, so the module name keeps each
                     ' module in the list once and the database updater runs it only once.
                     If Not updaterNames.Contains(wizard.UpdateModule.ModulName) Then
@@ -119,7 +119,7 @@ Public Class Wizard
                 For Each wizard As IWizard In availableWizards
                     ' The value is read again after the update attempt rather than taken from the
                     ' earlier loop.
-                    If wizard.IsUpdateRequired = Updater.UpdateRequiredEnum.Yes Then
+                    If wizard.IsUpdateRequired = Core.Updater.Updater.UpdateRequiredEnum.DatabaseUpdateRequired Then
                         notAvtualisedWizards.Add(wizard.Name)
                     Else
                         noUpdateWizards.Add(wizard)
@@ -347,7 +347,7 @@ Public Class Wizard
 
     Protected Overridable Function ImportData() As IProtokollControl
         Select Case _type
-            Case IWizard.DataType.Stammdaten_REWE, IWizard.DataType.Stammdaten_WAWI
+            Case IWizard.DataType.StammdatenRewe, IWizard.DataType.StammdatenWawi
                 Return _currentWizard.ImportStammdaten(txtFile.Text)
             Case Else
                 ' For any other data type, ImportProtokoll stays Nothing after this call.

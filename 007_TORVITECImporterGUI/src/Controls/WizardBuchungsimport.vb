@@ -10,7 +10,7 @@ Public Class WizardBuchungsimport
     Public Sub New()
         InitializeComponent()
 
-        _type = IWizard.DataType.Buchung
+        _type = IWizard.DataType.Buchungsdaten
     End Sub
 
     ''' <summary>

@@ -282,6 +282,12 @@ Public MustInherit Class BankverbindungSharedBase
         End Get
     End Property
 
+    Protected Overrides Function GetIgnoredFieldList() As List(Of String)
+        Dim ret = MyBase.GetIgnoredFieldList
+        ret.Add(NameOf(IsBaseDirty))
+        Return ret
+    End Function
+
     ''' <summary>
     ''' A changed mandate list makes the whole account dirty.
     ''' </summary>

@@ -118,6 +118,10 @@ Public MustInherit Class SepaMandatVerwendungBase
    End Function
 
 
+   Public Function GetAllSqlFieldValues() As IEnumerable(Of PropertyValue)
+      Return New List(Of PropertyValue)(Me.GetAllSqlFields)
+   End Function
+
    Public Function GetChangedSqlFieldValues() As IEnumerable(Of PropertyValue)
       Dim retVal As New List(Of PropertyValue)
       retVal.AddRange(Me.GetChangedSqlFields)

@@ -1,0 +1,276 @@
+<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("TORVITECTests")>
+
+''' <summary>
+''' The ClassicLine format: master data of accounting from a ClassicLine file (see the README for the
+''' file format). Its controls come from the GUI assembly beside this one.
+''' </summary>
+Public Class ClassicLineWizard
+    Inherits WizardBase
+
+    Private Const GUI_ASSEMBLY As String = "TORVITECImporterClassicLineGUI.dll"
+
+    Private _guiFactory As IClassicLineGuiFactory
+
+    ''' <summary>
+    ''' The log of the last master-data import (also when no GUI assembly shows it).
+    ''' </summary>
+    Friend ReadOnly Property StammdatenProtokoll As New List(Of StammdatenimportProtokoll)
+
+    Public Overrides ReadOnly Property Name As String
+        Get
+            Return "ClassicLine"
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property HasSettings As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' A new settings control on each call, on the settings of the company.
+    ''' </summary>
+    Public Overrides ReadOnly Property SettingsControl As ISettingsControl
+        Get
+            If GuiFactory Is Nothing Then Throw New Exception($"Die Oberfläche des Formats {Name} ({GUI_ASSEMBLY}) wurde nicht gefunden.")
+            Return GuiFactory.GetNewSettingsControl(New SettingsService(_sageImporter), _type)
+        End Get
+    End Property
+
+    Public Overrides ReadOnly Property OpenFileDialogFilter As String
+        Get
+            Return "ClassicLine-Dateien (*.txt;*.csv)|*.txt;*.csv|Alle Dateien (*.*)|*.*"
+        End Get
+    End Property
+
+    Protected Overrides ReadOnly Property HasDemoMode As Boolean
+        Get
+            Return True
+        End Get
+    End Property
+
+    Protected Overrides Function GetDerivedUpdateModule() As Core.Updater.Interfaces.IUpdate
+        Return New ClassicLineUpdate()
+    End Function
+
+    Public Overrides Function SupportsDataType(ByVal type As IWizard.DataType) As Boolean
+        Return type = IWizard.DataType.StammdatenRewe
+    End Function
+
+    ''' <summary>
+    ''' The factory of the GUI assembly beside this one whose DevExpress version is the importer's;
+    ''' Nothing when there is none.
+    ''' </summary>
+    Private ReadOnly Property GuiFactory As IClassicLineGuiFactory
+        Get
+            If _guiFactory Is Nothing Then
+                Dim file = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ClassicLineWizard).Assembly.Location), GUI_ASSEMBLY)
+                If Not IO.File.Exists(file) Then Return Nothing
+                _guiFactory = Reflection.Assembly.LoadFrom(file).GetTypes().
+                    Where(Function(t) GetType(IClassicLineGuiFactory).IsAssignableFrom(t) AndAlso Not t.IsAbstract).
+                    Select(Function(t) CType(Activator.CreateInstance(t), IClassicLineGuiFactory)).
+                    FirstOrDefault(Function(f) f.DevExpressVersion = _sageImporter.DevExpressVersion)
+            End If
+            Return _guiFactory
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Imports each record of the file in a transaction of its own and logs its outcome; under the
+    ''' demo licence at most LicenseInfo.MaxDatensaetze records are imported or updated.
+    ''' </summary>
+    Public Overrides Function ImportStammdatenIntoSage(ByVal fileName As String) As IProtokollControl
+        Dim settings As ISettings = New SettingsService(_sageImporter).GetSettings()
+        Dim lines As String() = IO.File.ReadAllLines(fileName, Text.Encoding.UTF8)
+        Dim saved As Integer = 0
+        StammdatenProtokoll.Clear()
+
+        RaiseMeterInitEvent(Me, New MeterInitEventArgs(lines.Length))
+        Try
+            For index As Integer = 0 To lines.Length - 1
+                RaiseMeterUpdateEvent(Me, New MeterUpdateEventArgs(index + 1, lines.Length))
+                If String.IsNullOrWhiteSpace(lines(index)) Then Continue For
+
+                Dim fields As String() = lines(index).Split(";"c).Select(Function(f) f.Trim).ToArray
+                Dim eintrag As New StammdatenimportProtokoll With {.Index = index + 1, .Satzart = CShort(If(IsNumeric(fields(0)), Val(fields(0)), 0)),
+                                                                   .Kontonummer = Feld(fields, 1), .Bezeichnung = Feld(fields, 2)}
+                If saved >= LicenseInfo.MaxDatensaetze Then
+                    eintrag.Status = 1
+                    eintrag.Message = $"Demoversion: es werden höchstens {LicenseInfo.MaxDatensaetze} Datensätze importiert."
+                Else
+                    _sageImporter.BeginnMainDeviceTransaction()
+                    Try
+                        ImportDatensatz(fields, settings, eintrag)
+                        _sageImporter.CommitMainDeviceTransaction()
+                        If eintrag.Status >= 2 Then saved += 1
+                    Catch ex As Exception
+                        _sageImporter.RollbackMainDeviceTransaction()
+                        eintrag.Status = 0
+                        eintrag.Message = ex.Message
+                        eintrag.ImportedID = Nothing
+                    End Try
+                End If
+                StammdatenProtokoll.Add(eintrag)
+            Next
+        Finally
+            RaiseMeterRemoveEvent(Me, EventArgs.Empty)
+        End Try
+
+        HandleFile(fileName, settings.DiverseSettings)
+        Return GuiFactory?.GetNewStammdatenimportProtokollControl(StammdatenProtokoll)
+    End Function
+
+    Public Overrides Function ImportBuchungenIntoSage(ByVal fileName As String, ByVal sitzung As String, ByVal periode As Integer, ByVal datum As Date, ByVal journal As Short, ByVal sofortVerarbeiten As Boolean) As IProtokollControl
+        Throw New NotSupportedException("Der Buchungsimport des Formats ClassicLine ist noch nicht verfügbar.")
+    End Function
+
+    Private Shared Function Feld(ByVal fields As String(), ByVal index As Integer) As String
+        Return If(index < fields.Length, fields(index), String.Empty)
+    End Function
+
+    ''' <summary>
+    ''' The target value of the file's value in the mapping list; the default when the list has none.
+    ''' </summary>
+    Private Shared Function Map(ByVal list As IMappingValueList, ByVal value As String, ByVal defaultValue As String) As String
+        If Not String.IsNullOrEmpty(value) AndAlso list.Contains(value) Then Return list.GetMappedValue(value)
+        Return defaultValue
+    End Function
+
+    Private Sub ImportDatensatz(ByVal fields As String(), ByVal settings As ISettings, ByVal eintrag As StammdatenimportProtokoll)
+        Select Case eintrag.Satzart
+            Case 1, 2
+                ImportKontokorrent(fields, settings, eintrag)
+            Case 4, 5
+                ImportKstKtr(fields, If(eintrag.Satzart = 4, settings.KstSettings, settings.KtrSettings), eintrag)
+            Case Else
+                Throw New Exception($"Unbekannte Satzart '{fields(0)}'.")
+        End Select
+    End Sub
+
+    ''' <summary>
+    ''' A debtor (record type 1) or creditor (2) with its address; a debtor's bank account too.
+    ''' </summary>
+    Private Sub ImportKontokorrent(ByVal fields As String(), ByVal settings As ISettings, ByVal eintrag As StammdatenimportProtokoll)
+        Dim isDebitor As Boolean = eintrag.Satzart = 1
+        Dim deb = settings.DebitorSettings, kred = settings.KreditorSettings, adr = settings.AdresseSettings
+        Dim useClKonto As Boolean = If(isDebitor, deb.UseClKontoForSage, kred.UseClKontoForSage)
+        Dim service = _sageImporter.KontokorrentService
+
+        Dim konto As IKontokorrentShared = Nothing
+        If useClKonto Then konto = If(isDebitor, service.GetDebitor(eintrag.Kontonummer), service.GetKreditor(eintrag.Kontonummer))
+        eintrag.Command = If(isDebitor, ExecuteCommand.OpenDebitor, ExecuteCommand.OpenKreditor)
+        If konto IsNot Nothing AndAlso Not If(isDebitor, deb.UpdateIfExists, kred.UpdateIfExists) Then
+            SetOutcome(eintrag, 1, konto.KtoId)
+            Return
+        End If
+
+        Dim isNew As Boolean = konto Is Nothing
+        Dim adresse As IAdresse = If(isNew, _sageImporter.AdresseService.GetNewAdresse(), _sageImporter.AdresseService.GetAdresse(konto.AdresseId))
+        If isNew OrElse adr.UpdateIfExists Then
+            adresse.Name1 = Feld(fields, 2)
+            adresse.Name2 = Feld(fields, 3)
+            adresse.LieferStrasse = Feld(fields, 4)
+            adresse.LieferPLZ = Feld(fields, 5)
+            adresse.LieferOrt = Feld(fields, 6)
+            adresse.LieferLand = Map(adr.Laender, Feld(fields, 7), adr.DefaultLand)
+            adresse.Sprache = Map(adr.Sprachen, Feld(fields, 8), adr.DefaultSprache)
+            adresse.GruppeId = Map(adr.Gruppen, Feld(fields, 9), adr.DefaultGruppe)
+            If adr.MatchcodeMode = 1 Then adresse.Matchcode = adresse.Name1 Else adresse.UpdateMatchcode()
+            _sageImporter.AdresseService.Save(adresse)
+        End If
+
+        If isNew Then
+            Dim nummer As String = If(useClKonto, eintrag.Kontonummer, If(isDebitor, deb.InitialPraefix, kred.InitialPraefix))
+            konto = If(isDebitor, service.GetNewDebitor(nummer, adresse.AdresseId), service.GetNewKreditor(nummer, adresse.AdresseId))
+        End If
+        konto.Matchcode = If(If(isDebitor, deb.MatchcodeMode, kred.MatchcodeMode) = 1, adresse.Name1, adresse.Matchcode)
+        konto.GruppeId = Map(If(isDebitor, deb.Gruppen, kred.Gruppen), Feld(fields, 9), If(isDebitor, deb.DefaultGruppe, kred.DefaultGruppe))
+        Dim zkd As String = Map(adr.Zahlungskonditionen, Feld(fields, 10), If(isDebitor, deb.DefaultZKD, kred.DefaultZKD))
+        If Not String.IsNullOrEmpty(zkd) Then konto.ZKD.SetZKD(zkd)
+        konto.Formularvariante = Map(adr.Formularvarianten, Feld(fields, 11), If(isDebitor, deb.DefaultFormularvariante, kred.DefaultFormularvariante))
+        konto.Sammelkonto = CShort(Val(Map(If(isDebitor, deb.Sammelkonten, kred.Sammelkonten), Feld(fields, 12), CStr(If(isDebitor, deb.DefaultSammelkonto, kred.DefaultSammelkonto)))))
+        If isDebitor Then
+            Dim debitor = CType(konto, IKontokorrentDebitor)
+            debitor.VertreterId = Map(deb.Vertreter, Feld(fields, 13), deb.DefaultVertreter)
+            debitor.Tour = Map(deb.Touren, Feld(fields, 14), deb.DefaultTour)
+            debitor.PreislisteId = CInt(Val(Map(deb.Preislisten, Feld(fields, 15), deb.DefaultPreisliste)))
+            debitor.RabattgruppeId = Map(deb.Rabattgruppen, Feld(fields, 16), deb.DefaultRabattgruppe)
+        End If
+        service.Save(konto)
+
+        Dim iban As String = Feld(fields, 17).Replace(" ", String.Empty)
+        If isDebitor AndAlso iban.Length > 0 Then SaveBankverbindung(konto, iban, Feld(fields, 18), deb.SepaMandatMode)
+        SetOutcome(eintrag, If(isNew, 3S, 2S), konto.KtoId)
+    End Sub
+
+    ''' <summary>
+    ''' The debtor's bank account, unless the address has one with the IBAN already; with it a SEPA
+    ''' mandate (reference: the account number) by SepaMandatMode.
+    ''' </summary>
+    Private Sub SaveBankverbindung(ByVal konto As IKontokorrentShared, ByVal iban As String, ByVal bic As String, ByVal sepaMandatMode As Short)
+        Dim service = _sageImporter.BankverbindungService
+        If service.GetBankverbindungList(konto.AdresseId).Any(Function(b) String.Equals(b.IBAN, iban, StringComparison.OrdinalIgnoreCase)) Then Return
+
+        Dim bank = service.GetNewBankverbindung(konto, iban)
+        bank.BicSwift = bic
+        If sepaMandatMode > 0 Then
+            bank.IsLastschrift = True
+            Dim mandat = bank.AddOrGetSepaMandat(konto.KtoId)
+            mandat.MandatsTyp = MandatsTyp.Dauermandat
+            mandat.LastschriftTyp = CType(sepaMandatMode - 1, LastschriftTyp)
+        End If
+        service.Save(bank)
+    End Sub
+
+    ''' <summary>
+    ''' A cost centre (record type 4) or cost unit (5).
+    ''' </summary>
+    Private Sub ImportKstKtr(ByVal fields As String(), ByVal settings As KstKtrSettings, ByVal eintrag As StammdatenimportProtokoll)
+        Dim isKst As Boolean = eintrag.Satzart = 4
+        Dim service = _sageImporter.KstKtrService
+        eintrag.Command = If(isKst, ExecuteCommand.OpenKostenstelle, ExecuteCommand.OpenKostentraeger)
+
+        Dim kstKtr As IKstKtr = Nothing
+        If settings.UseClKontoForSage Then kstKtr = If(isKst, service.GetKostenstelle(eintrag.Kontonummer), service.GetKostentraeger(eintrag.Kontonummer))
+        If kstKtr IsNot Nothing AndAlso Not settings.UpdateIfExists Then
+            SetOutcome(eintrag, 1, kstKtr.KstStelleId)
+            Return
+        End If
+
+        Dim isNew As Boolean = kstKtr Is Nothing
+        If isNew Then
+            Dim nummer As String = If(settings.UseClKontoForSage, eintrag.Kontonummer, settings.InitialPraefix)
+            kstKtr = If(isKst, service.GetNewKostenstelle(nummer), service.GetNewKostentraeger(nummer))
+        End If
+        kstKtr.Bezeichnung = Feld(fields, 2)
+        kstKtr.GruppeId = Map(settings.Gruppen, Feld(fields, 3), settings.DefaultGruppe)
+        service.Save(kstKtr)
+        SetOutcome(eintrag, If(isNew, 3S, 2S), kstKtr.KstStelleId)
+    End Sub
+
+    Private Shared Sub SetOutcome(ByVal eintrag As StammdatenimportProtokoll, ByVal status As Short, ByVal id As String)
+        eintrag.Status = status
+        eintrag.Kontonummer = id
+        eintrag.ImportedID = id
+        eintrag.Message = {"", "Bereits vorhanden, nicht aktualisiert.", "Aktualisiert.", "Importiert."}(status)
+    End Sub
+
+    ''' <summary>
+    ''' Keeps, moves or deletes the file by FileHandler; a failure is shown, the import stays.
+    ''' </summary>
+    Private Sub HandleFile(ByVal fileName As String, ByVal settings As DiverseSettings)
+        Try
+            Select Case settings.FileHandler
+                Case 1
+                    IO.File.Move(fileName, IO.Path.Combine(settings.TargetFolder, IO.Path.GetFileName(fileName)))
+                Case 2
+                    IO.File.Delete(fileName)
+            End Select
+        Catch ex As Exception
+            RaiseShowMessageBoxEvent(Me, New MessageBoxEventArgs With {.Message = $"Die Datei '{fileName}' konnte nicht verschoben oder gelöscht werden: {ex.Message}",
+                                                                      .Caption = Name, .Buttons = MessageBoxButtons.OK, .Icon = MessageBoxIcon.Warning})
+        End Try
+    End Sub
+
+End Class

@@ -1,0 +1,131 @@
+''' <summary>
+''' The ClassicLine format through its wizard's import on a fresh company database whose format tables
+''' the format's update module has created; the settings are saved through the settings service first.
+''' </summary>
+Public Class ClassicLineTests
+    Implements IDisposable
+
+    Private ReadOnly _company As New TestCompany
+    Private ReadOnly _wizard As New Importer.ClassicLine.Logic.ClassicLineWizard
+    Private ReadOnly _file As String = IO.Path.GetTempFileName()
+    Private ReadOnly _sample As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ClassicLine", "Stammdaten.txt")
+
+    Public Sub New()
+        _wizard.Init(_company.Importer, IWizard.DataType.StammdatenRewe)
+        Call New Updater(CType(_company.Importer.DBConnection, MsSqlConnection), _wizard.UpdateModule).UpdateDB()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _company.Dispose()
+        IO.File.Delete(_file)
+    End Sub
+
+    Private Sub SaveSettings(change As Action(Of Importer.ClassicLine.Logic.Settings.ISettings))
+        Dim service As New Importer.ClassicLine.Logic.Settings.SettingsService(_company.Importer)
+        Dim settings = service.GetSettings()
+        change(settings)
+        service.Save(settings)
+    End Sub
+
+    Private Shared Sub AddMapping(list As IMappingValueList, externalValue As String, targetValue As String)
+        Dim item = list.GetNewItem()
+        item.ExternalValue = externalValue
+        item.TargetValue = targetValue
+        CType(list, ICollection(Of IMappingValue)).Add(item)
+    End Sub
+
+    ''' <summary>The log of the import of the lines as "record type, status, imported id".</summary>
+    Private Function Import(ParamArray lines As String()) As String()
+        IO.File.WriteAllLines(_file, lines)
+        Assert.Null(_wizard.ImportStammdaten(_file))
+        Return _wizard.StammdatenProtokoll.Select(Function(e) $"{e.Satzart} {e.Status} {e.ImportedID}").ToArray()
+    End Function
+
+    <Fact>
+    Public Sub SampleFileIsImportedByTheDefaultSettings()
+        Assert.Equal(Updater.UpdateRequiredEnum.NoUpdateRequired, New Updater(CType(_company.Importer.DBConnection, MsSqlConnection), _wizard.UpdateModule).IsUpdateRequired)
+
+        Dim log = Import(IO.File.ReadAllLines(_sample))
+
+        Assert.Equal({"1 3 D900002", "1 3 D900003", "2 3 K900002", "4 3 T9001", "5 3 R2001", "9 0 "}, log)
+        Assert.Equal("Unbekannte Satzart '9'.", _wizard.StammdatenProtokoll.Last.Message)
+        Dim debitor = _company.Importer.KontokorrentService.GetDebitor("D900002")
+        Assert.Equal({"Bäckerei Korn, Bremen", "Mühlenweg 3"}, {debitor.Matchcode, _company.Importer.AdresseService.GetAdresse(debitor.AdresseId).LieferStrasse})
+        Assert.Equal("Messeprojekt", _company.Importer.KstKtrService.GetKostentraeger("R2001").Bezeichnung)
+        Assert.True(IO.File.Exists(_file))
+    End Sub
+
+    <Fact>
+    Public Sub ValuesAreMappedOrDefaultedAndNumbersAreTheFilesOrDrawnFromTheInitial()
+        Dim folder = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), IO.Path.GetRandomFileName())).FullName
+        SaveSettings(Sub(s)
+                         AddMapping(s.AdresseSettings.Laender, "DE", "D")
+                         s.AdresseSettings.DefaultLand = "A"
+                         AddMapping(s.DebitorSettings.Gruppen, "10", "HANDEL")
+                         s.DebitorSettings.DefaultGruppe = "ENDK"
+                         s.DebitorSettings.UseClKontoForSage = True
+                         s.KreditorSettings.InitialPraefix = "K5*"
+                         s.DiverseSettings.FileHandler = 1
+                         s.DiverseSettings.TargetFolder = folder
+                     End Sub)
+        IO.File.Copy(_sample, _file, True)
+
+        Assert.Null(_wizard.ImportStammdaten(_file))
+
+        Assert.Equal({"D200001", "D200002", "K500001"}, _wizard.StammdatenProtokoll.Take(3).Select(Function(e) e.ImportedID))
+        Dim konten = _company.Importer.KontokorrentService
+        Dim adressen = _company.Importer.AdresseService
+        Assert.Equal({"D HANDEL", "A ENDK"}, {"D200001", "D200002"}.Select(Function(k) $"{adressen.GetAdresse(konten.GetDebitor(k).AdresseId).LieferLand} {konten.GetDebitor(k).GruppeId}"))
+        Assert.False(IO.File.Exists(_file))
+        Assert.True(IO.File.Exists(IO.Path.Combine(folder, IO.Path.GetFileName(_file))))
+        IO.Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub AnExistingRecordIsUpdatedOnlyWithUpdateIfExists()
+        SaveSettings(Sub(s)
+                         s.DebitorSettings.UseClKontoForSage = True
+                         s.DebitorSettings.UpdateIfExists = True
+                         s.AdresseSettings.UpdateIfExists = True
+                         s.KstSettings.UseClKontoForSage = True
+                     End Sub)
+        Import("1;D200001;Alt GmbH", "4;T3000;Alt")
+
+        Dim log = Import("1;D200001;Neu GmbH", "4;T3000;Neu")
+
+        Assert.Equal({"1 2 D200001", "4 1 T3000"}, log)
+        Assert.Equal("Neu GmbH", _company.Importer.KontokorrentService.GetDebitor("D200001").Matchcode)
+        Assert.Equal("Alt", _company.Importer.KstKtrService.GetKostenstelle("T3000").Bezeichnung)
+    End Sub
+
+    <Fact>
+    Public Sub TheDemoLicenceImportsAtMostMaxDatensaetzeRecords()
+        Dim lines = Enumerable.Range(1, LicenseInfo.DEMO_MAX_DATENSAETZE + 2).Select(Function(i) $"4;;Kostenstelle {i}").ToArray()
+
+        Dim log = Import(lines)
+
+        Assert.Equal(LicenseInfo.DEMO_MAX_DATENSAETZE, log.Count(Function(e) e.StartsWith("4 3 ")))
+        Assert.Equal({"4 1 ", "4 1 "}, log.Skip(LicenseInfo.DEMO_MAX_DATENSAETZE))
+        Assert.Null(_company.Importer.KstKtrService.GetKostenstelle("T9011"))
+    End Sub
+
+    <Fact>
+    Public Sub SavedSettingsComeBackAndChangesMakeThemDirty()
+        SaveSettings(Sub(s)
+                         s.DebitorSettings.InitialPraefix = "D2*"
+                         s.DebitorSettings.SepaMandatMode = 2
+                         s.KtrSettings.UseClKontoForSage = True
+                         AddMapping(s.AdresseSettings.Sprachen, "DEU", "D")
+                     End Sub)
+        Dim service As New Importer.ClassicLine.Logic.Settings.SettingsService(_company.Importer)
+
+        Dim settings = service.GetSettings()
+
+        Assert.Equal({"D2*", "2", "True", "False", "D"}, {settings.DebitorSettings.InitialPraefix, CStr(settings.DebitorSettings.SepaMandatMode),
+                     CStr(settings.KtrSettings.UseClKontoForSage), CStr(settings.KstSettings.UseClKontoForSage), settings.AdresseSettings.Sprachen.GetMappedValue("deu")})
+        Assert.False(service.IsDirty(settings))
+        AddMapping(settings.BuchungSettings.Mahnstufen, "1", "1")
+        Assert.True(service.IsDirty(settings))
+    End Sub
+
+End Class

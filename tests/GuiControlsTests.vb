@@ -1,0 +1,188 @@
+''' <summary>
+''' Die Regeln, auf denen das Protokollfenster und der Update-Dialog stehen: die Zählungen in der
+''' Fußzeile des Protokolls (004 ImportProtokollBase, mit den Fußzeilen des Stammdatenprotokolls) und die drei
+''' Ausgänge des DBUpdater (002) auf einer temporären Datenbank des SQL-Server-Stand-ins. Unter Xvfb.
+''' </summary>
+Public Class GuiControlsTests
+    Implements IDisposable
+
+    Private Const Titel As String = "Datenbank Update"
+    Private ReadOnly _file As String = IO.Path.GetTempFileName()
+    Private ReadOnly _dbConnection As New SqlServerConnection("Data Source=" & _file)
+    Private ReadOnly _connection As MsSqlConnection
+
+    Public Sub New()
+        _dbConnection.Open()
+        _connection = New MsSqlConnection(_dbConnection)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        _dbConnection.Dispose()
+        IO.File.Delete(_file)
+    End Sub
+
+    <Fact>
+    Public Sub Protokoll_zaehlt_in_der_Fusszeile_Satzarten_und_Status()
+        Dim log As New Protokoll({New Zeile(1, 3), New Zeile(1, 0), New Zeile(2, 3), New Zeile(4, 2), New Zeile(5, 1), New Zeile(1, 3)})
+        Dim grid = DirectCast(log.Controls.Find("grdImportprotokoll", True)(0), DevExpress.XtraGrid.GridControl)
+        Dim totals As New Dictionary(Of String, Object)
+        AddHandler DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView).CustomSummaryCalculate,
+            Sub(sender, e)
+                Dim item = DirectCast(e.Item, DevExpress.XtraGrid.GridSummaryItem)
+                If e.SummaryProcess = DevExpress.Data.CustomSummaryProcess.Finalize Then totals($"{item.FieldName} {item.Tag}") = e.TotalValue
+            End Sub
+
+        Using form As New Windows.Forms.Form()
+            log.Dock = Windows.Forms.DockStyle.Fill
+            form.Controls.Add(log)
+            form.Show()
+            Dim until As Date = Date.Now.AddSeconds(10)
+            Do While totals.Count < 8 AndAlso Date.Now < until
+                Windows.Forms.Application.DoEvents()
+                Threading.Thread.Sleep(20)
+            Loop
+        End Using
+
+        Assert.Equal({"Satzart 1: 3", "Satzart 2: 1", "Satzart 4: 1", "Satzart 5: 1", "Status 0: 1", "Status 1: 1", "Status 2: 1", "Status 3: 3"},
+                     totals.Select(Function(t) $"{t.Key}: {t.Value}").OrderBy(Function(t) t))
+    End Sub
+
+    <Fact>
+    Public Sub DBUpdater_ohne_ausstehende_Skripte_gibt_True_ohne_Dialog()
+        Call New Updater(_connection, New GutModul()).UpdateDB()
+        Using watch As New DialogWatch(Nothing)
+            Assert.True(New TORVITEC.Core.Updater.GUI.DBUpdater(_connection, New List(Of IUpdate) From {New GutModul()}, Titel).UpdateDB())
+            Assert.Empty(watch.Seen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub DBUpdater_fuehrt_die_Skripte_nach_Start_im_Dialog_aus_und_gibt_True()
+        Using watch As New DialogWatch("btnStartUpdate")
+            Assert.True(New TORVITEC.Core.Updater.GUI.DBUpdater(_connection, New List(Of IUpdate) From {New GutModul()}, Titel).UpdateDB())
+            Assert.Equal({"WaitDialog"}, watch.Seen)
+        End Using
+        Assert.Equal(Updater.UpdateRequiredEnum.NoUpdateRequired, New Updater(_connection, New GutModul()).IsUpdateRequired)
+    End Sub
+
+    <Fact>
+    Public Sub DBUpdater_gibt_False_wenn_der_Dialog_abgebrochen_wird()
+        Using watch As New DialogWatch("btnCancel")
+            Assert.False(New TORVITEC.Core.Updater.GUI.DBUpdater(_connection, New List(Of IUpdate) From {New GutModul()}, Titel).UpdateDB())
+            Assert.Equal({"WaitDialog"}, watch.Seen)
+        End Using
+        Assert.Equal(Updater.UpdateRequiredEnum.DatabaseUpdateRequired, New Updater(_connection, New GutModul()).IsUpdateRequired)
+    End Sub
+
+    <Fact>
+    Public Sub DBUpdater_meldet_eine_neuere_Datenbank_und_gibt_False()
+        Call New Updater(_connection, New GutModul()).UpdateDB()
+        _connection.ExecuteNonQuery("UPDATE TORVITECScriptVersion SET ScriptVersion = ScriptVersion + 1", Nothing)
+        Using watch As New DialogWatch(Nothing)
+            Assert.False(New TORVITEC.Core.Updater.GUI.DBUpdater(_connection, New List(Of IUpdate) From {New GutModul()}, Titel).UpdateDB())
+            Assert.Equal(1, watch.Seen.Count)
+            Assert.Equal(Titel, watch.Captions.Single())
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Bedient die Fenster, die sich während eines Aufrufs öffnen: klickt den genannten Knopf, ohne
+    ''' Knopf schließt sie das Fenster; merkt sich Typ und Titel.
+    ''' </summary>
+    Private Class DialogWatch
+        Implements IDisposable
+
+        Private ReadOnly _timer As New Windows.Forms.Timer() With {.Interval = 100}
+        Public ReadOnly Seen As New List(Of String)
+        Public ReadOnly Captions As New List(Of String)
+        Private ReadOnly _handled As New HashSet(Of Windows.Forms.Form)
+
+        Public Sub New(buttonName As String)
+            AddHandler _timer.Tick,
+                Sub()
+                    For Each form As Windows.Forms.Form In Windows.Forms.Application.OpenForms.Cast(Of Windows.Forms.Form)().ToList()
+                        If Not form.Visible OrElse Not _handled.Add(form) Then Continue For
+                        Seen.Add(form.GetType().Name)
+                        Captions.Add(form.Text)
+                        If buttonName Is Nothing Then
+                            form.Close()
+                        Else
+                            DirectCast(form.Controls.Find(buttonName, True)(0), Windows.Forms.Button).PerformClick()
+                        End If
+                    Next
+                End Sub
+            _timer.Start()
+        End Sub
+
+        Public Sub Dispose() Implements IDisposable.Dispose
+            _timer.Dispose()
+        End Sub
+    End Class
+
+    Private Class GutModul
+        Inherits BaseEmbeddedDBUpdate
+
+        Public Sub New()
+            MyBase.New(GetType(GutModul).Assembly, New List(Of Short) From {1})
+        End Sub
+
+        Public Overrides ReadOnly Property ModulName As String
+            Get
+                Return "Gut"
+            End Get
+        End Property
+
+        Protected Overrides Function CreateNewEmbeddedUpdateScript(scriptName As String, ByRef assembly As Reflection.Assembly, mandant As Short) As BaseEmbeddedDBUpdateScript
+            Return New Skript(scriptName, assembly, mandant)
+        End Function
+
+        Protected Overrides Function GetEmbeddededRessources(ByRef assembly As Reflection.Assembly) As String()
+            Return MyBase.GetEmbeddededRessources(assembly).Where(Function(name) name.Contains(".Gut_")).ToArray()
+        End Function
+    End Class
+
+    Private Class Skript
+        Inherits BaseEmbeddedDBUpdateScript
+
+        Public Sub New(scriptName As String, ByRef assembly As Reflection.Assembly, mandant As Short)
+            MyBase.New(scriptName, assembly, mandant)
+        End Sub
+    End Class
+
+    ''' <summary>Ein Protokoll mit den Fußzeilen des ClassicLine-Stammdatenprotokolls.</summary>
+    Private Class Protokoll
+        Inherits TORVITEC.Importer.GUI.Controls.ImportProtokollBase
+
+        Private ReadOnly _rows As Zeile()
+
+        Public Sub New(rows As Zeile())
+            _rows = rows
+            CType(advImportprotokoll, ComponentModel.ISupportInitialize).BeginInit()
+            advImportprotokoll.Columns.AddRange({Spalte("Satzart", 0, 1, 2, 4, 5), Spalte("Status", 1, 3, 2, 1, 0)})
+            advImportprotokoll.OptionsView.ShowFooter = True
+            grdImportprotokoll.DataSource = rows
+            CType(advImportprotokoll, ComponentModel.ISupportInitialize).EndInit()
+        End Sub
+
+        Private Shared Function Spalte(fieldName As String, index As Integer, ParamArray tags As Short()) As DevExpress.XtraGrid.Columns.GridColumn
+            Dim column As New DevExpress.XtraGrid.Columns.GridColumn() With {.FieldName = fieldName, .Visible = True, .VisibleIndex = index}
+            column.Summary.AddRange(tags.Select(Function(tag) New DevExpress.XtraGrid.GridColumnSummaryItem(DevExpress.Data.SummaryItemType.Custom, fieldName, "{0}", tag)).ToArray())
+            Return column
+        End Function
+
+        Private Sub advImportprotokoll_CustomSummaryCalculate(sender As Object, e As DevExpress.Data.CustomSummaryEventArgs) Handles advImportprotokoll.CustomSummaryCalculate
+            CustomSummaryCalculate(Of Zeile)(_rows, e)
+        End Sub
+    End Class
+
+    Private Class Zeile
+        Public Sub New(satzart As Short, status As Short)
+            Me.Satzart = satzart
+            Me.Status = status
+        End Sub
+
+        Public ReadOnly Property Satzart As Short
+        Public ReadOnly Property Status As Short
+    End Class
+
+End Class
