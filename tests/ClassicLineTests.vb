@@ -64,6 +64,7 @@ Public Class ClassicLineTests
                          AddMapping(s.DebitorSettings.Gruppen, "10", "HANDEL")
                          s.DebitorSettings.DefaultGruppe = "ENDK"
                          s.DebitorSettings.UseClKontoForSage = True
+                         s.DebitorSettings.SepaMandatMode = 2
                          s.KreditorSettings.InitialPraefix = "K5*"
                          s.DiverseSettings.FileHandler = 1
                          s.DiverseSettings.TargetFolder = folder
@@ -76,6 +77,8 @@ Public Class ClassicLineTests
         Dim konten = _company.Importer.KontokorrentService
         Dim adressen = _company.Importer.AdresseService
         Assert.Equal({"D HANDEL", "A ENDK"}, {"D200001", "D200002"}.Select(Function(k) $"{adressen.GetAdresse(konten.GetDebitor(k).AdresseId).LieferLand} {konten.GetDebitor(k).GruppeId}"))
+        Dim bank = _company.Importer.BankverbindungService.GetBankverbindungList(konten.GetDebitor("D200001").AdresseId).Single()
+        Assert.Equal("DE89370400440532013000 D200001 Firmenlastschrift", $"{bank.IBAN} {bank.SepaMandatList.Single().MandatVersion.MandatsNummer} {bank.SepaMandatList.Single().LastschriftTyp}")
         Assert.False(IO.File.Exists(_file))
         Assert.True(IO.File.Exists(IO.Path.Combine(folder, IO.Path.GetFileName(_file))))
         IO.Directory.Delete(folder, True)

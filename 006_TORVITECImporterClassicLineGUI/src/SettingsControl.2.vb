@@ -132,6 +132,15 @@ Partial Class SettingsControl
 
         ' The data source is set only after every lookup and grid is initialised, so bound values
         ' arrive in editors whose value lists are already filled.
+        ' Under Mono a BindingSource drops a DataMember that its data source does not offer when it is
+        ' set (here before bsSettings has its type), so each section's source gets its section itself.
+        bsAdrSettings.DataSource = _settings.AdresseSettings
+        bsDebSettings.DataSource = _settings.DebitorSettings
+        bsKredSettings.DataSource = _settings.KreditorSettings
+        bsKstSettings.DataSource = _settings.KstSettings
+        bsKtrSettings.DataSource = _settings.KtrSettings
+        bsBuchungSettings.DataSource = _settings.BuchungSettings
+        bsDiverseSettings.DataSource = _settings.DiverseSettings
         bsSettings.DataSource = _settings
     End Sub
 

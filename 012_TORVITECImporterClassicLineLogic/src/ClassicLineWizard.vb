@@ -10,11 +10,16 @@ Public Class ClassicLineWizard
     Private Const GUI_ASSEMBLY As String = "TORVITECImporterClassicLineGUI.dll"
 
     Private _guiFactory As IClassicLineGuiFactory
+    Private _stammdatenProtokoll As New List(Of StammdatenimportProtokoll)
 
     ''' <summary>
     ''' The log of the last master-data import (also when no GUI assembly shows it).
     ''' </summary>
-    Friend ReadOnly Property StammdatenProtokoll As New List(Of StammdatenimportProtokoll)
+    Friend ReadOnly Property StammdatenProtokoll As List(Of StammdatenimportProtokoll)
+        Get
+            Return _stammdatenProtokoll
+        End Get
+    End Property
 
     Public Overrides ReadOnly Property Name As String
         Get
@@ -84,7 +89,7 @@ Public Class ClassicLineWizard
         Dim settings As ISettings = New SettingsService(_sageImporter).GetSettings()
         Dim lines As String() = IO.File.ReadAllLines(fileName, Text.Encoding.UTF8)
         Dim saved As Integer = 0
-        StammdatenProtokoll.Clear()
+        _stammdatenProtokoll = New List(Of StammdatenimportProtokoll)
 
         RaiseMeterInitEvent(Me, New MeterInitEventArgs(lines.Length))
         Try
@@ -93,8 +98,9 @@ Public Class ClassicLineWizard
                 If String.IsNullOrWhiteSpace(lines(index)) Then Continue For
 
                 Dim fields As String() = lines(index).Split(";"c).Select(Function(f) f.Trim).ToArray
-                Dim eintrag As New StammdatenimportProtokoll With {.Index = index + 1, .Satzart = CShort(If(IsNumeric(fields(0)), Val(fields(0)), 0)),
-                                                                   .Kontonummer = Feld(fields, 1), .Bezeichnung = Feld(fields, 2)}
+                Dim satzart As Short
+                Short.TryParse(fields(0), satzart)
+                Dim eintrag As New StammdatenimportProtokoll With {.Index = index + 1, .Satzart = satzart, .Kontonummer = Feld(fields, 1), .Bezeichnung = Feld(fields, 2)}
                 If saved >= LicenseInfo.MaxDatensaetze Then
                     eintrag.Status = 1
                     eintrag.Message = $"Demoversion: es werden höchstens {LicenseInfo.MaxDatensaetze} Datensätze importiert."
@@ -111,14 +117,14 @@ Public Class ClassicLineWizard
                         eintrag.ImportedID = Nothing
                     End Try
                 End If
-                StammdatenProtokoll.Add(eintrag)
+                _stammdatenProtokoll.Add(eintrag)
             Next
         Finally
             RaiseMeterRemoveEvent(Me, EventArgs.Empty)
         End Try
 
         HandleFile(fileName, settings.DiverseSettings)
-        Return GuiFactory?.GetNewStammdatenimportProtokollControl(StammdatenProtokoll)
+        Return GuiFactory?.GetNewStammdatenimportProtokollControl(_stammdatenProtokoll)
     End Function
 
     Public Overrides Function ImportBuchungenIntoSage(ByVal fileName As String, ByVal sitzung As String, ByVal periode As Integer, ByVal datum As Date, ByVal journal As Short, ByVal sofortVerarbeiten As Boolean) As IProtokollControl
@@ -263,6 +269,7 @@ Public Class ClassicLineWizard
         Try
             Select Case settings.FileHandler
                 Case 1
+                    If String.IsNullOrWhiteSpace(settings.TargetFolder) Then Throw New Exception("Es ist kein Zielverzeichnis eingestellt.")
                     IO.File.Move(fileName, IO.Path.Combine(settings.TargetFolder, IO.Path.GetFileName(fileName)))
                 Case 2
                     IO.File.Delete(fileName)

@@ -14,7 +14,7 @@ Friend Class InfoForm
         MaximizeBox = False
         MinimizeBox = False
         ShowInTaskbar = False
-        StartPosition = FormStartPosition.CenterParent
+        StartPosition = FormStartPosition.CenterScreen
         ClientSize = infoControl.Size
 
         _infoControl = infoControl

@@ -15,7 +15,7 @@ Friend Class SettingsForm
         FormBorderStyle = FormBorderStyle.Sizable
         MinimizeBox = False
         ShowInTaskbar = False
-        StartPosition = FormStartPosition.CenterParent
+        StartPosition = FormStartPosition.CenterScreen
         ClientSize = settingsControl.Control.Size
 
         _settingsControl = settingsControl

@@ -41,6 +41,13 @@ Friend Class WizardForm
         Close()
     End Sub
 
+    ''' <summary>
+    ''' Mono sizes an auto-sizing form below its MinimumSize; this keeps the minimum, as Windows does.
+    ''' </summary>
+    Protected Overrides Sub SetBoundsCore(x As Integer, y As Integer, width As Integer, height As Integer, specified As BoundsSpecified)
+        MyBase.SetBoundsCore(x, y, Math.Max(width, MinimumSize.Width), Math.Max(height, MinimumSize.Height), specified)
+    End Sub
+
     Protected Overrides Function CreateFormBorderPainter() As FormPainter
         Return New MyPainter(Me, LookAndFeel)
     End Function
