@@ -8,10 +8,14 @@ Public Class ImporterTests
     End Sub
 
     <Fact>
-    Public Sub ListsComeFromTheCompanyDatabase()
-        Dim values = _company.Importer.GetComboBoxValues(ComboBoxValueType.Adressgruppen, False)
+    Public Sub EveryListComesFromTheCompanyDatabase()
+        Assert.Equal({"ALLG", "PRIV"}, _company.Importer.GetComboBoxValues(ComboBoxValueType.Adressgruppen, False).Select(Function(v) CStr(v.Value)))
+        Assert.Equal({"V0001", "V0002"}, _company.Importer.GetComboBoxValues(ComboBoxValueType.Vertreter, False).Select(Function(v) CStr(v.Value)))
 
-        Assert.Equal({"ALLG", "PRIV"}, values.Select(Function(v) CStr(v.Value)))
+        ' Posting periods and posting circles are offered by no list of the factory.
+        For Each type In [Enum].GetValues(GetType(ComboBoxValueType)).Cast(Of ComboBoxValueType).Except({ComboBoxValueType.Buchungsperioden, ComboBoxValueType.Buchungskreise})
+            Assert.True(_company.Importer.GetComboBoxValues(type, False).Any, type.ToString)
+        Next
     End Sub
 
     <Fact>

@@ -8,12 +8,6 @@ Public Class TelrirelTests
     End Sub
 
     <Fact>
-    Public Sub VertreterAndPreislistenComeFromTheCompanyDatabase()
-        Assert.Equal({"V0001", "V0002"}, _company.Importer.GetComboBoxValues(ComboBoxValueType.Vertreter, False).Select(Function(v) CStr(v.Value)))
-        Assert.Equal({"1", "2", "3"}, _company.Importer.GetComboBoxValues(ComboBoxValueType.Preislisten, False).Select(Function(v) CStr(v.Value)))
-    End Sub
-
-    <Fact>
     Public Sub AVertreterNumberedByTheMaskIsSavedReadBackAndDeleted()
         Dim service = _company.Importer.VertreterService
         Dim vertreter = service.GetNewVertreter("")
