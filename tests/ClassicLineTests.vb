@@ -131,4 +131,57 @@ Public Class ClassicLineTests
         Assert.True(service.IsDirty(settings))
     End Sub
 
+    ''' <summary>The postings of the lines in the session "Import März" as "kind, status, Tan" of the log.</summary>
+    Private Function ImportBuchungen(ParamArray lines As String()) As String()
+        IO.File.WriteAllLines(_file, lines)
+        Dim demoAsked As Boolean
+        AddHandler _wizard.ShowDemoInfoForm, Sub(sender, e) demoAsked = True
+        Assert.Null(_wizard.ImportBuchungen(_file, "Import März", 2026003, #2026-03-31#, 1, False))
+        Assert.True(demoAsked)
+        Return _wizard.BuchungsProtokoll.Select(Function(e) $"{e.Buchungsart} {e.Status} {e.Tan}").ToArray()
+    End Function
+
+    <Fact>
+    Public Sub SamplePostingsLandInANewSessionWithTheirTans()
+        SaveSettings(Sub(s)
+                         s.BuchungSettings.UseClKontoForSage = True
+                         s.BuchungSettings.InkassoBankeinzugDeb = "LS"
+                     End Sub)
+
+        Dim log = ImportBuchungen(IO.File.ReadAllLines(IO.Path.Combine(IO.Path.GetDirectoryName(_sample), "Buchungen.txt")))
+
+        Assert.Equal({"1 1 3", "2 1 4", "5 1 5", "6 1 6", "3 1 7", "4 1 8", "1 0 0"}, log)
+        Assert.Contains("D999999", _wizard.BuchungsProtokoll.Last.Message)
+        Dim buchungen = _company.Importer.BuchungenService.GetBuchungList({3, 4, 5, 6, 7, 8}).ToList
+        Assert.Equal({"AR", "ER", "ZE", "ZA", "SB", "SB"}, buchungen.Select(Function(b) b.CurrentBuchungsart.Code))
+        Assert.Equal({2}, buchungen.Select(Function(b) b.SitzungID).Distinct)
+        Using command = _company.Connection.CreateCommand()
+            command.CommandText = "SELECT Bezeichnung FROM KHKBuchungssitzungen WHERE Mandant = 1 AND SitzungID = 2"
+            Assert.Equal("Import März", command.ExecuteScalar())
+        End Using
+        Assert.Equal({19D, 38D}, {buchungen(0).Steuerbetrag, buchungen(1).Steuerbetrag})
+        Assert.Equal("T2100 100 LS 1", $"{buchungen(0).Kostenbuchungen.Single.Kostenstelle} {buchungen(0).Kostenbuchungen.Single.Buchungsbetrag:0} {buchungen(0).OpAnlagen.Single.Inkassoart.InkassoartId} {buchungen(0).OpAnlagen.Single.Mahnstufe}")
+        Assert.Equal("RE-1001", buchungen(2).OpAusgleiche.Single.OpNummer)
+        Assert.Equal("T1100 R1100", $"{buchungen(4).Kostenbuchungen.Single.Kostenstelle} {buchungen(4).Kostenbuchungen.Single.Kostentraeger}")
+    End Sub
+
+    <Fact>
+    Public Sub DebtorsAreTheOneTimeAccountOrTheClearingAccountWithoutUseClKontoForSage()
+        SaveSettings(Sub(s)
+                         s.BuchungSettings.DebitorVerrechnungskonto = "1400"
+                         AddMapping(s.BuchungSettings.Einmaldebitoren, "D555", "D900001")
+                         s.BuchungSettings.StandardBelegnummer = "CL"
+                         s.BuchungSettings.Verwendungszweck = 1
+                         s.BuchungSettings.UseSammelkostenstelle = True
+                         s.BuchungSettings.SammelKstKonto = "T1000"
+                     End Sub)
+
+        Dim log = ImportBuchungen("1;A-1;10.03.2026;D100001;8400;Beratung;119,00;EUR;1;T2100", "1;;11.03.2026;D555;8400;Barverkauf;59,50")
+
+        Assert.Equal({"1 1 3", "1 1 4"}, log)
+        Dim buchungen = _company.Importer.BuchungenService.GetBuchungList({3, 4}).ToList
+        Assert.Equal({"SB 1400 A-1 Beratung T1000", "AR D900001 CL Barverkauf "},
+                     buchungen.Select(Function(b) $"{b.CurrentBuchungsart.Code} {b.KtoSoll} {b.Buchungstext} {b.Kostenbuchungen.SingleOrDefault?.Kostenstelle}"))
+    End Sub
+
 End Class

@@ -1,8 +1,8 @@
 <Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("TORVITECTests")>
 
 ''' <summary>
-''' The ClassicLine format: master data of accounting from a ClassicLine file (see the README for the
-''' file format). Its controls come from the GUI assembly beside this one.
+''' The ClassicLine format: master data of accounting and postings from ClassicLine files (see the
+''' README for the file formats). Its controls come from the GUI assembly beside this one.
 ''' </summary>
 Public Class ClassicLineWizard
     Inherits WizardBase
@@ -11,6 +11,7 @@ Public Class ClassicLineWizard
 
     Private _guiFactory As IClassicLineGuiFactory
     Private _stammdatenProtokoll As New List(Of StammdatenimportProtokoll)
+    Private _buchungsProtokoll As New List(Of BuchungsimportProtokoll)
 
     ''' <summary>
     ''' The log of the last master-data import (also when no GUI assembly shows it).
@@ -18,6 +19,15 @@ Public Class ClassicLineWizard
     Friend ReadOnly Property StammdatenProtokoll As List(Of StammdatenimportProtokoll)
         Get
             Return _stammdatenProtokoll
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' The log of the last posting import (also when no GUI assembly shows it).
+    ''' </summary>
+    Friend ReadOnly Property BuchungsProtokoll As List(Of BuchungsimportProtokoll)
+        Get
+            Return _buchungsProtokoll
         End Get
     End Property
 
@@ -60,7 +70,7 @@ Public Class ClassicLineWizard
     End Function
 
     Public Overrides Function SupportsDataType(ByVal type As IWizard.DataType) As Boolean
-        Return type = IWizard.DataType.StammdatenRewe
+        Return type = IWizard.DataType.StammdatenRewe OrElse type = IWizard.DataType.Buchungsdaten
     End Function
 
     ''' <summary>
@@ -87,49 +97,113 @@ Public Class ClassicLineWizard
     ''' </summary>
     Public Overrides Function ImportStammdatenIntoSage(ByVal fileName As String) As IProtokollControl
         Dim settings As ISettings = New SettingsService(_sageImporter).GetSettings()
-        Dim lines As String() = IO.File.ReadAllLines(fileName, Text.Encoding.UTF8)
         Dim saved As Integer = 0
         _stammdatenProtokoll = New List(Of StammdatenimportProtokoll)
 
-        RaiseMeterInitEvent(Me, New MeterInitEventArgs(lines.Length))
-        Try
-            For index As Integer = 0 To lines.Length - 1
-                RaiseMeterUpdateEvent(Me, New MeterUpdateEventArgs(index + 1, lines.Length))
-                If String.IsNullOrWhiteSpace(lines(index)) Then Continue For
-
-                Dim fields As String() = lines(index).Split(";"c).Select(Function(f) f.Trim).ToArray
-                Dim satzart As Short
-                Short.TryParse(fields(0), satzart)
-                Dim eintrag As New StammdatenimportProtokoll With {.Index = index + 1, .Satzart = satzart, .Kontonummer = Feld(fields, 1), .Bezeichnung = Feld(fields, 2)}
-                If saved >= LicenseInfo.MaxDatensaetze Then
-                    eintrag.Status = 1
-                    eintrag.Message = $"Demoversion: es werden höchstens {LicenseInfo.MaxDatensaetze} Datensätze importiert."
-                Else
-                    _sageImporter.BeginnMainDeviceTransaction()
-                    Try
-                        ImportDatensatz(fields, settings, eintrag)
-                        _sageImporter.CommitMainDeviceTransaction()
-                        If eintrag.Status >= 2 Then saved += 1
-                    Catch ex As Exception
-                        _sageImporter.RollbackMainDeviceTransaction()
-                        eintrag.Status = 0
-                        eintrag.Message = ex.Message
-                        eintrag.ImportedID = Nothing
-                    End Try
-                End If
-                _stammdatenProtokoll.Add(eintrag)
-            Next
-        Finally
-            RaiseMeterRemoveEvent(Me, EventArgs.Empty)
-        End Try
+        ReadRecords(fileName, Sub(zeile, fields)
+                                  Dim satzart As Short
+                                  Short.TryParse(fields(0), satzart)
+                                  Dim eintrag As New StammdatenimportProtokoll With {.Index = zeile, .Satzart = satzart, .Kontonummer = Feld(fields, 1), .Bezeichnung = Feld(fields, 2)}
+                                  If saved >= LicenseInfo.MaxDatensaetze Then
+                                      eintrag.Status = 1
+                                      eintrag.Message = DemoMessage
+                                  Else
+                                      Try
+                                          InTransaction(Sub() ImportDatensatz(fields, settings, eintrag))
+                                          If eintrag.Status >= 2 Then saved += 1
+                                      Catch ex As Exception
+                                          eintrag.Status = 0
+                                          eintrag.Message = ex.Message
+                                          eintrag.ImportedID = Nothing
+                                      End Try
+                                  End If
+                                  _stammdatenProtokoll.Add(eintrag)
+                              End Sub)
 
         HandleFile(fileName, settings.DiverseSettings)
         Return GuiFactory?.GetNewStammdatenimportProtokollControl(_stammdatenProtokoll)
     End Function
 
+    ''' <summary>
+    ''' Builds a posting of each line by the posting settings and saves the valid ones into the new
+    ''' session, all in one transaction; each line is logged, a saved posting with its Tan. Under the
+    ''' demo licence at most LicenseInfo.MaxDatensaetze postings are saved.
+    ''' </summary>
     Public Overrides Function ImportBuchungenIntoSage(ByVal fileName As String, ByVal sitzung As String, ByVal periode As Integer, ByVal datum As Date, ByVal journal As Short, ByVal sofortVerarbeiten As Boolean) As IProtokollControl
-        Throw New NotSupportedException("Der Buchungsimport des Formats ClassicLine ist noch nicht verfügbar.")
+        Dim settings As ISettings = New SettingsService(_sageImporter).GetSettings()
+        Dim buchungen As New Dictionary(Of BuchungsimportProtokoll, IBuchung)
+        _buchungsProtokoll = New List(Of BuchungsimportProtokoll)
+
+        ReadRecords(fileName, Sub(zeile, fields)
+                                  Dim buchungsart As Short
+                                  Short.TryParse(fields(0), buchungsart)
+                                  Dim eintrag As New BuchungsimportProtokoll With {.Index = zeile, .Buchungsart = buchungsart, .Belegnummer = Feld(fields, 1), .Kontonummer = Feld(fields, 3),
+                                      .Gegenkonto = Feld(fields, 4), .Buchungstext = Feld(fields, 5), .Wkz = Feld(fields, 7)}
+                                  Try
+                                      If buchungen.Count >= LicenseInfo.MaxDatensaetze Then Throw New Exception(DemoMessage)
+                                      buchungen.Add(eintrag, GetBuchung(fields, settings.BuchungSettings, eintrag, periode, datum, journal))
+                                  Catch ex As Exception
+                                      eintrag.Message = ex.Message
+                                  End Try
+                                  _buchungsProtokoll.Add(eintrag)
+                              End Sub)
+
+        If buchungen.Count > 0 Then
+            Try
+                InTransaction(Sub() _sageImporter.BuchungenService.SaveIntoNewSitzung(sitzung, periode, datum, journal, sofortVerarbeiten, buchungen.Values.ToList))
+                For Each buchung In buchungen
+                    buchung.Key.Tan = buchung.Value.TanID
+                    buchung.Key.Status = If(buchung.Key.Tan > 0, 1S, 0S)
+                    buchung.Key.Message = If(buchung.Key.Tan > 0, $"Gebucht in die Sitzung '{sitzung}'.", "Die Buchung wurde nicht gespeichert.")
+                Next
+            Catch ex As Exception
+                For Each eintrag In buchungen.Keys
+                    eintrag.Message = ex.Message
+                Next
+            End Try
+        End If
+
+        HandleFile(fileName, settings.DiverseSettings)
+        Return GuiFactory?.GetNewBuchungsimportProtokollControl(_buchungsProtokoll)
     End Function
+
+    Private ReadOnly Property DemoMessage As String
+        Get
+            Return $"Demoversion: es werden höchstens {LicenseInfo.MaxDatensaetze} Datensätze importiert."
+        End Get
+    End Property
+
+    ''' <summary>
+    ''' Calls the action with the line number and the trimmed fields of each line of the file that is
+    ''' not blank, with the progress meter.
+    ''' </summary>
+    Private Sub ReadRecords(ByVal fileName As String, ByVal action As Action(Of Integer, String()))
+        Dim lines As String() = IO.File.ReadAllLines(fileName, Text.Encoding.UTF8)
+        RaiseMeterInitEvent(Me, New MeterInitEventArgs(lines.Length))
+        Try
+            For index As Integer = 0 To lines.Length - 1
+                RaiseMeterUpdateEvent(Me, New MeterUpdateEventArgs(index + 1, lines.Length))
+                If String.IsNullOrWhiteSpace(lines(index)) Then Continue For
+                action(index + 1, lines(index).Split(";"c).Select(Function(f) f.Trim).ToArray)
+            Next
+        Finally
+            RaiseMeterRemoveEvent(Me, EventArgs.Empty)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Runs the action in the main-device transaction, which a failure rolls back.
+    ''' </summary>
+    Private Sub InTransaction(ByVal action As Action)
+        _sageImporter.BeginnMainDeviceTransaction()
+        Try
+            action()
+            _sageImporter.CommitMainDeviceTransaction()
+        Catch
+            _sageImporter.RollbackMainDeviceTransaction()
+            Throw
+        End Try
+    End Sub
 
     Private Shared Function Feld(ByVal fields As String(), ByVal index As Integer) As String
         Return If(index < fields.Length, fields(index), String.Empty)
@@ -261,6 +335,110 @@ Public Class ClassicLineWizard
         eintrag.ImportedID = id
         eintrag.Message = {"", "Bereits vorhanden, nicht aktualisiert.", "Aktualisiert.", "Importiert."}(status)
     End Sub
+
+    ''' <summary>
+    ''' The valid posting of a line (fields as the README describes them). A debtor (RA, ZE) or
+    ''' creditor (RE, ZA) of the file is the mapped one-time account of its Einmal... list, else the
+    ''' file's account with UseClKontoForSage, else the ledger clearing account of the settings. The log
+    ''' entry gets the values as they are posted.
+    ''' </summary>
+    Private Function GetBuchung(ByVal fields As String(), ByVal settings As BuchungSettings, ByVal eintrag As BuchungsimportProtokoll, ByVal periode As Integer, ByVal datum As Date, ByVal journal As Short) As IBuchung
+        Dim art As Short = eintrag.Buchungsart
+        If art < 1 OrElse art > 6 Then Throw New Exception($"Unbekannte Buchungsart '{fields(0)}'.")
+        If Not Date.TryParseExact(Feld(fields, 2), "dd.MM.yyyy", CultureInfo.InvariantCulture, DateTimeStyles.None, eintrag.Belegdatum) Then Throw New Exception($"Das Belegdatum '{Feld(fields, 2)}' ist kein Datum (TT.MM.JJJJ).")
+        If Not Decimal.TryParse(Feld(fields, 6), NumberStyles.Number, CultureInfo.GetCultureInfo("de-DE"), eintrag.Betrag) Then Throw New Exception($"Der Betrag '{Feld(fields, 6)}' ist keine Zahl.")
+
+        Dim isDebitor As Boolean = art = 1 OrElse art = 5
+        Dim typ As KontoTyp = If(isDebitor, KontoTyp.Debitor, If(art = 2 OrElse art = 6, KontoTyp.Kreditor, KontoTyp.Sachkonto))
+        If typ <> KontoTyp.Sachkonto Then
+            Dim einmalkonten As IMappingValueList = If(isDebitor, settings.Einmaldebitoren, settings.Einmalkreditoren)
+            If einmalkonten.Contains(eintrag.Kontonummer) Then
+                eintrag.Kontonummer = einmalkonten.GetMappedValue(eintrag.Kontonummer)
+            ElseIf Not settings.UseClKontoForSage Then
+                eintrag.Kontonummer = If(isDebitor, settings.DebitorVerrechnungskonto, settings.KreditorVerrechnungskonto)
+                typ = KontoTyp.Sachkonto
+                If String.IsNullOrEmpty(eintrag.Kontonummer) Then Throw New Exception($"Es ist kein Verrechnungskonto für {If(isDebitor, "Debitoren", "Kreditoren")} eingestellt.")
+            End If
+        End If
+
+        Dim buchung As IBuchung = _sageImporter.BuchungenService.GetNewBuchung(CShort(periode \ 1000), periode, datum, journal)
+        If art = 2 OrElse art = 5 Then
+            buchung.SetKonten(eintrag.Gegenkonto, KontoTyp.Sachkonto, eintrag.Kontonummer, typ)
+        Else
+            buchung.SetKonten(eintrag.Kontonummer, typ, eintrag.Gegenkonto, KontoTyp.Sachkonto)
+        End If
+        buchung.Belegdatum = eintrag.Belegdatum
+        buchung.Belegnummer = If(eintrag.Belegnummer = String.Empty, settings.StandardBelegnummer, eintrag.Belegnummer)
+        Dim text As String = If(settings.Verwendungszweck = 1, $"{buchung.Belegnummer} {eintrag.Buchungstext}".Trim, eintrag.Buchungstext)
+        If text <> String.Empty Then buchung.Buchungstext = text
+        buchung.Buchungsbetrag = eintrag.Betrag
+        buchung.BuchungsbetragEW = eintrag.Betrag
+        buchung.Buchungswaehrung = If(eintrag.Wkz = String.Empty, _sageImporter.MandantProperties.WKz, eintrag.Wkz.ToUpperInvariant)
+        If buchung.Buchungswaehrung <> _sageImporter.MandantProperties.WKz Then Throw New Exception($"Buchungen in {buchung.Buchungswaehrung} werden nicht importiert, nur in {_sageImporter.MandantProperties.WKz}.")
+
+        If art <= 2 Then SetSteuer(buchung, Map(settings.Steuercodes, Feld(fields, 8), Feld(fields, 8)), If(art = 1, Steuerart.UstHaben, Steuerart.VstSoll))
+        AddKostenbuchung(buchung, If(settings.UseSammelkostenstelle AndAlso Feld(fields, 9) <> String.Empty, settings.SammelKstKonto, Feld(fields, 9)),
+                         If(settings.UseSammelkostentraeger AndAlso Feld(fields, 10) <> String.Empty, settings.SammelKtrKonto, Feld(fields, 10)), art = 3)
+        If buchung.IsOpAnlage Then
+            Dim op = buchung.AddOpAnlage(buchung.Belegnummer, buchung.Belegdatum, buchung.Buchungsbetrag)
+            op.SetInkassoart(GetInkassoart(settings, Feld(fields, 11), isDebitor))
+            op.Mahnstufe = CShort(Val(Map(settings.Mahnstufen, Feld(fields, 12), Feld(fields, 12))))
+        ElseIf buchung.IsOpAusgleich Then
+            buchung.AddOpAusgleich(buchung.Belegnummer, buchung.Buchungsbetrag, 0)
+        End If
+
+        eintrag.Belegnummer = buchung.Belegnummer
+        eintrag.Buchungstext = buchung.Buchungstext
+        eintrag.Wkz = buchung.Buchungswaehrung
+        If Not buchung.Validate() Then Throw New Exception(buchung.Errors.GetErrorSummary())
+        Return buchung
+    End Function
+
+    ''' <summary>
+    ''' An invoice with a tax code gets the tax type of its side and the tax its amount (gross)
+    ''' contains at the code's rate; without a code it is posted without tax.
+    ''' </summary>
+    Private Sub SetSteuer(ByVal buchung As IBuchung, ByVal steuercode As String, ByVal art As Steuerart)
+        buchung.Steuerart = If(steuercode = String.Empty, Steuerart.KeineSteuer, art)
+        If steuercode = String.Empty Then Return
+        Dim code = _sageImporter.SteuercodeService.GetSteuercodes().FirstOrDefault(Function(s) CStr(s.SteuercodeId) = steuercode)
+        If code Is Nothing Then Throw New Exception($"Den Steuercode '{steuercode}' gibt es nicht.")
+        Dim satz As Decimal = code.Steuersatz.GetValueOrDefault
+        buchung.Steuercode = code.SteuercodeId
+        buchung.Steuerbetrag = Math.Round(buchung.Buchungsbetrag * satz / (100 + satz), 2)
+    End Sub
+
+    ''' <summary>
+    ''' The cost posting of the net amount on the cost centre and cost unit, where one is given; a
+    ''' cost posting line (KST) must give one.
+    ''' </summary>
+    Private Sub AddKostenbuchung(ByVal buchung As IBuchung, ByVal kostenstelle As String, ByVal kostentraeger As String, ByVal isKst As Boolean)
+        If kostenstelle = String.Empty AndAlso kostentraeger = String.Empty Then
+            If isKst Then Throw New Exception("Die Kostenbuchung hat weder Kostenstelle noch Kostenträger.")
+            Return
+        End If
+        If kostenstelle <> String.Empty AndAlso _sageImporter.KstKtrService.GetKostenstelle(kostenstelle) Is Nothing Then Throw New Exception($"Die Kostenstelle '{kostenstelle}' gibt es nicht.")
+        If kostentraeger <> String.Empty AndAlso _sageImporter.KstKtrService.GetKostentraeger(kostentraeger) Is Nothing Then Throw New Exception($"Den Kostenträger '{kostentraeger}' gibt es nicht.")
+        buchung.AddKostenbuchung(If(kostenstelle = String.Empty, Nothing, kostenstelle), If(kostentraeger = String.Empty, Nothing, kostentraeger), buchung.Buchungsbetrag - buchung.Steuerbetrag)
+    End Sub
+
+    ''' <summary>
+    ''' The collection type the settings give the payment type of an invoice (S self-payer, B direct
+    ''' debit, N cash on delivery); none without one.
+    ''' </summary>
+    Private Shared Function GetInkassoart(ByVal settings As BuchungSettings, ByVal zahlungsart As String, ByVal isDebitor As Boolean) As String
+        Select Case zahlungsart.ToUpperInvariant
+            Case String.Empty
+                Return Nothing
+            Case "S"
+                Return If(isDebitor, settings.InkassoSelbstzahlerDeb, settings.InkassoSelbstzahlerKred)
+            Case "B"
+                Return If(isDebitor, settings.InkassoBankeinzugDeb, settings.InkassoBankeinzugKred)
+            Case "N"
+                Return If(isDebitor, settings.InkassoNachnahmeDeb, settings.InkassoNachnahmeKred)
+        End Select
+        Throw New Exception($"Unbekannte Zahlungsart '{zahlungsart}'.")
+    End Function
 
     ''' <summary>
     ''' Keeps, moves or deletes the file by FileHandler; a failure is shown, the import stays.

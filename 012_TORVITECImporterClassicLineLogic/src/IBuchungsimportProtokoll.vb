@@ -24,3 +24,20 @@ Public Interface IBuchungsimportProtokoll
     ''' </summary>
     ReadOnly Property Tan As Integer
 End Interface
+
+Friend Class BuchungsimportProtokoll
+    Implements IBuchungsimportProtokoll
+
+    Public Property Index As Integer Implements IBuchungsimportProtokoll.Index
+    Public Property Buchungsart As Short Implements IBuchungsimportProtokoll.Buchungsart
+    Public Property Belegnummer As String Implements IBuchungsimportProtokoll.Belegnummer
+    Public Property Belegdatum As Date Implements IBuchungsimportProtokoll.Belegdatum
+    Public Property Kontonummer As String Implements IBuchungsimportProtokoll.Kontonummer
+    Public Property Gegenkonto As String Implements IBuchungsimportProtokoll.Gegenkonto
+    Public Property Buchungstext As String Implements IBuchungsimportProtokoll.Buchungstext
+    Public Property Betrag As Decimal Implements IBuchungsimportProtokoll.Betrag
+    Public Property Wkz As String Implements IBuchungsimportProtokoll.Wkz
+    Public Property Status As Short Implements IBuchungsimportProtokoll.Status
+    Public Property Message As String Implements IBuchungsimportProtokoll.Message
+    Public Property Tan As Integer Implements IBuchungsimportProtokoll.Tan
+End Class

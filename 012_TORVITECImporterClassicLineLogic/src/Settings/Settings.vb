@@ -416,7 +416,7 @@ Public Class KstKtrSettings
 End Class
 
 ''' <summary>
-''' The settings of the posting import (the import itself comes later).
+''' The settings of the posting import (see ClassicLineWizard.GetBuchung).
 ''' </summary>
 Public Class BuchungSettings
     Inherits SettingsEntityBase
@@ -441,6 +441,10 @@ Public Class BuchungSettings
         _mappingCollectionList = New List(Of IMappingValueList) From {Steuercodes, Einmaldebitoren, Einmalkreditoren, Mahnstufen}
     End Sub
 
+    ''' <summary>
+    ''' The posting text: 0 the file's text, 1 the document number and the file's text
+    ''' (ExtendedComboBoxType.Buchungen_Verwendungszweck).
+    ''' </summary>
     Public Property Verwendungszweck As Short
         Get
             Return _verwendungszweck

@@ -89,8 +89,7 @@ Public Class SettingsService
     End Function
 
     ''' <summary>
-    ''' The choices that the master-data import honours; the collection types offer the company's
-    ''' collection types, the posting purpose (of the later posting import) none yet.
+    ''' The choices that the imports honour; the collection types offer the company's collection types.
     ''' </summary>
     Public Overloads Function GetComboBoxValues(ByVal cboType As ExtendedComboBoxType, ByVal includeEmptyItem As Boolean) As IEnumerable(Of IComboBoxValue) Implements ISettingsService.GetComboBoxValues
         Dim values As ComboBoxValueCollection = ComboBoxValueCollection.GetComboBoxValues(includeEmptyItem)
@@ -105,6 +104,9 @@ Public Class SettingsService
                 values.Add(ComboBoxValue.GetComboBoxValue(0S, "Kein SEPA-Mandat"))
                 values.Add(ComboBoxValue.GetComboBoxValue(1S, "SEPA-Basislastschrift-Mandat"))
                 values.Add(ComboBoxValue.GetComboBoxValue(2S, "SEPA-Firmenlastschrift-Mandat"))
+            Case ExtendedComboBoxType.Buchungen_Verwendungszweck
+                values.Add(ComboBoxValue.GetComboBoxValue(0S, "Buchungstext der Datei"))
+                values.Add(ComboBoxValue.GetComboBoxValue(1S, "Belegnummer und Buchungstext der Datei"))
             Case ExtendedComboBoxType.Diverse_FileHandler
                 values.Add(ComboBoxValue.GetComboBoxValue(0S, "Datei behalten"))
                 values.Add(ComboBoxValue.GetComboBoxValue(1S, "Datei in das Zielverzeichnis verschieben"))
