@@ -27,13 +27,6 @@ Public Class ClassicLineTests
         service.Save(settings)
     End Sub
 
-    Private Shared Sub AddMapping(list As IMappingValueList, externalValue As String, targetValue As String)
-        Dim item = list.GetNewItem()
-        item.ExternalValue = externalValue
-        item.TargetValue = targetValue
-        CType(list, ICollection(Of IMappingValue)).Add(item)
-    End Sub
-
     ''' <summary>The log of the import of the lines as "record type, status, imported id".</summary>
     Private Function Import(ParamArray lines As String()) As String()
         IO.File.WriteAllLines(_file, lines)

@@ -21,3 +21,15 @@ Public Class TestCompany
     End Sub
 
 End Class
+
+''' <summary>The settings' mapping lists of the format tests.</summary>
+Public Module Mappings
+
+    Public Sub AddMapping(list As IMappingValueList, externalValue As String, targetValue As String)
+        Dim item = list.GetNewItem()
+        item.ExternalValue = externalValue
+        item.TargetValue = targetValue
+        CType(list, ICollection(Of IMappingValue)).Add(item)
+    End Sub
+
+End Module

@@ -36,7 +36,7 @@ Friend Class SettingsControl
 #Region "Events for ISettingsControl"
     Public Event Close(sender As Object, e As EventArgs) Implements ISettingsControl.Close
     Public Event ShowErrorMessage(sender As Object, message As String) Implements ISettingsControl.ShowErrorMessage
-    Public Event ShowWarningMessageBox(sender As Object, e As MessageBoxEventArgs) Implements ISettingsControl.ShowWarningMessageBox
+    Public Event ShowWarningMessageBox(sender As Object, warningMsg As String) Implements ISettingsControl.ShowWarningMessageBox
     Public Event ShowMessageBox(sender As Object, e As MessageBoxEventArgs) Implements ISettingsControl.ShowMessageBox
 #End Region
 
@@ -81,7 +81,7 @@ Friend Class SettingsControl
 
 
     'methods
-    Public Function IsAllowedToClose() As Boolean
+    Public Function IsAllowedToClose() As Boolean Implements ISettingsControl.IsAllowedToClose
         Try
             If _settingsService.IsDirty(_settings) Then
                 Dim mbEde = New MessageBoxEventArgs With {
@@ -123,8 +123,12 @@ Friend Class SettingsControl
         InitControlsDiverse()
 
         ' Bind the settings only after every lookup and mapping grid has its value list, so bound
-        ' values arrive at filled combos. The nested binding sources follow through their
-        ' DataMember.
+        ' values arrive at filled combos. Under Mono a BindingSource drops a DataMember that its data
+        ' source does not offer when it is set, so each section's source gets its section itself.
+        bsAdrSettings.DataSource = _settings.AdresseSettings
+        bsDebSettings.DataSource = _settings.DebitorSettings
+        bsKredSettings.DataSource = _settings.KreditorSettings
+        bsDiverseSettings.DataSource = _settings.DiverseSettings
         bsSettings.DataSource = _settings
     End Sub
 
@@ -137,22 +141,22 @@ Friend Class SettingsControl
         cboAdrName1NatPerson.InitControl(_settingsService.GetComboBoxValues(ExtendedComboBoxType.AdrNameNatPerson, False))
 
         'Init Combobox Land
-        cboAdrLand.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Land, False))
+        cboAdrLand.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Laender, False))
 
         'Init ComboBox Sprache
-        cboAdrSprache.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Sprache, False))
+        cboAdrSprache.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Sprachen, False))
 
         'Init ComboBox Gruppe
-        cboAdrGruppe.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Gruppe, True))
+        cboAdrGruppe.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Adressgruppen, True))
 
         'init MappingGrid LaenderListe
-        mgAdrLaender.InitControl(_settings.AdresseSettings.Laender, _settingsService, ComboBoxValueType.Land)
+        mgAdrLaender.InitControl(_settings.AdresseSettings.Laender, _settingsService, ComboBoxValueType.Laender)
 
         'init MappingGrid SpracheListe
-        mgAdrSprachen.InitControl(_settings.AdresseSettings.Sprachen, _settingsService, ComboBoxValueType.Sprache)
+        mgAdrSprachen.InitControl(_settings.AdresseSettings.Sprachen, _settingsService, ComboBoxValueType.Sprachen)
 
         'init MappingGrid ZKD
-        mgAdrZKD.InitControl(_settings.AdresseSettings.Zahlungskonditionen, _settingsService, ComboBoxValueType.Zahlungskondition)
+        mgAdrZKD.InitControl(_settings.AdresseSettings.Zahlungskonditionen, _settingsService, ComboBoxValueType.Zahlungskonditionen)
 
     End Sub
 
@@ -162,28 +166,28 @@ Friend Class SettingsControl
         cboDebMatchcode.InitControl(_settingsService.GetComboBoxValues(ExtendedComboBoxType.DebKredMatchcode, False))
 
         'Init ComboBox Sammelkonten
-        cboDebSammelkonto.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.SachkontoDebitor, False))
+        cboDebSammelkonto.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.SammelkontoDeb, False))
 
         'Init combobox Gruppe
-        cboDebGruppe.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.KontoGruppeDebitor, True))
+        cboDebGruppe.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Kundengruppen, True))
 
         'Init ComboBox Zahlungskondition
-        cboDebZKD.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Zahlungskondition, True))
+        cboDebZKD.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Zahlungskonditionen, True))
 
         'Init ComboBox Formularvariante
-        cboDebFormularvariante.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Formularvariante, True))
+        cboDebFormularvariante.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Formularvarianten, True))
 
         'Init ComboBox Vertereter
         cboDebVertreter.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Vertreter, True))
 
         'Init ComboBox Tour
-        cboDebTour.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Tour, True))
+        cboDebTour.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Touren, True))
 
         'Init ComboBox Preisliste
-        cboDebPreisliste.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Preisliste, True))
+        cboDebPreisliste.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Preislisten, True))
 
         'Init Combobox Rabattgruppe
-        cboDebRabattgruppe.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Rabattgruppe, True))
+        cboDebRabattgruppe.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Rabattgruppen, True))
 
         'Init Mapping Grid Vertreter
         mgDebVertreter.InitControl(_settings.DebitorSettings.Vertreter, _settingsService, ComboBoxValueType.Vertreter)
@@ -196,16 +200,16 @@ Friend Class SettingsControl
         cboKredMatchcode.InitControl(_settingsService.GetComboBoxValues(ExtendedComboBoxType.DebKredMatchcode, False))
 
         'Init ComboBox Sammelkonten
-        cboKredSammelkonto.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.SachkontoKreditor, False))
+        cboKredSammelkonto.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.SammelkontoKred, False))
 
         'Init combobox Gruppe
-        cboKredGruppe.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.KontoGruppeKreditor, True))
+        cboKredGruppe.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Lieferantengruppen, True))
 
         'Init ComboBox Zahlungskondition
-        cboKredZKD.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Zahlungskondition, True))
+        cboKredZKD.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Zahlungskonditionen, True))
 
         'Init ComboBox Formularvariante
-        cboKredFormularvariante.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Formularvariante, True))
+        cboKredFormularvariante.InitControl(_settingsService.GetComboBoxValues(ComboBoxValueType.Formularvarianten, True))
 
     End Sub
 

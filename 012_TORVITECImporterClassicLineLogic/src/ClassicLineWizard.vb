@@ -66,7 +66,7 @@ Public Class ClassicLineWizard
     End Property
 
     Protected Overrides Function GetDerivedUpdateModule() As Core.Updater.Interfaces.IUpdate
-        Return New ClassicLineUpdate()
+        Return New FormatUpdate(Name, GetType(ClassicLineWizard).Assembly)
     End Function
 
     Public Overrides Function SupportsDataType(ByVal type As IWizard.DataType) As Boolean
@@ -79,14 +79,7 @@ Public Class ClassicLineWizard
     ''' </summary>
     Private ReadOnly Property GuiFactory As IClassicLineGuiFactory
         Get
-            If _guiFactory Is Nothing Then
-                Dim file = IO.Path.Combine(IO.Path.GetDirectoryName(GetType(ClassicLineWizard).Assembly.Location), GUI_ASSEMBLY)
-                If Not IO.File.Exists(file) Then Return Nothing
-                _guiFactory = Reflection.Assembly.LoadFrom(file).GetTypes().
-                    Where(Function(t) GetType(IClassicLineGuiFactory).IsAssignableFrom(t) AndAlso Not t.IsAbstract).
-                    Select(Function(t) CType(Activator.CreateInstance(t), IClassicLineGuiFactory)).
-                    FirstOrDefault(Function(f) f.DevExpressVersion = _sageImporter.DevExpressVersion)
-            End If
+            If _guiFactory Is Nothing Then _guiFactory = FindGuiFactory(Of IClassicLineGuiFactory)(GUI_ASSEMBLY)
             Return _guiFactory
         End Get
     End Property
@@ -97,28 +90,11 @@ Public Class ClassicLineWizard
     ''' </summary>
     Public Overrides Function ImportStammdatenIntoSage(ByVal fileName As String) As IProtokollControl
         Dim settings As ISettings = New SettingsService(_sageImporter).GetSettings()
-        Dim saved As Integer = 0
-        _stammdatenProtokoll = New List(Of StammdatenimportProtokoll)
-
-        ReadRecords(fileName, Sub(zeile, fields)
-                                  Dim satzart As Short
-                                  Short.TryParse(fields(0), satzart)
-                                  Dim eintrag As New StammdatenimportProtokoll With {.Index = zeile, .Satzart = satzart, .Kontonummer = Feld(fields, 1), .Bezeichnung = Feld(fields, 2)}
-                                  If saved >= LicenseInfo.MaxDatensaetze Then
-                                      eintrag.Status = 1
-                                      eintrag.Message = DemoMessage
-                                  Else
-                                      Try
-                                          InTransaction(Sub() ImportDatensatz(fields, settings, eintrag))
-                                          If eintrag.Status >= 2 Then saved += 1
-                                      Catch ex As Exception
-                                          eintrag.Status = 0
-                                          eintrag.Message = ex.Message
-                                          eintrag.ImportedID = Nothing
-                                      End Try
-                                  End If
-                                  _stammdatenProtokoll.Add(eintrag)
-                              End Sub)
+        _stammdatenProtokoll = ImportRecords(fileName, Function(zeile, fields)
+                                                           Dim satzart As Short
+                                                           Short.TryParse(fields(0), satzart)
+                                                           Return New StammdatenimportProtokoll With {.Index = zeile, .Satzart = satzart, .Kontonummer = Feld(fields, 1), .Bezeichnung = Feld(fields, 2)}
+                                                       End Function, Sub(fields, eintrag) ImportDatensatz(fields, settings, eintrag))
 
         HandleFile(fileName, settings.DiverseSettings)
         Return GuiFactory?.GetNewStammdatenimportProtokollControl(_stammdatenProtokoll)
@@ -165,56 +141,6 @@ Public Class ClassicLineWizard
 
         HandleFile(fileName, settings.DiverseSettings)
         Return GuiFactory?.GetNewBuchungsimportProtokollControl(_buchungsProtokoll)
-    End Function
-
-    Private ReadOnly Property DemoMessage As String
-        Get
-            Return $"Demoversion: es werden höchstens {LicenseInfo.MaxDatensaetze} Datensätze importiert."
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' Calls the action with the line number and the trimmed fields of each line of the file that is
-    ''' not blank, with the progress meter.
-    ''' </summary>
-    Private Sub ReadRecords(ByVal fileName As String, ByVal action As Action(Of Integer, String()))
-        Dim lines As String() = IO.File.ReadAllLines(fileName, Text.Encoding.UTF8)
-        RaiseMeterInitEvent(Me, New MeterInitEventArgs(lines.Length))
-        Try
-            For index As Integer = 0 To lines.Length - 1
-                RaiseMeterUpdateEvent(Me, New MeterUpdateEventArgs(index + 1, lines.Length))
-                If String.IsNullOrWhiteSpace(lines(index)) Then Continue For
-                action(index + 1, lines(index).Split(";"c).Select(Function(f) f.Trim).ToArray)
-            Next
-        Finally
-            RaiseMeterRemoveEvent(Me, EventArgs.Empty)
-        End Try
-    End Sub
-
-    ''' <summary>
-    ''' Runs the action in the main-device transaction, which a failure rolls back.
-    ''' </summary>
-    Private Sub InTransaction(ByVal action As Action)
-        _sageImporter.BeginnMainDeviceTransaction()
-        Try
-            action()
-            _sageImporter.CommitMainDeviceTransaction()
-        Catch
-            _sageImporter.RollbackMainDeviceTransaction()
-            Throw
-        End Try
-    End Sub
-
-    Private Shared Function Feld(ByVal fields As String(), ByVal index As Integer) As String
-        Return If(index < fields.Length, fields(index), String.Empty)
-    End Function
-
-    ''' <summary>
-    ''' The target value of the file's value in the mapping list; the default when the list has none.
-    ''' </summary>
-    Private Shared Function Map(ByVal list As IMappingValueList, ByVal value As String, ByVal defaultValue As String) As String
-        If Not String.IsNullOrEmpty(value) AndAlso list.Contains(value) Then Return list.GetMappedValue(value)
-        Return defaultValue
     End Function
 
     Private Sub ImportDatensatz(ByVal fields As String(), ByVal settings As ISettings, ByVal eintrag As StammdatenimportProtokoll)
@@ -329,13 +255,6 @@ Public Class ClassicLineWizard
         SetOutcome(eintrag, If(isNew, 3S, 2S), kstKtr.KstStelleId)
     End Sub
 
-    Private Shared Sub SetOutcome(ByVal eintrag As StammdatenimportProtokoll, ByVal status As Short, ByVal id As String)
-        eintrag.Status = status
-        eintrag.Kontonummer = id
-        eintrag.ImportedID = id
-        eintrag.Message = {"", "Bereits vorhanden, nicht aktualisiert.", "Aktualisiert.", "Importiert."}(status)
-    End Sub
-
     ''' <summary>
     ''' The valid posting of a line (fields as the README describes them). A debtor (RA, ZE) or
     ''' creditor (RE, ZA) of the file is the mapped one-time account of its Einmal... list, else the
@@ -439,23 +358,5 @@ Public Class ClassicLineWizard
         End Select
         Throw New Exception($"Unbekannte Zahlungsart '{zahlungsart}'.")
     End Function
-
-    ''' <summary>
-    ''' Keeps, moves or deletes the file by FileHandler; a failure is shown, the import stays.
-    ''' </summary>
-    Private Sub HandleFile(ByVal fileName As String, ByVal settings As DiverseSettings)
-        Try
-            Select Case settings.FileHandler
-                Case 1
-                    If String.IsNullOrWhiteSpace(settings.TargetFolder) Then Throw New Exception("Es ist kein Zielverzeichnis eingestellt.")
-                    IO.File.Move(fileName, IO.Path.Combine(settings.TargetFolder, IO.Path.GetFileName(fileName)))
-                Case 2
-                    IO.File.Delete(fileName)
-            End Select
-        Catch ex As Exception
-            RaiseShowMessageBoxEvent(Me, New MessageBoxEventArgs With {.Message = $"Die Datei '{fileName}' konnte nicht verschoben oder gelöscht werden: {ex.Message}",
-                                                                      .Caption = Name, .Buttons = MessageBoxButtons.OK, .Icon = MessageBoxIcon.Warning})
-        End Try
-    End Sub
 
 End Class

@@ -25,14 +25,14 @@ Public Interface IStammdatenimportProtokoll
 End Interface
 
 Friend Class StammdatenimportProtokoll
-    Implements IStammdatenimportProtokoll
+    Implements IStammdatenimportProtokoll, IImportProtokollEintrag
 
     Public Property Index As Integer Implements IStammdatenimportProtokoll.Index
     Public Property Satzart As Short Implements IStammdatenimportProtokoll.Satzart
-    Public Property Kontonummer As String Implements IStammdatenimportProtokoll.Kontonummer
+    Public Property Kontonummer As String Implements IStammdatenimportProtokoll.Kontonummer, IImportProtokollEintrag.Kontonummer
     Public Property Bezeichnung As String Implements IStammdatenimportProtokoll.Bezeichnung
-    Public Property Status As Short Implements IStammdatenimportProtokoll.Status
-    Public Property Message As String Implements IStammdatenimportProtokoll.Message
-    Public Property ImportedID As String Implements IStammdatenimportProtokoll.ImportedID
+    Public Property Status As Short Implements IStammdatenimportProtokoll.Status, IImportProtokollEintrag.Status
+    Public Property Message As String Implements IStammdatenimportProtokoll.Message, IImportProtokollEintrag.Message
+    Public Property ImportedID As String Implements IStammdatenimportProtokoll.ImportedID, IImportProtokollEintrag.ImportedID
     Public Property Command As ExecuteCommand Implements IStammdatenimportProtokoll.Command
 End Class
