@@ -39,7 +39,7 @@ Namespace DevExpress.XtraEditors
 
         ''' <summary>
         ''' Raised before the control's own Validating, which bindings listen to. A refusal (Cancel)
-        ''' made here stays, although Mono's bindings reset Cancel when they take the value.
+        ''' made here stays, and the bindings do not take the refused value.
         ''' </summary>
         Public Shadows Custom Event Validating As CancelEventHandler
             AddHandler(value As CancelEventHandler)
@@ -130,9 +130,9 @@ Namespace DevExpress.XtraEditors
 
         Protected Overrides Sub OnValidating(e As CancelEventArgs)
             RaiseEvent Validating(Me, e)
-            Dim refused As Boolean = e.Cancel
+            ' A refused value is not handed to the bindings: Mono's would write it into the source.
+            If e.Cancel Then Return
             MyBase.OnValidating(e)
-            e.Cancel = e.Cancel OrElse refused
         End Sub
 
         Protected Overrides Sub OnValidated(e As EventArgs)
