@@ -36,22 +36,11 @@ Public Class GruppeRepository
    End Function
 
    Protected Overrides Function GetGruppeList(ByVal selectQry As String) As IEnumerable(Of Base.GruppeBase)
-      Dim retVal As New List(Of Base.GruppeBase)
-      For Each row As DataRow In _helper.GetDataTable(selectQry).Rows
-         Dim item As New Gruppe(CType(row(PRIMARYKEY_TYP), Entities.GruppenTyp), CStr(row(PRIMARYKEY_GRUPPE)), CInt(row(PRIMARYKEY_GRUPPEINT)), CShort(row(PRIMARYKEY_MANDANT)), CLng(row(TIMESTAMP)))
-         RepositoryHelper.Fill(item, row, item.GetAllSqlFieldValues)
-         retVal.Add(item)
-      Next
-      Return retVal
+      Return _helper.GetEntities(Of Base.GruppeBase)(selectQry, Function(row) New Gruppe(CType(row(PRIMARYKEY_TYP), Entities.GruppenTyp), CStr(row(PRIMARYKEY_GRUPPE)), CInt(row(PRIMARYKEY_GRUPPEINT)), CShort(row(PRIMARYKEY_MANDANT)), CLng(row(TIMESTAMP))))
    End Function
 
    Protected Friend Overrides Function Save(ByVal gruppe As Base.GruppeBase) As Boolean
-      If gruppe.IsNew Then
-         _helper.Insert(TABLENAME, gruppe.GetAllSqlFieldValues)
-      ElseIf Not _helper.Update(TABLENAME, gruppe.GetChangedSqlFieldValues, gruppe.GetPrimaryKeyValues, gruppe.Timestamp) Then
-         Throw GetExceptionForInvalidTimestamp(gruppe)
-      End If
-      Return True
+      Return _helper.Save(TABLENAME, gruppe, Function() GetExceptionForInvalidTimestamp(gruppe))
    End Function
 
    Protected Friend Overrides Function IsDeleteAllowed(ByVal gruppe As Base.GruppeBase, ByRef outMsg As String) As Boolean
