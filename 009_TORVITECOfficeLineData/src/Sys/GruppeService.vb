@@ -67,9 +67,6 @@ Public Class GruppeService
       End Get
    End Property
 
-   ''' <summary>
-   ''' A new group of the type gets the next free GruppeInt of that type.
-   ''' </summary>
    Protected Overrides Function GetNewDerivedEntity(ByVal typ As Entities.GruppenTyp) As Base.GruppeBase
       Return New Gruppe(typ, String.Empty, 0, _repository.GetCurrentMandantID, 0)
    End Function

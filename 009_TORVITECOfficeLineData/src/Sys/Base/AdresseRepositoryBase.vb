@@ -179,16 +179,16 @@ Namespace Sys.Base
       ' Each block is added only when its list has entries. An empty list means no restriction,
       ' not "match nothing".
       If f.IdList.Count > 0 Then
-        sb.AppendLine(WhereClauseHelper.GetInClause(GetSqlFieldName(NameOf(AdresseBase.AdresseId)), f.IdList.ToSqlString, f.IsExcludedIdList, True))
+        sb.AppendLine(WhereClauseHelper.GetInClause(GetSqlFieldName(NameOf(Adresse.AdresseId)), f.IdList.ToSqlString, f.IsExcludedIdList, True))
       End If
       If f.MatchcodeLikeList.Count > 0 Then
-        sb.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(AdresseBase.Matchcode)), f.MatchcodeLikeList, f.IsExcludedMatchcodeLikeList, True))
+        sb.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(Adresse.Matchcode)), f.MatchcodeLikeList, f.IsExcludedMatchcodeLikeList, True))
       End If
       If f.KtoIdList.Count > 0 Then
         ' The Kto block is written by hand and ends with AND, as every fragment before the Mandant
         ' line must. An address is matched only if a KHKKontokorrent row of the current Mandant
         ' references it.
-        sb.AppendLine($"  {GetSqlFieldName(NameOf(AdresseBase.AdresseId))} IN (")
+        sb.AppendLine($"  {GetSqlFieldName(NameOf(Adresse.AdresseId))} IN (")
         sb.AppendLine("       SELECT Adresse FROM KHKKontokorrent ")
         sb.AppendLine($"       WHERE Mandant = {GetCurrentMandantID} AND ")
         sb.AppendLine($"          Kto IN ({f.KtoIdList.ToSqlString}) ")
@@ -250,8 +250,8 @@ Namespace Sys.Base
       ' properties share one flat key space. A duplicate key makes the initializer throw
       ' ArgumentException while the repository is being constructed.
       Dim d = New Dictionary(Of String, Integer) From {
-        {NameOf(AdresseBase.Matchcode), 50},
-        {NameOf(AdresseBase.Anrede), 50},
+        {NameOf(Adresse.Matchcode), 50},
+        {NameOf(Adresse.Anrede), 50},
         {NameOf(AdresseBase.Name1), 50},
         {NameOf(AdresseBase.Name2), 50},
         {NameOf(AdresseBase.LieferZusatz), 64},
@@ -264,18 +264,18 @@ Namespace Sys.Base
         {NameOf(AdresseBase.PostLand), 3},
         {NameOf(AdresseBase.PostPLZ), 24},
         {NameOf(AdresseBase.PostOrt), 40},
-        {NameOf(AdresseBase.Ansprache), 50},
-        {NameOf(AdresseBase.Telefon), 32},
-        {NameOf(AdresseBase.Telefax), 32},
-        {NameOf(AdresseBase.Mobilfunk), 32},
-        {NameOf(AdresseBase.EMail), 255},
-        {NameOf(AdresseBase.Homepage), 130},
-        {NameOf(AdresseBase.Sprache), 3},
-        {NameOf(AdresseBase.GruppeId), 10},
-        {NameOf(AdresseBase.Auswertungskennzeichen), 10},
-        {NameOf(AdresseBase.Referenz), 20},
-        {NameOf(AdresseBase.Abladestelle), 5},
-        {NameOf(AdresseBase.Werkschluessel), 3}
+        {NameOf(Adresse.Ansprache), 50},
+        {NameOf(Adresse.Telefon), 32},
+        {NameOf(Adresse.Telefax), 32},
+        {NameOf(Adresse.Mobilfunk), 32},
+        {NameOf(Adresse.EMail), 255},
+        {NameOf(Adresse.Homepage), 130},
+        {NameOf(Adresse.Sprache), 3},
+        {NameOf(Adresse.GruppeId), 10},
+        {NameOf(Adresse.Auswertungskennzeichen), 10},
+        {NameOf(Adresse.Referenz), 20},
+        {NameOf(Adresse.Abladestelle), 5},
+        {NameOf(Adresse.Werkschluessel), 3}
       }
       Return d
     End Function
@@ -288,11 +288,11 @@ Namespace Sys.Base
       ' Only names that differ are listed. Any other property name is used unchanged as the column
       ' name: GruppeId becomes Gruppe, but Matchcode stays Matchcode.
       Dim d = New Dictionary(Of String, String) From {
-        {NameOf(AdresseBase.AdresseId), PRIMARYKEY_ID},
-        {NameOf(AdresseBase.MandantId), PRIMARYKEY_MANDANT},
-        {NameOf(AdresseBase.GruppeId), "Gruppe"},
-        {NameOf(AdresseBase.IsA1Besteuerung), "A1Besteuerung"},
-        {NameOf(AdresseBase.IsAktiv), "Aktiv"}
+        {NameOf(Adresse.AdresseId), PRIMARYKEY_ID},
+        {NameOf(Adresse.MandantId), PRIMARYKEY_MANDANT},
+        {NameOf(Adresse.GruppeId), "Gruppe"},
+        {NameOf(Adresse.IsA1Besteuerung), "A1Besteuerung"},
+        {NameOf(Adresse.IsAktiv), "Aktiv"}
       }
       Return d
     End Function

@@ -62,8 +62,8 @@ Public MustInherit Class SepaMandatVerwendungRepositoryBase
       ' Sorted by mandate and then by Id, so the usages of one mandate are adjacent and in Id
       ' order.
       sb.AppendLine("ORDER BY")
-      sb.AppendLine("   " & GetSqlFieldName(NameOf(SepaMandatVerwendungBase.SepaMandatId)) & ",")
-      sb.AppendLine("   " & GetSqlFieldName(NameOf(SepaMandatVerwendungBase.Id)))
+      sb.AppendLine("   " & GetSqlFieldName(NameOf(SepaMandatVerwendung.SepaMandatId)) & ",")
+      sb.AppendLine("   " & GetSqlFieldName(NameOf(SepaMandatVerwendung.Id)))
 
       retVal = GetSepaMandatVerwendungList(sb.ToString)
 
@@ -93,7 +93,7 @@ Public MustInherit Class SepaMandatVerwendungRepositoryBase
       ' With an empty list no IN filter is added, and every usage of the current mandant is
       ' returned. A Nothing list throws here.
       If sepaMandatIdList.Count > 0 Then
-         sb.AppendLine(WhereClauseHelper.GetInClause(GetSqlFieldName(NameOf(SepaMandatVerwendungBase.SepaMandatId)), sepaMandatIdList.ToSqlString, False, True))
+         sb.AppendLine(WhereClauseHelper.GetInClause(GetSqlFieldName(NameOf(SepaMandatVerwendung.SepaMandatId)), sepaMandatIdList.ToSqlString, False, True))
       End If
 
       ' Results are always limited to the current mandant.
@@ -112,14 +112,14 @@ Public MustInherit Class SepaMandatVerwendungRepositoryBase
    Protected Overridable Function GetKHKSepaLsMandatVerwendungFieldNames() As IReadOnlyDictionary(Of String, String)
       Dim retVal As New Dictionary(Of String, String)
 
-		retVal.Add(NameOf(SepaMandatVerwendungBase.Id), PRIMARYKEY_ID)
-		retVal.Add(NameOf(SepaMandatVerwendungBase.MandantId), PRIMARYKEY_MANDANT)
+		retVal.Add(NameOf(SepaMandatVerwendung.Id), PRIMARYKEY_ID)
+		retVal.Add(NameOf(SepaMandatVerwendung.MandantId), PRIMARYKEY_MANDANT)
 		' The column is named MandatId, not SepaMandatId. Both the SELECT and the ORDER BY use
 		' this name.
-		retVal.Add(NameOf(SepaMandatVerwendungBase.SepaMandatId), "MandatId")
-		retVal.Add(NameOf(SepaMandatVerwendungBase.LastschriftDatum), "LastschriftDatum")
-		retVal.Add(NameOf(SepaMandatVerwendungBase.LastschriftBetrag), "LastschriftBetrag")
-		retVal.Add(NameOf(SepaMandatVerwendungBase.Verwendungszweck), "Verwendungszweck")
+		retVal.Add(NameOf(SepaMandatVerwendung.SepaMandatId), "MandatId")
+		retVal.Add(NameOf(SepaMandatVerwendung.LastschriftDatum), "LastschriftDatum")
+		retVal.Add(NameOf(SepaMandatVerwendung.LastschriftBetrag), "LastschriftBetrag")
+		retVal.Add(NameOf(SepaMandatVerwendung.Verwendungszweck), "Verwendungszweck")
 
       Return retVal
    End Function

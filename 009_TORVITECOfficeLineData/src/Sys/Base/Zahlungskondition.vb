@@ -404,9 +404,9 @@ Namespace Sys.Base
     Protected Overridable Function GetKHKZahlungskonditionenMaxLength() As IReadOnlyDictionary(Of String, Integer)
       Return New Dictionary(Of String, Integer) From
              {
-               {NameOf(ZahlungskonditionBase.ZahlungskondId), 10},
-               {NameOf(ZahlungskonditionBase.Bezeichnung), 50},
-               {NameOf(ZahlungskonditionBase.Inkassoart), 10}
+               {NameOf(Zahlungskondition.ZahlungskondId), 10},
+               {NameOf(Zahlungskondition.Bezeichnung), 50},
+               {NameOf(Zahlungskondition.Inkassoart), 10}
              }
     End Function
 
@@ -456,9 +456,9 @@ Namespace Sys.Base
     Protected Function GetSqlValue(entity As Object, prop As PropertyInfo) As Object
       Dim propName = prop.Name
       Select Case propName
-        Case NameOf(ZahlungskonditionBase.Nettobedingung),
-             NameOf(ZahlungskonditionBase.Skontobedingung1),
-             NameOf(ZahlungskonditionBase.Skontobedingung2)
+        Case NameOf(Zahlungskondition.Nettobedingung),
+             NameOf(Zahlungskondition.Skontobedingung1),
+             NameOf(Zahlungskondition.Skontobedingung2)
           ' Day terms are stored as "1;<days>", e.g. 14 becomes "1;14"; GetZahlungsfristToTage
           ' reads this back.
           Dim tageWert = ConversionHelper.ToInt16(prop.GetValue(entity))

@@ -34,6 +34,9 @@ Namespace Telrirel.Entities
         Inherits IPositionenShared
 
 #Region "Functions"
+        ''' <summary>
+        ''' The result is typed for sales, so VK fields can be set without a cast.
+        ''' </summary>
         Function AddArtikelposition(artikelnummer As String, auspraegungId As Integer) As IArtikelpositionVK
         Function AddAlternativposition(artikelnummer As String, auspraegungId As Integer) As IArtikelpositionVK
 #End Region 'Functions
