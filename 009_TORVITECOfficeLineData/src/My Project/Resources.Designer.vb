@@ -19,6 +19,12 @@ Namespace My.Resources
 
         Friend Property Culture() As Global.System.Globalization.CultureInfo
 
+        Friend ReadOnly Property AdresseDeleteErrorIsUsedInKontokorrent() As String
+            Get
+                Return ResourceManager.GetString("AdresseDeleteErrorIsUsedInKontokorrent", Culture)
+            End Get
+        End Property
+
         Friend ReadOnly Property AdresseValidateErrorMatchcode() As String
             Get
                 Return ResourceManager.GetString("AdresseValidateErrorMatchcode", Culture)
@@ -94,6 +100,54 @@ Namespace My.Resources
         Friend ReadOnly Property BelegVkNotVerkaufsbelegError() As String
             Get
                 Return ResourceManager.GetString("BelegVkNotVerkaufsbelegError", Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property BuchungAlreadySavedError() As String
+            Get
+                Return ResourceManager.GetString("BuchungAlreadySavedError", Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property BuchungBetragMissingError() As String
+            Get
+                Return ResourceManager.GetString("BuchungBetragMissingError", Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property BuchungBuchungsartInvalidError() As String
+            Get
+                Return ResourceManager.GetString("BuchungBuchungsartInvalidError", Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property BuchungBuchungsartNotAllowedError() As String
+            Get
+                Return ResourceManager.GetString("BuchungBuchungsartNotAllowedError", Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property BuchungKontoNotFoundError() As String
+            Get
+                Return ResourceManager.GetString("BuchungKontoNotFoundError", Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property BuchungPeriodeNotFoundError() As String
+            Get
+                Return ResourceManager.GetString("BuchungPeriodeNotFoundError", Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property BuchungSitzungNotFoundError() As String
+            Get
+                Return ResourceManager.GetString("BuchungSitzungNotFoundError", Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property BuchungSteuerartNotAllowedError() As String
+            Get
+                Return ResourceManager.GetString("BuchungSteuerartNotAllowedError", Culture)
             End Get
         End Property
 
@@ -328,6 +382,18 @@ Namespace My.Resources
         Friend ReadOnly Property KstTraegerValidateErrorVerdichtungBereitsBebucht() As String
             Get
                 Return ResourceManager.GetString("KstTraegerValidateErrorVerdichtungBereitsBebucht", Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property OpInkassoartNotFoundError() As String
+            Get
+                Return ResourceManager.GetString("OpInkassoartNotFoundError", Culture)
+            End Get
+        End Property
+
+        Friend ReadOnly Property OpZahlungskonditionNotFoundError() As String
+            Get
+                Return ResourceManager.GetString("OpZahlungskonditionNotFoundError", Culture)
             End Get
         End Property
 

@@ -202,7 +202,7 @@ Namespace Rewe
     ''' </summary>
     Public Sub SetCurrentBuchungsart(ByVal buchungsart As Entities.IBuchungsart) Implements Entities.IBuchung.SetCurrentBuchungsart
       If buchungsart Is Nothing OrElse Not ValidBuchungsarten.Any(Function(b) b.Code = buchungsart.Code) Then
-        Throw New ArgumentException(String.Format("Die Buchungsart {0} ist für diese Konten nicht zulässig.", buchungsart?.Code))
+        Throw New ArgumentException(String.Format(My.Resources.BuchungBuchungsartNotAllowedError, buchungsart?.Code))
       End If
       _buchungsart = buchungsart
       If buchungsart.Steuervorschlag.HasValue Then Steuerart = buchungsart.Steuervorschlag.Value
@@ -256,14 +256,14 @@ Namespace Rewe
     Public Function Validate() As Boolean Implements Entities.IBuchung.Validate
       ClearErrors()
       For Each side In {(KtoSoll, KtoSollTyp), (KtoHaben, KtoHabenTyp)}
-        If Not _service.ExistsKonto(side.Item1, side.Item2) Then AddError(String.Format("Das Konto {0} ({1}) gibt es nicht.", side.Item1, side.Item2))
+        If Not _service.ExistsKonto(side.Item1, side.Item2) Then AddError(String.Format(My.Resources.BuchungKontoNotFoundError, side.Item1, side.Item2))
       Next
-      If Buchungsbetrag = 0 Then AddError("Der Buchungsbetrag fehlt.")
-      If Not _service.ExistsPeriode(Periode) Then AddError(String.Format("Die Periode {0} gibt es nicht.", Periode))
+      If Buchungsbetrag = 0 Then AddError(My.Resources.BuchungBetragMissingError)
+      If Not _service.ExistsPeriode(Periode) Then AddError(String.Format(My.Resources.BuchungPeriodeNotFoundError, Periode))
       If _buchungsart Is Nothing Then
-        AddError("Die Buchung hat keine gültige Buchungsart.")
+        AddError(My.Resources.BuchungBuchungsartInvalidError)
       ElseIf Not ValidSteuerarten.Contains(Steuerart) Then
-        AddError(String.Format("Die Steuerart {0} ist für die Buchungsart {1} nicht zulässig.", Steuerart, _buchungsart.Code))
+        AddError(String.Format(My.Resources.BuchungSteuerartNotAllowedError, Steuerart, _buchungsart.Code))
       End If
       _userFields.Validate(Errors)
       Return Errors.Count = 0
@@ -480,7 +480,7 @@ Namespace Rewe
 
     Public Sub SetZKD(ByVal zahlungskondID As String) Implements Entities.IOpAnlage.SetZKD
       Dim zkd = _service.GetZahlungskonditionen.FirstOrDefault(Function(z) z.ZahlungskondId = zahlungskondID)
-      If zkd Is Nothing Then Throw New ArgumentException(String.Format("Die Zahlungskondition {0} gibt es nicht.", zahlungskondID))
+      If zkd Is Nothing Then Throw New ArgumentException(String.Format(My.Resources.OpZahlungskonditionNotFoundError, zahlungskondID))
       SetZKD(zkd)
     End Sub
 
@@ -497,7 +497,7 @@ Namespace Rewe
         Return
       End If
       _inkassoart = _service.GetInkassoarten.FirstOrDefault(Function(i) i.InkassoartId = inkassoartID)
-      If _inkassoart Is Nothing Then Throw New ArgumentException(String.Format("Die Inkassoart {0} gibt es nicht.", inkassoartID))
+      If _inkassoart Is Nothing Then Throw New ArgumentException(String.Format(My.Resources.OpInkassoartNotFoundError, inkassoartID))
     End Sub
   End Class
 
@@ -636,7 +636,7 @@ Namespace Rewe
       Dim status As New SavedStatus With {.SitzungID = sitzungID, .Errors = New List(Of String)}
       status.SitzungBezeichnung = CStr(_helper.GetValue("SELECT Bezeichnung FROM KHKBuchungssitzungen WHERE Mandant = @p0 AND SitzungID = @p1", _helper.MandantId, sitzungID))
       If status.SitzungBezeichnung Is Nothing Then
-        status.Errors.Add(String.Format("Die Sitzung {0} gibt es nicht.", sitzungID))
+        status.Errors.Add(String.Format(My.Resources.BuchungSitzungNotFoundError, sitzungID))
         Return status
       End If
 
@@ -648,7 +648,7 @@ Namespace Rewe
         If buchung Is Nothing Then
           status.Errors.Add(String.Format(My.Resources.UnknownType, item.GetType.ToString))
         ElseIf Not buchung.IsNew Then
-          status.Errors.Add(String.Format("Die Buchung {0} ist bereits gespeichert.", buchung.TanID))
+          status.Errors.Add(String.Format(My.Resources.BuchungAlreadySavedError, buchung.TanID))
         ElseIf Not buchung.Validate Then
           status.Errors.Add(buchung.GetErrorSummary)
         Else

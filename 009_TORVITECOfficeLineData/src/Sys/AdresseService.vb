@@ -79,7 +79,7 @@ Namespace Sys
         ''' </summary>
         Protected Friend Overrides Function IsDeleteAllowed(ByVal adresse As Base.AdresseBase, ByRef outMsg As String) As Boolean
             If _helper.Exists("SELECT 1 FROM KHKKontokorrent WHERE Mandant = @p0 AND Adresse = @p1", adresse.MandantId, adresse.AdresseId) Then
-                outMsg = "Die Adresse gehört zu einem Konto und kann nicht gelöscht werden."
+                outMsg = My.Resources.AdresseDeleteErrorIsUsedInKontokorrent
                 Return False
             End If
             Return True
