@@ -1,5 +1,3 @@
-Imports TORVITEC.Importer.Logic
-
 ''' <summary>
 ''' Finds the installed import formats: the IWizard classes in the assemblies beside this one.
 ''' </summary>

@@ -1,6 +1,3 @@
-Imports TORVITEC.Importer.Logic
-Imports TORVITEC.Importer.Logic.Settings
-
 Namespace Controls
 ''' <summary>
 ''' Angaben zum Buchungsimport: Sitzung, Buchungsdatum mit seiner Periode, Journal und ob die Sitzung

@@ -1,5 +1,3 @@
-Imports TORVITEC.Importer.Logic
-
 Namespace Forms
 ''' <summary>
 ''' Shows a format's settings control; its messages go through the FormController's message boxes.
