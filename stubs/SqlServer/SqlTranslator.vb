@@ -7,8 +7,6 @@ Friend Module SqlTranslator
     Private ReadOnly LiteralOrComment As New Regex("('(?:[^']|'')*'|--[^\n]*)")
 
     Public Function Translate(sql As String) As String
-        ' A GO line between batches ends a statement.
-        sql = Regex.Replace(sql, "(?im)^[ \t]*GO[ \t]*\r?$", ";")
         sql = Regex.Replace(sql, "(?i)\bIF\s+OBJECT_ID\s*\(\s*'[^']*'\s*\)\s+IS\s+NULL\s+CREATE\s+TABLE\b", "CREATE TABLE IF NOT EXISTS")
         sql = Regex.Replace(sql, "(?i)\bIF\s+OBJECT_ID\s*\(\s*'[^']*'\s*\)\s+IS\s+NOT\s+NULL\s+DROP\s+TABLE\b", "DROP TABLE IF EXISTS")
 
