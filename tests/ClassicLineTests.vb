@@ -124,6 +124,25 @@ Public Class ClassicLineTests
         Assert.True(service.IsDirty(settings))
     End Sub
 
+    <Fact>
+    Public Sub AnAccountWhoseAddressIsInactiveIsUpdated()
+        SaveSettings(Sub(s)
+                         s.DebitorSettings.UseClKontoForSage = True
+                         s.DebitorSettings.UpdateIfExists = True
+                         s.AdresseSettings.UpdateIfExists = True
+                     End Sub)
+        IO.File.WriteAllLines(_file, {"1;D200001;Alt GmbH"})
+        _wizard.ImportStammdaten(_file)
+        Dim adresse = _company.Importer.AdresseService.GetAdresse("D200001")
+        adresse.IsAktiv = False
+        _company.Importer.AdresseService.Save(adresse)
+
+        IO.File.WriteAllLines(_file, {"1;D200001;Neu GmbH"})
+        _wizard.ImportStammdaten(_file)
+
+        Assert.Equal("Neu GmbH", _company.Importer.KontokorrentService.GetDebitor("D200001").Matchcode)
+    End Sub
+
     ''' <summary>The postings of the lines in the session "Import März" as "kind, status, Tan" of the log.</summary>
     Private Function ImportBuchungen(ParamArray lines As String()) As String()
         IO.File.WriteAllLines(_file, lines)
@@ -155,7 +174,7 @@ Public Class ClassicLineTests
         Assert.Equal({19D, 38D}, {buchungen(0).Steuerbetrag, buchungen(1).Steuerbetrag})
         Assert.Equal("T2100 100 LS 1", $"{buchungen(0).Kostenbuchungen.Single.Kostenstelle} {buchungen(0).Kostenbuchungen.Single.Buchungsbetrag:0} {buchungen(0).OpAnlagen.Single.Inkassoart.InkassoartId} {buchungen(0).OpAnlagen.Single.Mahnstufe}")
         Assert.Equal("RE-1001", buchungen(2).OpAusgleiche.Single.OpNummer)
-        Assert.Equal("T1100 R1100", $"{buchungen(4).Kostenbuchungen.Single.Kostenstelle} {buchungen(4).Kostenbuchungen.Single.Kostentraeger}")
+        Assert.Equal("T1100 R1100 50", $"{buchungen(4).Kostenbuchungen.Single.Kostenstelle} {buchungen(4).Kostenbuchungen.Single.Kostentraeger} {buchungen(4).Kostenbuchungen.Single.BuchungsbetragEW:0}")
     End Sub
 
     <Fact>

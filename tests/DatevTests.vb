@@ -81,4 +81,23 @@ Public Class DatevTests
         Assert.Equal({"Neu, Eva", "Alt KG"}, {_company.Importer.KontokorrentService.GetDebitor("D069999").Matchcode, _company.Importer.KontokorrentService.GetKreditor("K099999").Matchcode})
     End Sub
 
+    <Fact>
+    Public Sub AnAccountWhoseAddressIsInactiveIsUpdated()
+        SaveSettings(Sub(s)
+                         s.DebitorSettings.UseDatevKontoForSage = True
+                         s.DebitorSettings.UpdateIfExists = True
+                         s.AdresseSettings.UpdateIfExists = True
+                     End Sub)
+        IO.File.WriteAllLines(_file, {"10001;Gärtnerei Linde GmbH;;;Rosenweg 5;50667;Köln;DE;DEU;;"})
+        _wizard.ImportStammdaten(_file)
+        Dim adresse = _company.Importer.AdresseService.GetAdresse("D010001")
+        adresse.IsAktiv = False
+        _company.Importer.AdresseService.Save(adresse)
+
+        IO.File.WriteAllLines(_file, {"10001;Gärtnerei Linde KG;;;Rosenweg 5;50667;Köln;DE;DEU;;"})
+        _wizard.ImportStammdaten(_file)
+
+        Assert.Equal("Gärtnerei Linde KG, Köln", _company.Importer.KontokorrentService.GetDebitor("D010001").Matchcode)
+    End Sub
+
 End Class

@@ -33,4 +33,14 @@ Public Class ImporterTests
         Assert.Equal("-", _company.NewImporter(benutzer).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.Buchungsdaten, "FilePath", "-"))
     End Sub
 
+    <Fact>
+    Public Sub SaveSageEntitiesPassesOnWhatAServiceRefuses()
+        Dim kreditor = _company.Importer.KontokorrentService.GetKreditor("K100001")
+        kreditor.Matchcode = String.Empty
+
+        Dim ex = Assert.Throws(Of Exception)(Sub() _company.Importer.SaveSageEntities(New OfficeLine.Data.Sys.Entities.IKontokorrentShared() {kreditor}))
+
+        Assert.Equal("Der Matchcode des Kontos fehlt.", ex.Message)
+    End Sub
+
 End Class

@@ -55,4 +55,14 @@ Public Class KontokorrentTests
         Assert.Contains("Konto", Assert.Throws(Of Exception)(Sub() _company.Importer.AdresseService.Delete(_company.Importer.AdresseService.GetAdresse("K100001"))).Message)
     End Sub
 
+    <Fact>
+    Public Sub ABookedAccountKeepsItsSpecialFunction()
+        Dim konten = _company.Importer.KontokorrentService
+        Dim debitor = konten.GetDebitor("D100001")
+        debitor.KtoTyp = OfficeLine.Data.Sys.Entities.KtoTyp.Einmalkto
+
+        Assert.Contains("Sonderfunktion", Assert.Throws(Of Exception)(Sub() konten.Save(debitor)).Message)
+        Assert.Equal(OfficeLine.Data.Sys.Entities.KtoTyp.Standard, konten.GetDebitor("D100001").KtoTyp)
+    End Sub
+
 End Class

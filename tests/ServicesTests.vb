@@ -25,4 +25,20 @@ Public Class ServicesTests
         Assert.Equal({"8", "8", "3", "Lastschrift"}, {ls.Nettobedingung.ToString, ls.Skontobedingung1.ToString, ls.Skontoprozent1.ToString("0"), ls.Inkassoart.Bezeichnung})
     End Sub
 
+    <Fact>
+    Public Sub AGroupIsSavedAgainFromTheSameObjectAlsoAfterARename()
+        Dim service = _company.Importer.GruppeService
+        Dim gruppe = service.GetNewAdressgruppe()
+        gruppe.Gruppe = "DRV"
+        service.Save(gruppe)
+        gruppe.Bezeichnung = "Druckereien"
+        service.Save(gruppe)
+        gruppe.Gruppe = "DRUCK"
+        service.Save(gruppe)
+        gruppe.Bezeichnung = "Druck"
+        service.Save(gruppe)
+
+        Assert.Equal({"ALLG Allgemein", "DRUCK Druck", "PRIV Privatkunden"}, Values(ComboBoxValueType.Adressgruppen))
+    End Sub
+
 End Class

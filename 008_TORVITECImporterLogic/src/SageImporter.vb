@@ -183,21 +183,28 @@ Public Class SageImporter
     Public Sub SaveSageEntities(ParamArray entity() As IEnumerable(Of [Shared].Data.IEntity)) Implements ISageImporter.SaveSageEntities
         For Each list In entity
             If list.All(Function(e) TypeOf e Is Sys.Entities.IGruppe) Then
-                _gruppeService.Save(list.Cast(Of Sys.Entities.IGruppe))
+                ThrowFailed(_gruppeService.Save(list.Cast(Of Sys.Entities.IGruppe)))
             ElseIf list.All(Function(e) TypeOf e Is Telrirel.Entities.IVertreter) Then
-                _vertreterService.Save(list.Cast(Of Telrirel.Entities.IVertreter))
+                ThrowFailed(_vertreterService.Save(list.Cast(Of Telrirel.Entities.IVertreter)))
             ElseIf list.All(Function(e) TypeOf e Is Sys.Entities.IAdresse) Then
-                _adresseService.Save(list.Cast(Of Sys.Entities.IAdresse))
+                ThrowFailed(_adresseService.Save(list.Cast(Of Sys.Entities.IAdresse)))
             ElseIf list.All(Function(e) TypeOf e Is Sys.Entities.IKontokorrentShared) Then
-                _kontokorrentService.Save(list.Cast(Of Sys.Entities.IKontokorrentShared))
+                ThrowFailed(_kontokorrentService.Save(list.Cast(Of Sys.Entities.IKontokorrentShared)))
             ElseIf list.All(Function(e) TypeOf e Is Sys.Entities.IBankverbindungShared) Then
-                _bankverbindungService.Save(list.Cast(Of Sys.Entities.IBankverbindungShared))
+                ThrowFailed(_bankverbindungService.Save(list.Cast(Of Sys.Entities.IBankverbindungShared)))
             ElseIf list.All(Function(e) TypeOf e Is Rewe.Entities.IKstKtr) Then
-                _kstKtrService.Save(list.Cast(Of Rewe.Entities.IKstKtr))
+                ThrowFailed(_kstKtrService.Save(list.Cast(Of Rewe.Entities.IKstKtr)))
             ElseIf list.All(Function(e) TypeOf e Is Rewe.Entities.ISachkonto) Then
-                _sachkontoService.Save(list.Cast(Of Rewe.Entities.ISachkonto))
+                ThrowFailed(_sachkontoService.Save(list.Cast(Of Rewe.Entities.ISachkonto)))
             End If
         Next
+    End Sub
+
+    ''' <summary>
+    ''' What a service refused reaches the caller as the single Save gives it: its messages in an exception.
+    ''' </summary>
+    Private Shared Sub ThrowFailed(Of T)(ByVal result As ResultInfo(Of T))
+        If result.CountFailed > 0 Then Throw New Exception(String.Join(Environment.NewLine, result.FailedItems.Values))
     End Sub
 
     ''' <summary>

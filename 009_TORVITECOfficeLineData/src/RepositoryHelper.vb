@@ -117,13 +117,14 @@ Public Class RepositoryHelper
 
     ''' <summary>
     ''' Inserts a new entity or writes the changed fields of a loaded one; when its Timestamp is no longer
-    ''' the row's, throws the exception the repository gives for that.
+    ''' the row's, throws the exception the repository gives for that. A loaded entity's row is that of
+    ''' the key given, else of its primary key.
     ''' </summary>
-    Public Function Save(ByVal table As String, ByVal entity As [Shared].Data.EntityBase, ByVal getTimestampException As Func(Of Exception)) As Boolean
+    Public Function Save(ByVal table As String, ByVal entity As [Shared].Data.EntityBase, ByVal getTimestampException As Func(Of Exception), Optional ByVal key As IReadOnlyDictionary(Of String, Object) = Nothing) As Boolean
         Dim item As [Shared].Data.IEntity = entity
         If item.IsNew Then
             Insert(table, item.GetAllSqlFieldValues)
-        ElseIf Not Update(table, item.GetChangedSqlFieldValues, item.GetPrimaryKeyValues, entity.Timestamp) Then
+        ElseIf Not Update(table, item.GetChangedSqlFieldValues, If(key, item.GetPrimaryKeyValues), entity.Timestamp) Then
             Throw getTimestampException()
         End If
         Return True

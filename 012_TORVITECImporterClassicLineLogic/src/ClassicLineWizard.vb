@@ -172,7 +172,9 @@ Public Class ClassicLineWizard
         End If
 
         Dim isNew As Boolean = konto Is Nothing
-        Dim adresse As IAdresse = If(isNew, _sageImporter.AdresseService.GetNewAdresse(), _sageImporter.AdresseService.GetAdresse(konto.AdresseId))
+        Dim filter = Sys.IAdresseService.AdresseFilter.GetFilterAll()
+        If Not isNew Then filter.IdList.Add(konto.AdresseId)
+        Dim adresse As IAdresse = If(isNew, _sageImporter.AdresseService.GetNewAdresse(), _sageImporter.AdresseService.GetAdresseList(filter).Single())
         If isNew OrElse adr.UpdateIfExists Then
             adresse.Name1 = Feld(fields, 2)
             adresse.Name2 = Feld(fields, 3)
@@ -338,7 +340,8 @@ Public Class ClassicLineWizard
         End If
         If kostenstelle <> String.Empty AndAlso _sageImporter.KstKtrService.GetKostenstelle(kostenstelle) Is Nothing Then Throw New Exception($"Die Kostenstelle '{kostenstelle}' gibt es nicht.")
         If kostentraeger <> String.Empty AndAlso _sageImporter.KstKtrService.GetKostentraeger(kostentraeger) Is Nothing Then Throw New Exception($"Den Kostenträger '{kostentraeger}' gibt es nicht.")
-        buchung.AddKostenbuchung(If(kostenstelle = String.Empty, Nothing, kostenstelle), If(kostentraeger = String.Empty, Nothing, kostentraeger), buchung.Buchungsbetrag - buchung.Steuerbetrag)
+        Dim kostenbuchung = buchung.AddKostenbuchung(If(kostenstelle = String.Empty, Nothing, kostenstelle), If(kostentraeger = String.Empty, Nothing, kostentraeger), buchung.Buchungsbetrag - buchung.Steuerbetrag)
+        kostenbuchung.BuchungsbetragEW = kostenbuchung.Buchungsbetrag
     End Sub
 
     ''' <summary>

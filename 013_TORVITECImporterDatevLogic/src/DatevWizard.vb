@@ -126,7 +126,9 @@ Public Class DatevWizard
         End If
 
         Dim isNew As Boolean = konto Is Nothing
-        Dim adresse As IAdresse = If(isNew, _sageImporter.AdresseService.GetNewAdresse(), _sageImporter.AdresseService.GetAdresse(konto.AdresseId))
+        Dim filter = Sys.IAdresseService.AdresseFilter.GetFilterAll()
+        If Not isNew Then filter.IdList.Add(konto.AdresseId)
+        Dim adresse As IAdresse = If(isNew, _sageImporter.AdresseService.GetNewAdresse(), _sageImporter.AdresseService.GetAdresseList(filter).Single())
         If isNew OrElse adr.UpdateIfExists Then
             adresse.Name1 = eintrag.Bezeichnung
             adresse.LieferStrasse = Feld(fields, 4)

@@ -6,9 +6,24 @@ Namespace Sys
 Public Class Gruppe
    Inherits Base.GruppeBase
 
+   ''' <summary>
+   ''' Gruppe as the row holds it: the loaded one, after each save the saved one.
+   ''' </summary>
+   Friend GruppeGespeichert As String
+
    Friend Sub New(ByVal typ As Entities.GruppenTyp, ByVal gruppe As String, ByVal gruppeInt As Integer, ByVal mandantID As Short, ByVal timestamp As Long)
       MyBase.New(typ, gruppe, gruppeInt, mandantID, timestamp)
+      GruppeGespeichert = gruppe
    End Sub
+
+   ''' <summary>
+   ''' The primary key of the row as it is stored.
+   ''' </summary>
+   Friend Function GetKey() As IReadOnlyDictionary(Of String, Object)
+      Dim key = GetPrimaryKeyValues.ToDictionary(Function(k) k.Key, Function(k) k.Value)
+      key(Base.GruppeRepositoryBase.PRIMARYKEY_GRUPPE) = GruppeGespeichert
+      Return key
+   End Function
 End Class
 
 ''' <summary>
@@ -24,7 +39,7 @@ Public Class GruppeRepository
    End Sub
 
    Protected Friend Overrides Function GetCurrentTimestamp(ByVal gruppe As Base.GruppeBase) As Long
-      Return _helper.GetTimestamp(TABLENAME, gruppe.GetPrimaryKeyValues)
+      Return _helper.GetTimestamp(TABLENAME, CType(gruppe, Gruppe).GetKey)
    End Function
 
    Protected Overrides Function GetDummyGruppe() As Base.GruppeBase
@@ -40,7 +55,9 @@ Public Class GruppeRepository
    End Function
 
    Protected Friend Overrides Function Save(ByVal gruppe As Base.GruppeBase) As Boolean
-      Return _helper.Save(TABLENAME, gruppe, Function() GetExceptionForInvalidTimestamp(gruppe))
+      _helper.Save(TABLENAME, gruppe, Function() GetExceptionForInvalidTimestamp(gruppe), CType(gruppe, Gruppe).GetKey)
+      CType(gruppe, Gruppe).GruppeGespeichert = gruppe.Gruppe
+      Return True
    End Function
 
    Protected Friend Overrides Function IsDeleteAllowed(ByVal gruppe As Base.GruppeBase, ByRef outMsg As String) As Boolean
@@ -48,7 +65,7 @@ Public Class GruppeRepository
    End Function
 
    Protected Friend Overrides Function Delete(ByVal gruppe As Base.GruppeBase) As Boolean
-      Return _helper.Delete(TABLENAME, gruppe.GetPrimaryKeyValues)
+      Return _helper.Delete(TABLENAME, CType(gruppe, Gruppe).GetKey)
    End Function
 End Class
 
