@@ -634,8 +634,8 @@ Namespace Sys.Base
 					AddError(String.Format(My.Resources.Resources.KontokorrentPlannedKtrAlreadyTakenError, KtoId))
 				End If
 			Else
-				' Bookings are only queried when a protected field changed. Sammelkonto, KtoId and
-				' KtoTyp are refused once the account is booked.
+				' Bookings are only queried when a protected field changed. Sammelkonto and KtoId
+				' are refused once the account is booked.
 				If Me.HasChanged(NameOf(Sammelkonto)) OrElse
 				   Me.HasChanged(NameOf(KtoId)) OrElse
 				   Me.HasChanged(NameOf(KtoTyp)) Then
