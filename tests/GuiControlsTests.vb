@@ -1,7 +1,8 @@
 ''' <summary>
 ''' Die Regeln, auf denen das Protokollfenster und der Update-Dialog stehen: die Zählungen in der
-''' Fußzeile des Protokolls (004 ImportProtokollBase, mit den Fußzeilen des Stammdatenprotokolls) und die drei
-''' Ausgänge des DBUpdater (002) auf einer temporären Datenbank des SQL-Server-Stand-ins. Unter Xvfb.
+''' Fußzeile des Protokolls (004 ImportProtokollBase, mit den Fußzeilen des Stammdatenprotokolls), Tab nach einem
+''' abgelehnten Wert (004 LabeledTextEdit, wie beim Initial der Einstellungen) und die drei Ausgänge des DBUpdater
+''' (002) auf einer temporären Datenbank des SQL-Server-Stand-ins. Unter Xvfb.
 ''' </summary>
 Public Class GuiControlsTests
     Implements IDisposable
@@ -45,6 +46,33 @@ Public Class GuiControlsTests
 
         Assert.Equal({"Satzart 1: 3", "Satzart 2: 1", "Satzart 4: 1", "Satzart 5: 1", "Status 0: 1", "Status 1: 1", "Status 2: 1", "Status 3: 3"},
                      totals.Select(Function(t) $"{t.Key}: {t.Value}").OrderBy(Function(t) t))
+    End Sub
+
+    <Fact>
+    Public Sub Tab_nach_abgelehntem_Wert_prueft_den_neuen_und_verlaesst_das_Feld()
+        Using form As New Windows.Forms.Form()
+            Dim initial As New TORVITEC.Importer.GUI.Controls.LabeledTextEdit() With {.Dock = Windows.Forms.DockStyle.Top}
+            Dim naechstes As New TORVITEC.Importer.GUI.Controls.LabeledTextEdit() With {.Dock = Windows.Forms.DockStyle.Top}
+            AddHandler initial.Validating, Sub(sender, e) e.Cancel = "X1".Equals(e.NewValue)
+            form.Controls.AddRange({naechstes, initial})
+            form.Show()
+            Dim feld = DirectCast(initial.Controls.Find("txtValue", False)(0), Windows.Forms.TextBox)
+            ' Tab, wie die Nachrichtenschleife ihn dem Feld mit dem Fokus gibt
+            Dim tab = Sub()
+                          Dim message = Windows.Forms.Message.Create(feld.Handle, &H100, New IntPtr(Windows.Forms.Keys.Tab), IntPtr.Zero)
+                          feld.PreProcessMessage(message)
+                      End Sub
+            feld.Focus()
+
+            feld.Text = "X1"
+            tab()
+            Assert.True(feld.Focused)
+            ' Der neue Wert wird geprüft und angenommen; der Fokus geht ins nächste Feld, die Fenster bleiben offen.
+            feld.Text = "D1"
+            tab()
+            Assert.True(naechstes.ContainsFocus)
+            Assert.Equal("D1", initial.EditValue)
+        End Using
     End Sub
 
     <Fact>

@@ -139,6 +139,16 @@ Namespace DevExpress.XtraEditors
             _oldEditValue = _editValue
             MyBase.OnValidated(e)
         End Sub
+
+        ''' <summary>
+        ''' A refused validation leaves Mono's container without its active control while this editor
+        ''' keeps the focus; made active again, Tab leaves it (and validates) instead of selecting it anew.
+        ''' </summary>
+        Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
+            Dim container As ContainerControl = TryCast(GetContainerControl(), ContainerControl)
+            If container IsNot Nothing AndAlso container.ActiveControl Is Nothing Then container.ActiveControl = Me
+            Return MyBase.ProcessDialogKey(keyData)
+        End Function
     End Class
 
     ''' <summary>A text editor with a button ("...") for each of Properties.Buttons.</summary>

@@ -3,8 +3,21 @@
 
 Namespace DevExpress.XtraEditors
 
+    ''' <summary>
+    ''' On getting the focus (WM_SETFOCUS) Mono's container selects its active control. A validation
+    ''' refused outside it can have left that pointing to the refused control; then it selects its own
+    ''' first control instead.
+    ''' </summary>
     Public Class XtraUserControl
         Inherits UserControl
+
+        Protected Overrides Sub WndProc(ByRef m As Message)
+            If m.Msg = &H7 AndAlso ActiveControl IsNot Nothing AndAlso Not Contains(ActiveControl) Then
+                SelectNextControl(Nothing, True, True, True, False)
+            Else
+                MyBase.WndProc(m)
+            End If
+        End Sub
     End Class
 
     ''' <summary>

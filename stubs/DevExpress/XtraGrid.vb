@@ -504,6 +504,18 @@ Namespace DevExpress.XtraGrid.Views.Grid
             e.ThrowException = False
         End Sub
 
+        ''' <summary>A text with "&" is drawn here as it is: Mono's table takes "&" for a mnemonic prefix.</summary>
+        Private Sub _table_CellPainting(sender As Object, e As DataGridViewCellPaintingEventArgs) Handles _table.CellPainting
+            If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Not Convert.ToString(e.FormattedValue).Contains("&") Then Return
+            e.Paint(e.ClipBounds, e.PaintParts And Not DataGridViewPaintParts.ContentForeground)
+            Dim bounds As New Rectangle(e.CellBounds.X, e.CellBounds.Y + 1, e.CellBounds.Width - 3, e.CellBounds.Height - 4)
+            TextRenderer.DrawText(e.Graphics, CStr(e.FormattedValue), e.CellStyle.Font, bounds,
+                                  If(e.State.HasFlag(DataGridViewElementStates.Selected), e.CellStyle.SelectionForeColor, e.CellStyle.ForeColor),
+                                  TextFormatFlags.NoPrefix Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or
+                                  If(e.CellStyle.Alignment = DataGridViewContentAlignment.MiddleRight, TextFormatFlags.Right, TextFormatFlags.Left))
+            e.Handled = True
+        End Sub
+
         Private Sub _table_KeyDown(sender As Object, e As KeyEventArgs) Handles _table.KeyDown
             If e.KeyCode = Keys.Down AndAlso HasAddRowLine AndAlso _table.CurrentCell IsNot Nothing AndAlso _table.CurrentCell.RowIndex = _table.Rows.Count - 1 Then
                 e.Handled = True
@@ -693,7 +705,7 @@ Namespace DevExpress.XtraGrid.Views.Grid
             For Each tableColumn As DataGridViewColumn In _table.Columns
                 Dim bounds As Rectangle = _table.GetColumnDisplayRectangle(tableColumn.Index, False)
                 If bounds.Width = 0 Then Continue For
-                Dim flags As TextFormatFlags = TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or
+                Dim flags As TextFormatFlags = TextFormatFlags.NoPrefix Or TextFormatFlags.VerticalCenter Or TextFormatFlags.EndEllipsis Or
                     If(tableColumn.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleRight, TextFormatFlags.Right, TextFormatFlags.Left)
                 Dim top As Integer = 2
                 For Each item As GridSummaryItem In DirectCast(tableColumn.Tag, GridColumn).Summary
