@@ -3,6 +3,7 @@
 ''' Fußzeile des Protokolls (004 ImportProtokollBase, mit den Fußzeilen des Stammdatenprotokolls) und die drei
 ''' Ausgänge des DBUpdater (002) auf einer temporären Datenbank des SQL-Server-Stand-ins. Unter Xvfb.
 ''' </summary>
+<Collection("Dialoge")>
 Public Class GuiControlsTests
     Implements IDisposable
 
@@ -87,9 +88,9 @@ Public Class GuiControlsTests
 
     ''' <summary>
     ''' Bedient die Fenster, die sich während eines Aufrufs öffnen: klickt den genannten Knopf, ohne
-    ''' Knopf schließt sie das Fenster; merkt sich Typ und Titel.
+    ''' ihn schließt sie das Fenster; merkt sich Typ und Titel.
     ''' </summary>
-    Private Class DialogWatch
+    Friend Class DialogWatch
         Implements IDisposable
 
         Private ReadOnly _timer As New Windows.Forms.Timer() With {.Interval = 100}
@@ -104,10 +105,11 @@ Public Class GuiControlsTests
                         If Not form.Visible OrElse Not _handled.Add(form) Then Continue For
                         Seen.Add(form.GetType().Name)
                         Captions.Add(form.Text)
-                        If buttonName Is Nothing Then
+                        Dim buttons = If(buttonName Is Nothing, {}, form.Controls.Find(buttonName, True))
+                        If buttons.Length = 0 Then
                             form.Close()
                         Else
-                            DirectCast(form.Controls.Find(buttonName, True)(0), Windows.Forms.Button).PerformClick()
+                            form.BeginInvoke(New Action(AddressOf DirectCast(buttons(0), Windows.Forms.Button).PerformClick))
                         End If
                     Next
                 End Sub

@@ -1,7 +1,9 @@
 ''' <summary>
-''' Der Datenbank-Update (Updater, BaseEmbeddedDBUpdate/Script) auf einer temporären Datenbank des
-''' SQL-Server-Stand-ins. Die Testmodule lesen die Skripte aus tests/UpdaterScripts.
+''' Der Datenbank-Update (Updater, BaseEmbeddedDBUpdate/Script, DBUpdater und der Assistent, der ihn
+''' ruft) auf einer temporären Datenbank des SQL-Server-Stand-ins. Die Testmodule lesen die Skripte aus
+''' tests/UpdaterScripts.
 ''' </summary>
+<Collection("Dialoge")>
 Public Class UpdaterTests
     Implements IDisposable
 
@@ -54,7 +56,31 @@ Public Class UpdaterTests
         Call New Updater(_connection, modul).UpdateDB()
         _connection.ExecuteNonQuery("UPDATE TORVITECScriptVersion SET ScriptVersion = ScriptVersion + 1 WHERE Mandant = 1", Nothing)
 
-        Assert.Equal(Updater.UpdateRequiredEnum.ApplicationUpdateRequired, New Updater(_connection, modul).IsUpdateRequired)
+        Dim updater As New Updater(_connection, modul)
+        Assert.Equal(Updater.UpdateRequiredEnum.ApplicationUpdateRequired, updater.IsUpdateRequired)
+        ' Auch beim zweiten Lesen, wie der Assistent nach dem Update-Versuch liest.
+        Assert.Equal(Updater.UpdateRequiredEnum.ApplicationUpdateRequired, updater.IsUpdateRequired)
+    End Sub
+
+    <Fact>
+    Public Sub DBUpdater_gibt_nach_einem_fehlerhaften_letzten_Skript_False()
+        Using watch As New GuiControlsTests.DialogWatch("btnStartUpdate")
+            Assert.False(New TORVITEC.Core.Updater.GUI.DBUpdater(_connection, New List(Of IUpdate) From {New FehlerModul()}, "Update").UpdateDB())
+            Assert.Equal({"WaitDialog", "MessageBoxForm"}, watch.Seen)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub Assistent_laesst_ein_Format_mit_neuerer_Datenbank_mit_Warnung_weg()
+        Using company As New TestCompany(), wizard = Importer.GUI.Controls.Wizard.GetWizardForStammdatenRewe(), watch As New GuiControlsTests.DialogWatch(Nothing)
+            Dim connection = CType(company.Importer.DBConnection, MsSqlConnection)
+            Call New Updater(connection, Importer.GUI.PlugInFactory.GetImportFormate(IWizard.DataType.StammdatenRewe, Nothing).Select(Function(format) format.UpdateModule).ToList()).UpdateDB()
+            connection.ExecuteNonQuery("UPDATE TORVITECScriptVersion SET ScriptVersion = ScriptVersion + 1 WHERE Modul = @Modul", New List(Of SqlClient.SqlParameter) From {connection.CreateDataParameter("@Modul", "Datev")})
+
+            Assert.True(wizard.InitWizard(company.Importer))
+            Assert.Equal({"ClassicLine"}, CType(wizard.bsWizard.DataSource, List(Of IWizard)).Select(Function(format) format.Name))
+            Assert.Equal(2, watch.Seen.Count)
+        End Using
     End Sub
 
     <Fact>

@@ -15,8 +15,8 @@ Public Class DBUpdater
     End Sub
 
     ''' <summary>
-    ''' True when the database is up to date afterwards; False when the user cancelled the update or
-    ''' the database is newer than the modules (or could not be checked).
+    ''' True when the database is up to date afterwards; False when the user cancelled the update, the
+    ''' update failed, or the database is newer than the modules (or could not be checked).
     ''' </summary>
     Public Function UpdateDB() As Boolean
         Dim scriptUpdater As New Updater(_connection, _modules)
@@ -25,7 +25,7 @@ Public Class DBUpdater
                 Return True
             Case Updater.UpdateRequiredEnum.DatabaseUpdateRequired
                 Using dialog As New WaitDialog(_title, scriptUpdater)
-                    Return dialog.ShowDialog() = DialogResult.OK
+                    Return dialog.ShowDialog() = DialogResult.OK AndAlso scriptUpdater.IsUpdateRequired = Updater.UpdateRequiredEnum.NoUpdateRequired
                 End Using
             Case Else
                 MessageBox.Show("Die Datenbank ist neuer als die installierte Version des Moduls oder konnte nicht geprüft werden. Bitte aktualisieren Sie zuerst das Programm.",

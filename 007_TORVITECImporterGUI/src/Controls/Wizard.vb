@@ -80,7 +80,7 @@ Public Class Wizard
             ' Formats whose licence result is IsNotLicensed are dropped entirely; they neither request a
             ' database update nor appear in the format list.
             If wizard.LicenseInfo.License <> LicenseResult.IsNotLicensed Then
-                If wizard.IsUpdateRequired = Core.Updater.Updater.UpdateRequiredEnum.DatabaseUpdateRequired Then
+                If wizard.IsUpdateRequired <> Core.Updater.Updater.UpdateRequiredEnum.NoUpdateRequired Then
                     ' Several formats can share one update module, so the module name keeps each
                     ' module in the list once and the database updater runs it only once.
                     If Not updaterNames.Contains(wizard.UpdateModule.ModulName) Then
@@ -119,7 +119,7 @@ Public Class Wizard
                 For Each wizard As IWizard In availableWizards
                     ' The value is read again after the update attempt rather than taken from the
                     ' earlier loop.
-                    If wizard.IsUpdateRequired = Core.Updater.Updater.UpdateRequiredEnum.DatabaseUpdateRequired Then
+                    If wizard.IsUpdateRequired <> Core.Updater.Updater.UpdateRequiredEnum.NoUpdateRequired Then
                         notAvtualisedWizards.Add(wizard.Name)
                     Else
                         noUpdateWizards.Add(wizard)
