@@ -43,8 +43,8 @@ Public Class Updater
                 ' Reading this property has side effects: the first call runs the two table
                 ' scripts and loads the installed versions. Any exception is mapped to
                 ' ApplicationUpdateRequired, including a database version newer than the module
-                ' version and a failed table script; the half-filled cache is dropped, so every
-                ' later read reports it again.
+                ' version and a failed table script.
+                ' The half-filled cache is dropped, so every later read reports it again.
                 If GetModulScriptsUpdateRequiredDict().Count > 0 Then
                     Return UpdateRequiredEnum.DatabaseUpdateRequired
                 Else
