@@ -2,6 +2,7 @@
 ''' The ClassicLine format through its wizard's import on a fresh company database whose format tables
 ''' the format's update module has created; the settings are saved through the settings service first.
 ''' </summary>
+<Collection("Controls")>
 Public Class ClassicLineTests
     Implements IDisposable
 
@@ -9,6 +10,8 @@ Public Class ClassicLineTests
     Private ReadOnly _wizard As New Importer.ClassicLine.Logic.ClassicLineWizard
     Private ReadOnly _file As String = IO.Path.GetTempFileName()
     Private ReadOnly _sample As String = IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ClassicLine", "Stammdaten.txt")
+    Private _log As List(Of Importer.ClassicLine.Logic.IStammdatenimportProtokoll)
+    Private _buchungsLog As List(Of Importer.ClassicLine.Logic.IBuchungsimportProtokoll)
 
     Public Sub New()
         _wizard.Init(_company.Importer, IWizard.DataType.StammdatenRewe)
@@ -30,8 +33,8 @@ Public Class ClassicLineTests
     ''' <summary>The log of the import of the lines as "record type, status, imported id".</summary>
     Private Function Import(ParamArray lines As String()) As String()
         IO.File.WriteAllLines(_file, lines)
-        Assert.Null(_wizard.ImportStammdaten(_file))
-        Return _wizard.StammdatenProtokoll.Select(Function(e) $"{e.Satzart} {e.Status} {e.ImportedID}").ToArray()
+        _log = Rows(Of Importer.ClassicLine.Logic.IStammdatenimportProtokoll)(_wizard.ImportStammdaten(_file))
+        Return _log.Select(Function(e) $"{e.Satzart} {e.Status} {e.ImportedID}").ToArray()
     End Function
 
     <Fact>
@@ -41,7 +44,7 @@ Public Class ClassicLineTests
         Dim log = Import(IO.File.ReadAllLines(_sample))
 
         Assert.Equal({"1 3 D900002", "1 3 D900003", "2 3 K900002", "4 3 T9001", "5 3 R2001", "9 0 "}, log)
-        Assert.Equal("Unbekannte Satzart '9'.", _wizard.StammdatenProtokoll.Last.Message)
+        Assert.Equal("Unbekannte Satzart '9'.", _log.Last.Message)
         Dim debitor = _company.Importer.KontokorrentService.GetDebitor("D900002")
         Assert.Equal({"Bäckerei Korn, Bremen", "Mühlenweg 3"}, {debitor.Matchcode, _company.Importer.AdresseService.GetAdresse(debitor.AdresseId).LieferStrasse})
         Assert.Equal("Messeprojekt", _company.Importer.KstKtrService.GetKostentraeger("R2001").Bezeichnung)
@@ -64,9 +67,9 @@ Public Class ClassicLineTests
                      End Sub)
         IO.File.Copy(_sample, _file, True)
 
-        Assert.Null(_wizard.ImportStammdaten(_file))
+        Dim log = Rows(Of Importer.ClassicLine.Logic.IStammdatenimportProtokoll)(_wizard.ImportStammdaten(_file))
 
-        Assert.Equal({"D200001", "D200002", "K500001"}, _wizard.StammdatenProtokoll.Take(3).Select(Function(e) e.ImportedID))
+        Assert.Equal({"D200001", "D200002", "K500001"}, log.Take(3).Select(Function(e) e.ImportedID))
         Dim konten = _company.Importer.KontokorrentService
         Dim adressen = _company.Importer.AdresseService
         Assert.Equal({"D HANDEL", "A ENDK"}, {"D200001", "D200002"}.Select(Function(k) $"{adressen.GetAdresse(konten.GetDebitor(k).AdresseId).LieferLand} {konten.GetDebitor(k).GruppeId}"))
@@ -129,9 +132,9 @@ Public Class ClassicLineTests
         IO.File.WriteAllLines(_file, lines)
         Dim demoAsked As Boolean
         AddHandler _wizard.ShowDemoInfoForm, Sub(sender, e) demoAsked = True
-        Assert.Null(_wizard.ImportBuchungen(_file, "Import März", 2026003, #2026-03-31#, 1, False))
+        _buchungsLog = Rows(Of Importer.ClassicLine.Logic.IBuchungsimportProtokoll)(_wizard.ImportBuchungen(_file, "Import März", 2026003, #2026-03-31#, 1, False))
         Assert.True(demoAsked)
-        Return _wizard.BuchungsProtokoll.Select(Function(e) $"{e.Buchungsart} {e.Status} {e.Tan}").ToArray()
+        Return _buchungsLog.Select(Function(e) $"{e.Buchungsart} {e.Status} {e.Tan}").ToArray()
     End Function
 
     <Fact>
@@ -144,7 +147,7 @@ Public Class ClassicLineTests
         Dim log = ImportBuchungen(IO.File.ReadAllLines(IO.Path.Combine(IO.Path.GetDirectoryName(_sample), "Buchungen.txt")))
 
         Assert.Equal({"1 1 3", "2 1 4", "5 1 5", "6 1 6", "3 1 7", "4 1 8", "1 0 0"}, log)
-        Assert.Contains("D999999", _wizard.BuchungsProtokoll.Last.Message)
+        Assert.Contains("D999999", _buchungsLog.Last.Message)
         Dim buchungen = _company.Importer.BuchungenService.GetBuchungList({3, 4, 5, 6, 7, 8}).ToList
         Assert.Equal({"AR", "ER", "ZE", "ZA", "SB", "SB"}, buchungen.Select(Function(b) b.CurrentBuchungsart.Code))
         Assert.Equal({2}, buchungen.Select(Function(b) b.SitzungID).Distinct)

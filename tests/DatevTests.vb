@@ -2,12 +2,14 @@
 ''' The Datev format through its wizard's import on a fresh company database whose format table the
 ''' format's update module has created; the settings are saved through the settings service first.
 ''' </summary>
+<Collection("Controls")>
 Public Class DatevTests
     Implements IDisposable
 
     Private ReadOnly _company As New TestCompany
     Private ReadOnly _wizard As New Importer.Datev.Logic.DatevWizard
     Private ReadOnly _file As String = IO.Path.GetTempFileName()
+    Private _log As List(Of Importer.Datev.Logic.IStammdatenimportProtokoll)
 
     Public Sub New()
         _wizard.Init(_company.Importer, IWizard.DataType.StammdatenRewe)
@@ -31,9 +33,9 @@ Public Class DatevTests
         IO.File.WriteAllLines(_file, lines)
         Dim demoAsked As Boolean
         AddHandler _wizard.ShowDemoInfoForm, Sub(sender, e) demoAsked = True
-        Assert.Null(_wizard.ImportStammdaten(_file))
+        _log = Rows(Of Importer.Datev.Logic.IStammdatenimportProtokoll)(_wizard.ImportStammdaten(_file))
         Assert.True(demoAsked)
-        Return _wizard.StammdatenProtokoll.Select(Function(e) $"{e.Status} {e.Kontonummer} {e.Bezeichnung}").ToArray()
+        Return _log.Select(Function(e) $"{e.Status} {e.Kontonummer} {e.Bezeichnung}").ToArray()
     End Function
 
     <Fact>
@@ -53,8 +55,8 @@ Public Class DatevTests
         Dim log = Import(IO.File.ReadAllLines(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Datev", "Stammdaten.txt")))
 
         Assert.Equal({"3 D010001 Bäckerei Korn GmbH", "3 D010002 Anna Weber", "3 K500001 Druckerei Blatt KG", "0 4400 Erlöse 19 %"}, log)
-        Assert.Equal({1, 2, 4, 5}, _wizard.StammdatenProtokoll.Select(Function(e) e.Index))
-        Assert.StartsWith("Die Kontonummer '4400' ist weder ein Debitor", _wizard.StammdatenProtokoll.Last.Message)
+        Assert.Equal({1, 2, 4, 5}, _log.Select(Function(e) e.Index))
+        Assert.StartsWith("Die Kontonummer '4400' ist weder ein Debitor", _log.Last.Message)
         Dim konten = _company.Importer.KontokorrentService
         Dim adressen = _company.Importer.AdresseService
         Dim debitor = konten.GetDebitor("D010001")

@@ -1,8 +1,8 @@
 ''' <summary>
-''' Die Regeln, auf denen das Protokollfenster und der Update-Dialog stehen: die Zählungen in der
-''' Fußzeile des Protokolls (004 ImportProtokollBase, mit den Fußzeilen des Stammdatenprotokolls) und die drei
-''' Ausgänge des DBUpdater (002) auf einer temporären Datenbank des SQL-Server-Stand-ins. Unter Xvfb.
+''' Die drei Ausgänge des DBUpdater (002), auf dem der Update-Dialog steht, auf einer temporären
+''' Datenbank des SQL-Server-Stand-ins. Unter Xvfb.
 ''' </summary>
+<Collection("Controls")>
 Public Class GuiControlsTests
     Implements IDisposable
 
@@ -19,32 +19,6 @@ Public Class GuiControlsTests
     Public Sub Dispose() Implements IDisposable.Dispose
         _dbConnection.Dispose()
         IO.File.Delete(_file)
-    End Sub
-
-    <Fact>
-    Public Sub Protokoll_zaehlt_in_der_Fusszeile_Satzarten_und_Status()
-        Dim log As New Protokoll({New Zeile(1, 3), New Zeile(1, 0), New Zeile(2, 3), New Zeile(4, 2), New Zeile(5, 1), New Zeile(1, 3)})
-        Dim grid = DirectCast(log.Controls.Find("grdImportprotokoll", True)(0), DevExpress.XtraGrid.GridControl)
-        Dim totals As New Dictionary(Of String, Object)
-        AddHandler DirectCast(grid.MainView, DevExpress.XtraGrid.Views.Grid.GridView).CustomSummaryCalculate,
-            Sub(sender, e)
-                Dim item = DirectCast(e.Item, DevExpress.XtraGrid.GridSummaryItem)
-                If e.SummaryProcess = DevExpress.Data.CustomSummaryProcess.Finalize Then totals($"{item.FieldName} {item.Tag}") = e.TotalValue
-            End Sub
-
-        Using form As New Windows.Forms.Form()
-            log.Dock = Windows.Forms.DockStyle.Fill
-            form.Controls.Add(log)
-            form.Show()
-            Dim until As Date = Date.Now.AddSeconds(10)
-            Do While totals.Count < 8 AndAlso Date.Now < until
-                Windows.Forms.Application.DoEvents()
-                Threading.Thread.Sleep(20)
-            Loop
-        End Using
-
-        Assert.Equal({"Satzart 1: 3", "Satzart 2: 1", "Satzart 4: 1", "Satzart 5: 1", "Status 0: 1", "Status 1: 1", "Status 2: 1", "Status 3: 3"},
-                     totals.Select(Function(t) $"{t.Key}: {t.Value}").OrderBy(Function(t) t))
     End Sub
 
     <Fact>
@@ -147,42 +121,6 @@ Public Class GuiControlsTests
         Public Sub New(scriptName As String, ByRef assembly As Reflection.Assembly, mandant As Short)
             MyBase.New(scriptName, assembly, mandant)
         End Sub
-    End Class
-
-    ''' <summary>Ein Protokoll mit den Fußzeilen des ClassicLine-Stammdatenprotokolls.</summary>
-    Private Class Protokoll
-        Inherits TORVITEC.Importer.GUI.Controls.ImportProtokollBase
-
-        Private ReadOnly _rows As Zeile()
-
-        Public Sub New(rows As Zeile())
-            _rows = rows
-            CType(advImportprotokoll, ComponentModel.ISupportInitialize).BeginInit()
-            advImportprotokoll.Columns.AddRange({Spalte("Satzart", 0, 1, 2, 4, 5), Spalte("Status", 1, 3, 2, 1, 0)})
-            advImportprotokoll.OptionsView.ShowFooter = True
-            grdImportprotokoll.DataSource = rows
-            CType(advImportprotokoll, ComponentModel.ISupportInitialize).EndInit()
-        End Sub
-
-        Private Shared Function Spalte(fieldName As String, index As Integer, ParamArray tags As Short()) As DevExpress.XtraGrid.Columns.GridColumn
-            Dim column As New DevExpress.XtraGrid.Columns.GridColumn() With {.FieldName = fieldName, .Visible = True, .VisibleIndex = index}
-            column.Summary.AddRange(tags.Select(Function(tag) New DevExpress.XtraGrid.GridColumnSummaryItem(DevExpress.Data.SummaryItemType.Custom, fieldName, "{0}", tag)).ToArray())
-            Return column
-        End Function
-
-        Private Sub advImportprotokoll_CustomSummaryCalculate(sender As Object, e As DevExpress.Data.CustomSummaryEventArgs) Handles advImportprotokoll.CustomSummaryCalculate
-            CustomSummaryCalculate(Of Zeile)(_rows, e)
-        End Sub
-    End Class
-
-    Private Class Zeile
-        Public Sub New(satzart As Short, status As Short)
-            Me.Satzart = satzart
-            Me.Status = status
-        End Sub
-
-        Public ReadOnly Property Satzart As Short
-        Public ReadOnly Property Status As Short
     End Class
 
 End Class

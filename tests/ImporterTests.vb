@@ -26,11 +26,10 @@ Public Class ImporterTests
 
     <Fact>
     Public Sub UserPreferencesComeBackFromANewImporter()
-        Dim benutzer = "Test" & Guid.NewGuid.ToString("N")
-        _company.NewImporter(benutzer).UserPreferences.SetUserPreferences("ClassicLine", IWizard.DataType.StammdatenRewe, "FilePath", "/daten/import")
+        _company.Importer.UserPreferences.SetUserPreferences("ClassicLine", IWizard.DataType.StammdatenRewe, "FilePath", "/daten/import")
 
-        Assert.Equal("/daten/import", _company.NewImporter(benutzer).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.StammdatenRewe, "FilePath", ""))
-        Assert.Equal("-", _company.NewImporter(benutzer).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.Buchungsdaten, "FilePath", "-"))
+        Assert.Equal("/daten/import", _company.NewImporter(_company.User).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.StammdatenRewe, "FilePath", ""))
+        Assert.Equal("-", _company.NewImporter(_company.User).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.Buchungsdaten, "FilePath", "-"))
     End Sub
 
 End Class

@@ -8,20 +8,13 @@ Public Class TelrirelTests
     End Sub
 
     <Fact>
-    Public Sub AVertreterNumberedByTheMaskIsSavedReadBackAndDeleted()
+    Public Sub ARepresentativeOfADebtorIsNotDeleted()
         Dim service = _company.Importer.VertreterService
-        Dim vertreter = service.GetNewVertreter("")
-        Assert.Equal("V0004", vertreter.VertreternummerId)
-        Assert.Equal("V0005", service.GetNewVertreter("").VertreternummerId)
 
-        vertreter.Matchcode = "Neumann"
-        vertreter.IsHandelsvertreter = True
-        service.Save(vertreter)
-        Dim saved = service.GetVertreter("V0004")
-        Assert.Equal({"Neumann", "True"}, {saved.Matchcode, saved.IsHandelsvertreter.ToString})
+        Dim ex = Assert.Throws(Of Exception)(Sub() service.Delete(service.GetVertreter("V0001")))
 
-        service.Delete(saved)
-        Assert.Null(service.GetVertreter("V0004"))
+        Assert.Contains("Debitoren zugeordnet", ex.Message)
+        Assert.NotNull(service.GetVertreter("V0001"))
     End Sub
 
 End Class

@@ -1,5 +1,3 @@
-<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("TORVITECTests")>
-
 ''' <summary>
 ''' The ClassicLine format: master data of accounting and postings from ClassicLine files (see the
 ''' README for the file formats). Its controls come from the GUI assembly beside this one.
@@ -12,24 +10,6 @@ Public Class ClassicLineWizard
     Private _guiFactory As IClassicLineGuiFactory
     Private _stammdatenProtokoll As New List(Of StammdatenimportProtokoll)
     Private _buchungsProtokoll As New List(Of BuchungsimportProtokoll)
-
-    ''' <summary>
-    ''' The log of the last master-data import (also when no GUI assembly shows it).
-    ''' </summary>
-    Friend ReadOnly Property StammdatenProtokoll As List(Of StammdatenimportProtokoll)
-        Get
-            Return _stammdatenProtokoll
-        End Get
-    End Property
-
-    ''' <summary>
-    ''' The log of the last posting import (also when no GUI assembly shows it).
-    ''' </summary>
-    Friend ReadOnly Property BuchungsProtokoll As List(Of BuchungsimportProtokoll)
-        Get
-            Return _buchungsProtokoll
-        End Get
-    End Property
 
     Public Overrides ReadOnly Property Name As String
         Get

@@ -1,5 +1,3 @@
-<Assembly: System.Runtime.CompilerServices.InternalsVisibleTo("TORVITECTests")>
-
 ''' <summary>
 ''' The Datev format: debtors and creditors from a Datev master-data file (see the README for the
 ''' file format). Its controls come from the GUI assembly beside this one.
@@ -11,15 +9,6 @@ Public Class DatevWizard
 
     Private _guiFactory As IGuiFactory
     Private _stammdatenProtokoll As New List(Of StammdatenimportProtokoll)
-
-    ''' <summary>
-    ''' The log of the last import (also when no GUI assembly shows it).
-    ''' </summary>
-    Friend ReadOnly Property StammdatenProtokoll As List(Of StammdatenimportProtokoll)
-        Get
-            Return _stammdatenProtokoll
-        End Get
-    End Property
 
     Public Overrides ReadOnly Property Name As String
         Get
