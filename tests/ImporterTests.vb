@@ -26,11 +26,10 @@ Public Class ImporterTests
 
     <Fact>
     Public Sub UserPreferencesComeBackFromANewImporter()
-        Dim benutzer = "Test" & Guid.NewGuid.ToString("N")
-        _company.NewImporter(benutzer).UserPreferences.SetUserPreferences("ClassicLine", IWizard.DataType.StammdatenRewe, "FilePath", "/daten/import")
+        _company.Importer.UserPreferences.SetUserPreferences("ClassicLine", IWizard.DataType.StammdatenRewe, "FilePath", "/daten/import")
 
-        Assert.Equal("/daten/import", _company.NewImporter(benutzer).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.StammdatenRewe, "FilePath", ""))
-        Assert.Equal("-", _company.NewImporter(benutzer).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.Buchungsdaten, "FilePath", "-"))
+        Assert.Equal("/daten/import", _company.NewImporter(_company.User).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.StammdatenRewe, "FilePath", ""))
+        Assert.Equal("-", _company.NewImporter(_company.User).UserPreferences.GetUserPreferences("ClassicLine", IWizard.DataType.Buchungsdaten, "FilePath", "-"))
     End Sub
 
     <Fact>
@@ -41,6 +40,22 @@ Public Class ImporterTests
         Dim ex = Assert.Throws(Of Exception)(Sub() _company.Importer.SaveSageEntities(New OfficeLine.Data.Sys.Entities.IKontokorrentShared() {kreditor}))
 
         Assert.Equal("Der Matchcode des Kontos fehlt.", ex.Message)
+    End Sub
+
+    <Fact>
+    Public Sub AGroupIsSavedAgainFromTheSameObjectAlsoAfterARename()
+        Dim service = _company.Importer.GruppeService
+        Dim gruppe = service.GetNewAdressgruppe()
+        gruppe.Gruppe = "DRV"
+        service.Save(gruppe)
+        gruppe.Bezeichnung = "Druckereien"
+        service.Save(gruppe)
+        gruppe.Gruppe = "DRUCK"
+        service.Save(gruppe)
+        gruppe.Bezeichnung = "Druck"
+        service.Save(gruppe)
+
+        Assert.Equal({"ALLG Allgemein", "DRUCK Druck", "PRIV Privatkunden"}, _company.Importer.GetComboBoxValues(ComboBoxValueType.Adressgruppen, False).Select(Function(v) $"{v.Value} {v.Description}"))
     End Sub
 
 End Class

@@ -3,7 +3,7 @@
 ''' ruft) auf einer temporären Datenbank des SQL-Server-Stand-ins. Die Testmodule lesen die Skripte aus
 ''' tests/UpdaterScripts.
 ''' </summary>
-<Collection("Dialoge")>
+<Collection("Controls")>
 Public Class UpdaterTests
     Implements IDisposable
 
@@ -72,14 +72,22 @@ Public Class UpdaterTests
 
     <Fact>
     Public Sub Assistent_laesst_ein_Format_mit_neuerer_Datenbank_mit_Warnung_weg()
-        Using company As New TestCompany(), wizard = Importer.GUI.Controls.Wizard.GetWizardForStammdatenRewe(), watch As New GuiControlsTests.DialogWatch(Nothing)
+        Using company As New TestCompany(), controller As New Importer.GUI.FormController()
             Dim connection = CType(company.Importer.DBConnection, MsSqlConnection)
-            Call New Updater(connection, Importer.GUI.PlugInFactory.GetImportFormate(IWizard.DataType.StammdatenRewe, Nothing).Select(Function(format) format.UpdateModule).ToList()).UpdateDB()
+            Call New Updater(connection, New List(Of IUpdate) From {New Importer.ClassicLine.Logic.ClassicLineWizard().UpdateModule, New Importer.Datev.Logic.DatevWizard().UpdateModule}).UpdateDB()
             connection.ExecuteNonQuery("UPDATE TORVITECScriptVersion SET ScriptVersion = ScriptVersion + 1 WHERE Modul = @Modul", New List(Of SqlClient.SqlParameter) From {connection.CreateDataParameter("@Modul", "Datev")})
+            controller.Create(company.Importer)
+            Dim formats As String() = Nothing
+            Dim ok As (String, Action(Of Form)) = ("MessageBoxForm", Sub(message) message.DialogResult = DialogResult.OK)
 
-            Assert.True(wizard.InitWizard(company.Importer))
-            Assert.Equal({"ClassicLine"}, CType(wizard.bsWizard.DataSource, List(Of IWizard)).Select(Function(format) format.Name))
-            Assert.Equal(2, watch.Seen.Count)
+            Dim shown = Operate(AddressOf controller.OpenStammdatenimportRewe, ok, ok,
+                               ("WizardForm", Sub(wizard)
+                                                     formats = List(wizard, "cboFormat").Items.Cast(Of String)().ToArray()
+                                                     wizard.Close()
+                                                 End Sub))
+
+            Assert.Equal({"ClassicLine"}, formats)
+            Assert.EndsWith("Datev", shown(1).TrimEnd())
         End Using
     End Sub
 
