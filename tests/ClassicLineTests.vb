@@ -89,6 +89,10 @@ Public Class ClassicLineTests
                          s.KstSettings.UseClKontoForSage = True
                      End Sub)
         Import("1;D200001;Alt GmbH", "4;T3000;Alt")
+        ' An inactive address is updated too.
+        Dim adresse = _company.Importer.AdresseService.GetAdresse("D200001")
+        adresse.IsAktiv = False
+        _company.Importer.AdresseService.Save(adresse)
 
         Dim log = Import("1;D200001;Neu GmbH", "4;T3000;Neu")
 
@@ -125,25 +129,6 @@ Public Class ClassicLineTests
         Assert.False(service.IsDirty(settings))
         AddMapping(settings.BuchungSettings.Mahnstufen, "1", "1")
         Assert.True(service.IsDirty(settings))
-    End Sub
-
-    <Fact>
-    Public Sub AnAccountWhoseAddressIsInactiveIsUpdated()
-        SaveSettings(Sub(s)
-                         s.DebitorSettings.UseClKontoForSage = True
-                         s.DebitorSettings.UpdateIfExists = True
-                         s.AdresseSettings.UpdateIfExists = True
-                     End Sub)
-        IO.File.WriteAllLines(_file, {"1;D200001;Alt GmbH"})
-        _wizard.ImportStammdaten(_file)
-        Dim adresse = _company.Importer.AdresseService.GetAdresse("D200001")
-        adresse.IsAktiv = False
-        _company.Importer.AdresseService.Save(adresse)
-
-        IO.File.WriteAllLines(_file, {"1;D200001;Neu GmbH"})
-        _wizard.ImportStammdaten(_file)
-
-        Assert.Equal("Neu GmbH", _company.Importer.KontokorrentService.GetDebitor("D200001").Matchcode)
     End Sub
 
     ''' <summary>The postings of the lines in the session "Import März" as "kind, status, Tan" of the log.</summary>

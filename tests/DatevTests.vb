@@ -76,30 +76,15 @@ Public Class DatevTests
                          s.KreditorSettings.UseDatevKontoForSage = True
                      End Sub)
         Import("69999;;Alt;Eva", "99999;Alt KG")
+        ' An inactive address is updated too.
+        Dim adresse = _company.Importer.AdresseService.GetAdresse("D069999")
+        adresse.IsAktiv = False
+        _company.Importer.AdresseService.Save(adresse)
 
         Dim log = Import("69999;;Neu;Eva", "99999;Neu KG", "100000;Zu lang GmbH", "20000;;;")
 
         Assert.Equal({"2 D069999 Neu, Eva", "1 K099999 Neu KG", "0 100000 Zu lang GmbH", "0 20000 "}, log)
         Assert.Equal({"Neu, Eva", "Alt KG"}, {_company.Importer.KontokorrentService.GetDebitor("D069999").Matchcode, _company.Importer.KontokorrentService.GetKreditor("K099999").Matchcode})
-    End Sub
-
-    <Fact>
-    Public Sub AnAccountWhoseAddressIsInactiveIsUpdated()
-        SaveSettings(Sub(s)
-                         s.DebitorSettings.UseDatevKontoForSage = True
-                         s.DebitorSettings.UpdateIfExists = True
-                         s.AdresseSettings.UpdateIfExists = True
-                     End Sub)
-        IO.File.WriteAllLines(_file, {"10001;Gärtnerei Linde GmbH;;;Rosenweg 5;50667;Köln;DE;DEU;;"})
-        _wizard.ImportStammdaten(_file)
-        Dim adresse = _company.Importer.AdresseService.GetAdresse("D010001")
-        adresse.IsAktiv = False
-        _company.Importer.AdresseService.Save(adresse)
-
-        IO.File.WriteAllLines(_file, {"10001;Gärtnerei Linde KG;;;Rosenweg 5;50667;Köln;DE;DEU;;"})
-        _wizard.ImportStammdaten(_file)
-
-        Assert.Equal("Gärtnerei Linde KG, Köln", _company.Importer.KontokorrentService.GetDebitor("D010001").Matchcode)
     End Sub
 
 End Class
