@@ -186,9 +186,9 @@ Friend Class WaitDialog
         For i As Integer = 0 To Me.grdScriptList.RowCount - 1
             Dim t = CType(grdScriptList.Rows(i).Cells(0).Value, String)
             ' A row matches when it contains the script name. For a non-zero mandantId it must
-            ' also contain "Mandant" and the id. Every match is selected, and the view scrolls to
+            ' also contain "Mandant" and the id as a whole number. Every match is selected, and the view scrolls to
             ' the last one.
-            If t.Contains(script) And (mandantId = 0 OrElse t.Contains("Mandant") And t.Contains(mandantId.ToString)) Then
+            If t.Contains(script) And (mandantId = 0 OrElse t.Contains("Mandant") And Regex.IsMatch(t, "(?<!\d)" & Regex.Escape(mandantId.ToString) & "(?!\d)")) Then
                 grdScriptList.Rows(i).Selected = True
                 grdScriptList.FirstDisplayedScrollingRowIndex = i
             End If
