@@ -139,9 +139,9 @@ Public MustInherit Class UserFieldCollectionBase
                     list.Add(New Message(MessageType.Err, "Das Userfeld " & key & " ist ein Pflichtfeld."))
                 End If
 
-                ' Compares by ToString, so 5 and "5" match. The field value must not be Nothing
-                ' here.
-                If def.IsDropDownList AndAlso def.IsAllowedFreeTextEntry = False AndAlso def.DropDownValueList.Where(Function(item) item.Value.ToString() = Me(key).Value.ToString).FirstOrDefault() Is Nothing Then
+                ' Compares by ToString, so 5 and "5" match. A field value of Nothing is not
+                ' checked here.
+                If def.IsDropDownList AndAlso def.IsAllowedFreeTextEntry = False AndAlso Me(key).Value IsNot Nothing AndAlso def.DropDownValueList.Where(Function(item) item.Value.ToString() = Me(key).Value.ToString).FirstOrDefault() Is Nothing Then
                     list.Add(New Message(MessageType.Err, "Der Wert " & Me(key).Value.ToString & " für das Userfeld " & key & " ist nicht zulässig."))
                 End If
             End If
