@@ -44,14 +44,12 @@ Public Class Updater
                 ' scripts and loads the installed versions. Any exception is mapped to
                 ' ApplicationUpdateRequired, including a database version newer than the module
                 ' version and a failed table script.
-                ' The half-filled cache is dropped, so every later read reports it again.
                 If GetModulScriptsUpdateRequiredDict().Count > 0 Then
                     Return UpdateRequiredEnum.DatabaseUpdateRequired
                 Else
                     Return UpdateRequiredEnum.NoUpdateRequired
                 End If
             Catch ex As Exception
-                _modulScriptUpdateRequiredDict = Nothing
                 Return UpdateRequiredEnum.ApplicationUpdateRequired
             End Try
         End Get
@@ -67,10 +65,9 @@ Public Class Updater
                 result = New List(Of String)()
                 For Each modul As IUpdate In _updateModules
                     For Each script As IUpdateScript In modul.UpdateScripts
-                        ' A script counts as required by module and name alone. Once any tenant
-                        ' copy of a name is behind, every tenant copy with that name is listed
-                        ' here and run later.
-                        If GetIsUpdateRequired(modul.ModulName, script.ScriptName) Then
+                        ' A script counts as required per module, name and tenant, so only the
+                        ' tenant copies that are behind are listed here and run later.
+                        If GetIsUpdateRequired(modul.ModulName, GetScriptKey(script)) Then
                             ' Tenant 0 shows the bare name; any other tenant is appended, e.g.
                             ' "010_Update.sql (Mandant: 3)".
                             result.Add(script.ScriptName & If(script.MandantId <> 0, " (Mandant: " & script.MandantId & ")", String.Empty))
@@ -85,7 +82,7 @@ Public Class Updater
 #Region "Updater"
 
     ''' <summary>
-    ''' Unlike the cached check, this compares each tenant copy separately. It does not create the
+    ''' Like the cached check, this compares each tenant copy separately. It does not create the
     ''' version table and leaves the cache untouched. It returns on the first pending script flagged
     ''' RequireMetadataUpdate.
     ''' </summary>
@@ -232,20 +229,20 @@ Public Class Updater
         Try
             Dim maxScriptAmount, currentScriptNumber As Integer
 
-            ' Only NoUpdateRequired returns early. This call also fills the cache that
-            ' GetIsUpdateRequired reads below.
-            If IsUpdateRequired = UpdateRequiredEnum.NoUpdateRequired Then
+            ' Returns early when nothing is pending; a failed check is thrown here. This call
+            ' also fills the cache that GetIsUpdateRequired reads below.
+            If GetModulScriptsUpdateRequiredDict().Count = 0 Then
                 Return
             End If
 
-            ' This is counted with the same name-based rule as the loop below, so with 3 pending
+            ' This is counted with the same rule as the loop below, so with 3 pending
             ' scripts the progress reads 1/3, 2/3, 3/3.
             maxScriptAmount = ScriptNamesUpdateRequired.Count
             currentScriptNumber = 0
 
             For Each modul As IUpdate In _updateModules
                 For Each script As IUpdateScript In modul.UpdateScripts
-                    If GetIsUpdateRequired(modul.ModulName, script.ScriptName) Then
+                    If GetIsUpdateRequired(modul.ModulName, GetScriptKey(script)) Then
                         currentScriptNumber += 1
 
                         ExecuteScript(script, currentScriptNumber, maxScriptAmount)
@@ -317,7 +314,6 @@ Public Class Updater
         End If
 
         CreateScriptVersionTableIfNotExists()
-        _modulScriptUpdateRequiredDict = New Dictionary(Of String, List(Of String))
 
         Dim installedScriptsDataTable As DataTable = Nothing
 
@@ -329,18 +325,21 @@ Public Class Updater
             installedScriptsDataTable = LoadInstalledScriptsTable(modulNames)
         End If
 
+        _modulScriptUpdateRequiredDict = New Dictionary(Of String, List(Of String))
+
         For Each modul As IUpdate In _updateModules
             For Each script As IUpdateScript In modul.UpdateScripts
                 Dim installedVersion As Integer = installedScriptsDataTable.GetInstalledVersion(modul.ModulName, script.ScriptName, script.MandantId)
 
                 If script.ScriptVersion > installedVersion Then
                     ' Skript Update muss ausgeführt werden
-                    AddToUpdateRequiredDict(modul.ModulName, script.ScriptName)
+                    AddToUpdateRequiredDict(modul.ModulName, GetScriptKey(script))
                 ElseIf script.ScriptVersion < installedVersion Then
                     ' Datenbankversion ist höher als Moduleversion
                     ' Das lagert zum Beispiel dann aus, wenn man eine hohe Versionsnummer vergibt, den Installer startet, in der Datenabank Seite und dann später
                     ' auf eine niedrigere Verionsnummer wechselt.
                     ' Die Datenbank weiß Dann dass noch nie das Modul in der höheren Version installiert war.
+                    _modulScriptUpdateRequiredDict = Nothing
                     Throw New Exception("Datenbankversion ist höher als Modulversion")
                 End If
             Next
@@ -350,7 +349,7 @@ Public Class Updater
     End Function
 
     ''' <summary>
-    ''' Two tenant copies of one name add the name twice. Contains still answers correctly, and the
+    ''' Each tenant copy of a name is added under its own key, and the
     ''' dictionary count equals the number of modules with pending work.
     ''' </summary>
     Private Sub AddToUpdateRequiredDict(ByVal modulName As String, ByVal scriptName As String)
@@ -369,6 +368,10 @@ Public Class Updater
             Return False
         End If
         Return _modulScriptUpdateRequiredDict(modulName).Contains(scriptName)
+    End Function
+
+    Private Function GetScriptKey(ByVal script As IUpdateScript) As String
+        Return script.ScriptName & "|" & script.MandantId.ToString()
     End Function
 
 #End Region
