@@ -93,8 +93,8 @@ Public Class MappingValueCollection
     End Sub
 
     Protected Overrides Sub InsertItem(index As Integer, item As IMappingValue)
-        AddEventHandler(DirectCast(item, MappingValue))
         MyBase.InsertItem(index, item)
+        AddEventHandler(DirectCast(item, MappingValue))
         _isDirty = True
     End Sub
 
@@ -107,7 +107,12 @@ Public Class MappingValueCollection
     End Sub
 
     Protected Overrides Sub SetItem(index As Integer, item As IMappingValue)
+        Dim oldItem As IMappingValue = Me(index)
         MyBase.SetItem(index, item)
+        RemoveEventHandler(DirectCast(oldItem, MappingValue))
+        If oldItem IsNot item Then
+            _deletedItems.Add(oldItem)
+        End If
         AddEventHandler(DirectCast(item, MappingValue))
         _isDirty = True
     End Sub
