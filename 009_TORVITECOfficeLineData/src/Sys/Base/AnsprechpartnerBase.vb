@@ -341,23 +341,15 @@ Namespace Sys.Base
         Private Function ShouldMatchcodeBeAutoUpdated(origAnrede As String, origTitel As String, origVorname As String, origNachname As String) As Boolean
             Dim origValue As String = Matchcode
 
-            If Not String.IsNullOrEmpty(origAnrede) Then
-                origValue = origValue.Replace(origAnrede, "")
-            End If
-
-            If Not String.IsNullOrEmpty(origTitel) Then
-                origValue = origValue.Replace(origTitel, "")
-            End If
-
-            If Not String.IsNullOrEmpty(origVorname) Then
-                origValue = origValue.Replace(origVorname, "")
-            End If
-
-            If Not String.IsNullOrEmpty(origNachname) Then
-                origValue = origValue.Replace(origNachname, "")
-            End If
-
             If String.IsNullOrWhiteSpace(origValue) Then
+                Return True
+            End If
+
+            Dim expected As String = String.Concat(origAnrede, " ", origTitel).Trim()
+            expected = String.Concat(expected, " ", origVorname).Trim()
+            expected = String.Concat(expected, " ", origNachname).Trim()
+
+            If String.Equals(origValue, expected.Truncate(_sqlHelper.GetSqlMaxLength("Matchcode"))) Then
                 Return True
             End If
 
