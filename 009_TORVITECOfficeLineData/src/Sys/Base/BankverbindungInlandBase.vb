@@ -38,6 +38,7 @@ Public MustInherit Class BankverbindungInlandBase
                 ' lookups, so values entered by hand are lost.
                 Me.Institut = _getInstitut(value)
                 Me.BicSwift = _getBIC(value)
+                UpdateMatchcode()
             End If
         End Set
     End Property
