@@ -134,7 +134,7 @@ Namespace Sys.Base
                 whereBuilder.AppendLine(WhereClauseHelper.GetLikeClause(
                     GetSqlFieldName(NameOf(BankverbindungSharedBase.Matchcode)),
                     f.MatchcodeLikeList, f.IsExcludedMatchcodeLikeList, False))
-                whereBuilder.AppendLine("   OR")
+                whereBuilder.AppendLine(If(f.IsExcludedMatchcodeLikeList, "   AND", "   OR"))
                 whereBuilder.AppendLine(WhereClauseHelper.GetLikeClause(
                     GetSqlFieldName(NameOf(BankverbindungSharedBase.MatchcodeIBAN)),
                     f.MatchcodeLikeList, f.IsExcludedMatchcodeLikeList, False))
