@@ -114,6 +114,7 @@ Public MustInherit Class GruppeBase
    ''' </summary>
    Friend Sub ResetDirty(ByVal newTimestamp As Long)
       Me.Timestamp = newTimestamp
+      _gruppeLoaded = _gruppe
       ResetDirtyFlag()
    End Sub
 
