@@ -27,6 +27,7 @@ Namespace Sys.Base
         End Sub
 
         Protected Overrides Sub SetItem(index As Integer, item As SepaMandatBase)
+            RemoveHandler Me.Item(index).PropertyChanged, AddressOf SepaMandat_PropertyChanged
             MyBase.SetItem(index, item)
             RemoveHandler item.PropertyChanged, AddressOf SepaMandat_PropertyChanged
             AddHandler item.PropertyChanged, AddressOf SepaMandat_PropertyChanged
@@ -300,7 +301,7 @@ Namespace Sys.Base
                     ' A mandate that was widerrufen accepts no further change: the error is
                     ' reported and the per-field rules are skipped.
                     If oldAktivierungsstatus = MandatsStatus.widerrufen Then
-                        addErrSub(String.Format(My.Resources.SepaMandatWiderrufenError, MandatVersion.MandatsNummer))
+                        addErrSub(String.Format(My.Resources.SepaMandatWiderrufenError, MandatVersion?.MandatsNummer))
                     Else
                         For Each propName In geaendertePropertyNames.Select(Function(prop) prop.Name)
                             Select Case propName
@@ -333,10 +334,14 @@ Namespace Sys.Base
                         Next
                         ' Existing mandates validate their version against the stored status; new
                         ' ones use the current status.
-                        MandatVersion.Validate(addErrSub, DirectCast(MyBase.GetOldValue(NameOf(AktivierungsStatus)), MandatsStatus))
+                        If MandatVersion IsNot Nothing Then
+                            MandatVersion.Validate(addErrSub, DirectCast(MyBase.GetOldValue(NameOf(AktivierungsStatus)), MandatsStatus))
+                        End If
                     End If
                 Else
-                    MandatVersion.Validate(addErrSub, AktivierungsStatus)
+                    If MandatVersion IsNot Nothing Then
+                        MandatVersion.Validate(addErrSub, AktivierungsStatus)
+                    End If
                 End If
             End If
         End Sub
