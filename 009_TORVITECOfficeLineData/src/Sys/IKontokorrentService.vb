@@ -51,11 +51,11 @@ Public Interface IKontokorrentService
             Return New KontokorrentFilter(True)
         End Function
         Public Shared Function GetFilterInaktivOnly() As KontokorrentFilter
-            Return New KontokorrentFilter(False)
+            Return New KontokorrentFilter(False) With {.IsAktiv = False}
         End Function
 
         Sub New(Optional onlyAktiv As Boolean = True)
-            IsAktiv = IsAktiv
+            If onlyAktiv Then IsAktiv = True
         End Sub
 
         ''' <summary>
