@@ -185,7 +185,7 @@ Namespace Telrirel.Base
             If f.BezeichnungLikeList.Count > 0 Then
                 ' Matches against Bezeichnung1 + ' ' + Bezeichnung2, with NULL treated as empty,
                 ' so one pattern can span both descriptions.
-                sb.AppendFormat(WhereClauseHelper.GetLikeClause(
+                sb.AppendLine(WhereClauseHelper.GetLikeClause(
                                 $"ISNULL({GetSqlTableAndFieldNameArtikel(NameOf(ArtikelBase.Bezeichnung1))}, '') + ' ' + ISNULL({GetSqlTableAndFieldNameArtikel(NameOf(ArtikelBase.Bezeichnung2))}, '')",
                                 f.BezeichnungLikeList,
                                 f.IsExcludeBezeichnungLikeList,
