@@ -41,7 +41,7 @@ Namespace Telrirel.Base
         ''' Second-level group: the parent is the main group itself.
         ''' </summary>
         Protected Sub New(mandantId As System.Int16, hauptartikelgruppe As String, artikelgruppe As String)
-            Me.New(mandantId, hauptartikelgruppe, artikelgruppe, hauptartikelgruppe)
+            Me.New(mandantId, hauptartikelgruppe, hauptartikelgruppe, artikelgruppe)
         End Sub
 
         ''' <summary>
