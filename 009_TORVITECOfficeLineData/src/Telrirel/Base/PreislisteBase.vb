@@ -289,6 +289,7 @@ Namespace Telrirel.Base
 
         Friend Sub ResetDirty(newTimestamp As Long)
 
+            Me.Timestamp = newTimestamp
             ResetDirtyFlag()
 
         End Sub
