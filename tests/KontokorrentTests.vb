@@ -31,7 +31,11 @@ Public Class KontokorrentTests
 
         Dim andererBenutzer = konten.GetDebitor("D100003")
         andererBenutzer.Matchcode = "Neumann"
+        andererBenutzer.UserFields("USER_Bonitaet").Value = Nothing
+        andererBenutzer.IsAktiv = False
         konten.Save(andererBenutzer)
+        Assert.Equal({"D100003"}, konten.GetDebitorList(OfficeLine.Data.Sys.IKontokorrentService.KontokorrentFilter.GetFilterInaktivOnly).Select(Function(d) d.KtoId))
+        Assert.DoesNotContain("D100003", konten.GetDebitorList(OfficeLine.Data.Sys.IKontokorrentService.KontokorrentFilter.GetFilterAktivOnly).Select(Function(d) d.KtoId))
         gelesen.Matchcode = "Neumann KG"
         Assert.Contains("geändert", Assert.Throws(Of Exception)(Sub() konten.Save(gelesen)).Message)
 

@@ -36,6 +36,7 @@ Public Class UpdaterTests
                      Rows("SELECT Script, ScriptVersion, Mandant FROM TORVITECScriptVersion WHERE Modul = 'Gut' ORDER BY Mandant").Select(Function(r) r.Substring(r.IndexOf("Gut_"))))
         Assert.Equal({"1 Mandant 1", "2 Mandant 2"}, Rows("SELECT Mandant, Name FROM UpdaterTest ORDER BY Mandant"))
         Assert.Equal(Updater.UpdateRequiredEnum.NoUpdateRequired, updater.IsUpdateRequired)
+        Assert.Equal({"Gut_002_Mandant.sql (Mandant: 3)"}, New Updater(_connection, New GutModul(New List(Of Short) From {1, 2, 3})).ScriptNamesUpdateRequired.Select(Function(n) n.Substring(n.IndexOf("Gut_"))))
     End Sub
 
     <Fact>
