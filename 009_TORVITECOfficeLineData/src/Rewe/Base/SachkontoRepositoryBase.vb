@@ -85,13 +85,13 @@ Public MustInherit Class SachkontoRepositoryBase
    Protected Friend Function GetSachkontoList(filter As ISachkontoService.SachkontoFilter) As IEnumerable(Of SachkontoBase)
       Dim sachkontoList As IEnumerable(Of SachkontoBase)
 
-      Dim bob As New Text.StringBuilder
-      bob.Append(GetSelectQry)
-      bob.AppendLine("WHERE")
-      bob.AppendLine(GetWhereClause(filter))
+      Dim sql As New Text.StringBuilder
+      sql.Append(GetSelectQry)
+      sql.AppendLine("WHERE")
+      sql.AppendLine(GetWhereClause(filter))
 
-      sachkontoList = GetSachkontoList(bob.ToString)
-      bob = Nothing
+      sachkontoList = GetSachkontoList(sql.ToString)
+      sql = Nothing
 
       ' Loaded entities take their own timestamp and lose the dirty flag, so values set while
       ' loading are not treated as edits and Save ignores them until they change.
@@ -115,17 +115,17 @@ Public MustInherit Class SachkontoRepositoryBase
       ' the Timestamp column is always appended last.
       Dim fields As IEnumerable(Of PropertyValue) = GetDummySaKto.GetAllSqlFieldValues
 
-      Dim bob As New Text.StringBuilder
-      bob.AppendLine("SELECT ")
+      Dim sql As New Text.StringBuilder
+      sql.AppendLine("SELECT ")
       For Each prop As PropertyValue In fields
-         bob.AppendLine("   " & prop.SqlFieldName & ", ")
+         sql.AppendLine("   " & prop.SqlFieldName & ", ")
       Next
       ' Timestamp is converted so it reads as a 64-bit number matching the Long timestamp held by
       ' the entity.
-      bob.AppendLine("   CONVERT(bigint, Timestamp) AS Timestamp")
-      bob.AppendLine("FROM KHKSachkonten")
+      sql.AppendLine("   CONVERT(bigint, Timestamp) AS Timestamp")
+      sql.AppendLine("FROM KHKSachkonten")
 
-      Return bob.ToString
+      Return sql.ToString
    End Function
 
 
@@ -134,14 +134,14 @@ Public MustInherit Class SachkontoRepositoryBase
    ''' Mandant. It carries no connective of its own, so it must remain the final line.
    ''' </summary>
    Protected Overridable Function GetWhereClause(f As ISachkontoService.SachkontoFilter) As String
-      Dim bob As New Text.StringBuilder
+      Dim whereClause As New Text.StringBuilder
 
       If f.SaKtoIdLikeList.Count > 0 Then
-         bob.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(ISachkonto.SaKtoId)), f.SaKtoIdLikeList, f.IsExcludeSaKtoIdLikeList, True))
+         whereClause.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(ISachkonto.SaKtoId)), f.SaKtoIdLikeList, f.IsExcludeSaKtoIdLikeList, True))
       End If
 
       If f.BezeichnungLikeList.Count > 0 Then
-         bob.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(ISachkonto.Bezeichnung)), f.BezeichnungLikeList, f.IsExcludeBezeichnungLikeList, True))
+         whereClause.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(ISachkonto.Bezeichnung)), f.BezeichnungLikeList, f.IsExcludeBezeichnungLikeList, True))
       End If
 
       If f.SteuerklasseList.Count > 0 Then
@@ -151,7 +151,7 @@ Public MustInherit Class SachkontoRepositoryBase
          Next
          ' Rows with a NULL tax class are compared as 0, so putting 0 in the list also matches
          ' accounts with no stored class.
-         bob.AppendLine(WhereClauseHelper.GetInClause(String.Format("ISNULL({0}, {1})", GetSqlFieldName(NameOf(ISachkonto.Steuerklasse)), 0), steuerklasseValues.ToSqlString, f.IsExcludeSteuerklasseList, True))
+         whereClause.AppendLine(WhereClauseHelper.GetInClause(String.Format("ISNULL({0}, {1})", GetSqlFieldName(NameOf(ISachkonto.Steuerklasse)), 0), steuerklasseValues.ToSqlString, f.IsExcludeSteuerklasseList, True))
       End If
 
       If f.KontenartList.Count > 0 Then
@@ -160,24 +160,24 @@ Public MustInherit Class SachkontoRepositoryBase
             ' Account types are compared by their SQL code, the same text GetSqlValue writes.
             kontenArt.Add(GetKontenartSqlValue(nr))
          Next
-         bob.AppendLine(WhereClauseHelper.GetInClause(GetSqlFieldName(NameOf(ISachkonto.Kontenart)), kontenArt.ToSqlString, f.IsExcludeKontenartList, True))
+         whereClause.AppendLine(WhereClauseHelper.GetInClause(GetSqlFieldName(NameOf(ISachkonto.Kontenart)), kontenArt.ToSqlString, f.IsExcludeKontenartList, True))
       End If
 
       If f.DatevKtoLikeList.Count > 0 Then
-         bob.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(ISachkonto.DatevKto)), f.DatevKtoLikeList, f.IsExcludeDatevKtoLikeList, True))
+         whereClause.AppendLine(WhereClauseHelper.GetLikeClause(GetSqlFieldName(NameOf(ISachkonto.DatevKto)), f.DatevKtoLikeList, f.IsExcludeDatevKtoLikeList, True))
       End If
 
-      If f.IsDatevAutomatik.HasValue Then bob.AppendLine(WhereClauseHelper.GetKHKBooleanClause(GetSqlFieldName(NameOf(ISachkonto.IsDatevAutomatik)), f.IsDatevAutomatik.Value))
-      If f.IsFavorit.HasValue Then bob.AppendLine(WhereClauseHelper.GetKHKBooleanClause(GetSqlFieldName(NameOf(ISachkonto.IsFavorit)), f.IsFavorit.Value))
-      If f.IsAktiv.HasValue Then bob.AppendLine(WhereClauseHelper.GetKHKBooleanClause(GetSqlFieldName(NameOf(ISachkonto.IsAktiv)), f.IsAktiv.Value))
+      If f.IsDatevAutomatik.HasValue Then whereClause.AppendLine(WhereClauseHelper.GetKHKBooleanClause(GetSqlFieldName(NameOf(ISachkonto.IsDatevAutomatik)), f.IsDatevAutomatik.Value))
+      If f.IsFavorit.HasValue Then whereClause.AppendLine(WhereClauseHelper.GetKHKBooleanClause(GetSqlFieldName(NameOf(ISachkonto.IsFavorit)), f.IsFavorit.Value))
+      If f.IsAktiv.HasValue Then whereClause.AppendLine(WhereClauseHelper.GetKHKBooleanClause(GetSqlFieldName(NameOf(ISachkonto.IsAktiv)), f.IsAktiv.Value))
 
       If f.UserfieldValueList.Count > 0 Then
-         bob.AppendLine(WhereClauseHelper.GetUserFieldClause(GetUserFieldDefinition, f.UserfieldValueList))
+         whereClause.AppendLine(WhereClauseHelper.GetUserFieldClause(GetUserFieldDefinition, f.UserfieldValueList))
       End If
 
-      bob.AppendLine("   " & GetSqlFieldName(NameOf(ISachkonto.MandantId)) & " = " & CInt(GetCurrentMandantID))
+      whereClause.AppendLine("   " & GetSqlFieldName(NameOf(ISachkonto.MandantId)) & " = " & CInt(GetCurrentMandantID))
 
-      Return bob.ToString
+      Return whereClause.ToString
    End Function
 
 
