@@ -1,6 +1,69 @@
-Partial Friend Class SettingsControl
+Partial Class SettingsControl
     Inherits DevExpress.XtraEditors.XtraUserControl
 
+    Friend WithEvents tcSettings As DevExpress.XtraTab.XtraTabControl
+    Friend WithEvents tpKstSettings As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents panButtons As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents btnOk As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents btnCancel As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents tpKontokorrentSettings As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents PanelControl1 As DevExpress.XtraEditors.PanelControl
+    Friend WithEvents tpAdresseSettings As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tpDebitorSettings As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tpKreditorSettings As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents tpBuchungenSettings As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents bsSettings As BindingSource
+    Friend WithEvents bsAdrSettings As BindingSource
+    Friend WithEvents tabAdressen As DevExpress.XtraTab.XtraTabControl
+    Friend WithEvents xtpAdrDefaults As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents gcAdrDefaults As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents xtpAdrLaender As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents xtpAdrSprachen As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents xtpAdrGruppen As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents mgAdrLaender As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents mgAdrSprachen As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents mgAdrGruppen As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents xtpAdrFormularvariante As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents mgAdrFormularvarianten As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents tabDebitoren As DevExpress.XtraTab.XtraTabControl
+    Friend WithEvents xtpDebDefaults As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents gcDebDefaults As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents xtpDebSammelkonten As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents mgDebSammelkonten As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents xtpDebTouren As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents mgDebTouren As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents xtpDebVertreter As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents mgDebVertreter As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents xtpDebGruppen As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents mgDebGruppen As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents xtpDebRabattgruppen As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents mgDebRabattgruppen As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents tabKreditoren As DevExpress.XtraTab.XtraTabControl
+    Friend WithEvents xtpKredDefaults As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents gcKredDefaults As DevExpress.XtraEditors.GroupControl
+    Friend WithEvents xtpKredSammelkonten As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents mgKredSammelkonten As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents xtpKredGruppen As DevExpress.XtraTab.XtraTabPage
+    Friend WithEvents mgKredGruppen As Global.TORVITEC.Importer.GUI.Controls.MappingGrid
+    Friend WithEvents cboAdrSprache As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents cboAdrLand As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents cboAdrGruppe As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents chkDebUseCLKontoForSage As Global.TORVITEC.Importer.GUI.Controls.LabeledNearCheckEdit
+    Friend WithEvents txtDebInitialPraefix As Global.TORVITEC.Importer.GUI.Controls.LabeledTextEdit
+    Friend WithEvents chkDebUpdateIfExists As Global.TORVITEC.Importer.GUI.Controls.LabeledNearCheckEdit
+    Friend WithEvents cboDebSammelkonto As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents cboDebRabattgruppe As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents cboDebTour As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents cboDebFormularvariante As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents cboDebVertreter As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents cboDebGruppe As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents bsDebSettings As BindingSource
+    Friend WithEvents cboKredFormularvariante As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents cboKredGruppe As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents cboKredSammelkonto As Global.TORVITEC.Importer.GUI.Controls.LabeledLookupEdit
+    Friend WithEvents chkKredUpdateIfExists As Global.TORVITEC.Importer.GUI.Controls.LabeledNearCheckEdit
+    Friend WithEvents txtKredInitialPraefix As Global.TORVITEC.Importer.GUI.Controls.LabeledTextEdit
+    Friend WithEvents chkKredUseCLKontoForSage As Global.TORVITEC.Importer.GUI.Controls.LabeledNearCheckEdit
     Friend WithEvents bsKredSettings As System.Windows.Forms.BindingSource
     Friend WithEvents chkAdrUpdateIfExists As TORVITEC.Importer.GUI.Controls.LabeledNearCheckEdit
     Friend WithEvents tpKtrSettings As DevExpress.XtraTab.XtraTabPage
