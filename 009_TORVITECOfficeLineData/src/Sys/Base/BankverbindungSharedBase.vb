@@ -362,9 +362,9 @@ Public MustInherit Class BankverbindungSharedBase
 
         ' Mandates add their errors to this entity's error list, so the error count below includes
         ' them.
-        Dim eh As New AddErrorMessage(AddressOf MyBase.AddError)
+        Dim addErrSub As New AddErrorMessage(AddressOf MyBase.AddError)
         For Each mandat As SepaMandatBase In Me.SepaMandatList
-            mandat.Validate(eh)
+            mandat.Validate(addErrSub)
         Next
 
         If Me.Errors.Count > 0 Then Return False
@@ -378,16 +378,16 @@ Public MustInherit Class BankverbindungSharedBase
     End Function
 
     Public Function AddOrGetSepaMandant(mandatsreferenz As String) As SepaMandatBase
-        Dim mat As SepaMandatBase = Nothing
+        Dim mandat As SepaMandatBase = Nothing
         ' A blank reference skips the lookup and always creates a new mandate. If several mandates
         ' share a number, the first one wins.
-        If Not String.IsNullOrWhiteSpace(mandatsreferenz) Then mat = Me._sepaMandatList.FirstOrDefault(Function(item As SepaMandatBase) item.MandatVersion.MandatsNummer = mandatsreferenz)
-        If mat Is Nothing Then
-            mat = DirectCast(Me._sqlHelper, BankverbindungRepositoryBase).GetNewSepaMandat(Me)
-            If Not String.IsNullOrWhiteSpace(mandatsreferenz) Then mat.MandatVersion.MandatsNummer = mandatsreferenz
-            Me.AddSepaMandat(mat)
+        If Not String.IsNullOrWhiteSpace(mandatsreferenz) Then mandat = Me._sepaMandatList.FirstOrDefault(Function(item As SepaMandatBase) item.MandatVersion.MandatsNummer = mandatsreferenz)
+        If mandat Is Nothing Then
+            mandat = DirectCast(Me._sqlHelper, BankverbindungRepositoryBase).GetNewSepaMandat(Me)
+            If Not String.IsNullOrWhiteSpace(mandatsreferenz) Then mandat.MandatVersion.MandatsNummer = mandatsreferenz
+            Me.AddSepaMandat(mandat)
         End If
-        Return mat
+        Return mandat
     End Function
 
     Private Function IBankverbindungShared_AddNewSepaMandat() As ISepaMandat Implements IBankverbindungShared.AddNewSepaMandat

@@ -83,14 +83,14 @@ Namespace Sys.Base
             End If
 
             For Each mandat In result
-                Dim test As IEnumerable(Of SepaMandatVersionBase)
+                Dim aktuelleVersionen As IEnumerable(Of SepaMandatVersionBase)
 
                 If Not listOfVersions Is Nothing Then
                     ' Exactly one current version is required. With none or several, Continue For
                     ' also skips the usage list, and the mandate is returned with neither set.
-                    test = listOfVersions.Where(Function(item) item.SepaMandatId = mandat.Id And item.Aktuell = True)
-                    If Not test Is Nothing AndAlso test.Count = 1 Then
-                        mandat.SetSepaVersion(test(0))
+                    aktuelleVersionen = listOfVersions.Where(Function(item) item.SepaMandatId = mandat.Id And item.Aktuell = True)
+                    If Not aktuelleVersionen Is Nothing AndAlso aktuelleVersionen.Count = 1 Then
+                        mandat.SetSepaVersion(aktuelleVersionen(0))
                     Else
                         Continue For
                     End If
