@@ -1,8 +1,5 @@
-Imports System.ComponentModel
-Imports System.Reflection
 Imports TORVITEC.OfficeLine.Data.Rewe.Entities
 Imports TORVITEC.Shared.Data
-Imports TORVITEC.Shared.Data.Extensions
 
 Namespace Rewe.Base
 ''' <summary>
