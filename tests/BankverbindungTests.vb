@@ -40,6 +40,15 @@ Public Class BankverbindungTests
         Assert.Equal(OfficeLine.Data.Sys.Entities.MandatsTyp.Dauermandat, gelesenesMandat.MandatsTyp)
         Assert.Equal(#2026-03-01#, gelesenesMandat.SignierungsDatum.Value)
 
+        ' An inactive mandate's reference may change with the mandate, but not to one another mandate holds.
+        gelesenInland.AddOrGetSepaMandat("M-NEUMANN-2")
+        service.Save(gelesenInland)
+        gelesenInland = DirectCast(service.GetBankverbindungList(adresse.AdresseId).OrderBy(Function(b) b.Attribut).First, OfficeLine.Data.Sys.Entities.IBankverbindungInland)
+        Dim inaktiv = gelesenInland.SepaMandatList.Single(Function(m) m.MandatVersion.MandatsNummer = "M-NEUMANN-2")
+        inaktiv.SignierungsDatum = #2026-04-01#
+        DirectCast(inaktiv.MandatVersion, OfficeLine.Data.Sys.Base.SepaMandatVersionBase).MandatsNummer = "M-NEUMANN-1"
+        Assert.Contains("Die Mandatsreferenz 'M-NEUMANN-1' ist bereits vergeben.", Assert.Throws(Of Exception)(Sub() service.Save(gelesenInland)).Message)
+
         Dim gelesenAusland = DirectCast(gelesen(1), OfficeLine.Data.Sys.Entities.IBankverbindungAusland)
         Assert.Equal({"AT611904300234573201", "AT", "BSPBATWWXXX"}, {gelesenAusland.IBAN, gelesenAusland.Laenderschluessel, gelesenAusland.BicSwift})
         Assert.Equal(OfficeLine.Data.Sys.Entities.BankverbindungTransaktionsart.EUStandardUeberweisung, gelesenAusland.Transaktionsart)

@@ -12,7 +12,7 @@ Public MustInherit Class UserFieldCollectionBase
 #Region "Fields"
 
     ''' <summary>
-    ''' Validate requires a definition for every key whose field is dirty.
+    ''' Validate reports every key without a definition as an error.
     ''' </summary>
     Protected _definition As IReadOnlyDictionary(Of String, UserFieldDefinitionBase)
     ''' <summary>
@@ -128,7 +128,10 @@ Public MustInherit Class UserFieldCollectionBase
         End If
 
         For Each key In Me.Keys
-            If _definition.ContainsKey(key) = False Then list.Add(New Message(MessageType.Err, "Das Userfeld " & key & " ist nicht definiert."))
+            If _definition.ContainsKey(key) = False Then
+                list.Add(New Message(MessageType.Err, "Das Userfeld " & key & " ist nicht definiert."))
+                Continue For
+            End If
 
             ' Only dirty fields are checked, so an untouched required field holding Nothing
             ' passes.

@@ -306,15 +306,14 @@ Namespace Sys.Base
                             addErrSub(My.Resources.Resources.SepaMandatActiveReferenceFixedError)
                         Case MandatsStatus.widerrufen
                             addErrSub(My.Resources.Resources.SepaMandatRevokedReferenceFixedError)
-                        ' Any other status accepts the changed reference and returns without the
-                        ' uniqueness check below.
                         Case Else
-                            Exit Sub
+                            ' Any other status accepts the changed reference, if the uniqueness
+                            ' check below passes.
                     End Select
                 End If
 
-                ' Reached for new versions and for changed references under active or revoked
-                ' status. In the latter case it can add a second error.
+                ' Reached for new versions and for every changed reference. Under active or
+                ' revoked status it can add a second error.
                 If _isMandatsreferenzAlreadyUsed(MandatsNummer) Then
                     addErrSub(String.Format(My.Resources.Resources.SepaMandatReferenzAlreadyUsed, MandatsNummer))
                 End If
